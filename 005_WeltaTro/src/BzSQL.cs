@@ -1,11 +1,7 @@
-using log4net;
-using log4net.Config;
-using Microsoft.CSharp;
 using System;
 using System.Collections;
 using System.Data;
 using System.Data.SqlClient;
-using System.Data.SQLite;
 
 
 namespace WeltaTro

@@ -1,0 +1,18 @@
+using System;
+
+namespace Pin.WinForm.DB
+{
+    /// <summary>
+    /// 带错误代码的异常
+    /// </summary>
+    public class HtmlException : Exception
+    {
+        public HtmlExceptionCode Code { get; }
+
+        public HtmlException(HtmlExceptionCode code, string message, object inner)
+            : base(message, inner as Exception)
+        {
+            Code = code;
+        }
+    }
+}
