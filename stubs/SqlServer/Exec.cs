@@ -61,12 +61,10 @@ sealed partial class Session
                 for (int c = 0; c < nc; c++)
                 {
                     types[c] = TT.FromDecl(raw.sqlite3_column_decltype(st, c).utf8_to_string()) ?? Infer(rows, c);
-                    foreach (var row in rows) row[c] = types[c].Conv(row[c]);
-                    if (types[c].T == 0xE7 && types[c].Len != 0xFFFF)
-                    {
-                        int max = rows.Max(r => (r[c] as string)?.Length * 2) ?? 0;
-                        if (max > types[c].Len) types[c] = TT.Str(max <= 8000 ? 8000 : 0xFFFF);
-                    }
+                    var conv = types[c].T == 0xE7 ? TT.Str(0xFFFF) : types[c];
+                    foreach (var row in rows) row[c] = conv.Conv(row[c]);
+                    int max = conv == types[c] || rows.Count == 0 ? 0 : rows.Max(r => (r[c] as string)?.Length * 2 ?? 0);
+                    if (max > types[c].Len && types[c].Len != 0xFFFF) types[c] = TT.Str(max <= 8000 ? 8000 : 0xFFFF);
                 }
                 w.ColMeta(names, types);
                 foreach (var row in rows)
