@@ -292,7 +292,9 @@ sealed partial class Session
         }
         foreach (var p in decl.Where(p => !set.Contains(p))) p.Val = p.Type.Conv(p.Default);
         bool own = raw.sqlite3_get_autocommit(db) != 0;
-        Exec1(own ? "BEGIN IMMEDIATE" : "SAVEPOINT standin_proc");
+        // A procedure that writes takes the write lock at once; one that only reads does not block other sessions.
+        bool writes = Regex.IsMatch(body, @"\b(insert|update|delete|replace)\b", RegexOptions.IgnoreCase);
+        Exec1(!own ? "SAVEPOINT standin_proc" : writes ? "BEGIN IMMEDIATE" : "BEGIN");
         try
         {
             Exec(w, body, ps, 0xFF);
