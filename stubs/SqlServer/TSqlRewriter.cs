@@ -46,7 +46,7 @@ namespace SqlServerStandIn
                 {
                     int close = NextIndex(t, NextIndex(t, i));
                     t.RemoveRange(i + 1, close - i);
-                    t[i] = new T(K.Str, "'" + DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss.fff", CultureInfo.InvariantCulture) + "'");
+                    t[i] = new T(K.Word, "'" + DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss.fff", CultureInfo.InvariantCulture) + "'");
                 }
             }
             Concat(t);
