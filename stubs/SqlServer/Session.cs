@@ -174,14 +174,14 @@ sealed partial class Session
     // ---- SQL batches ----
 
     const string Val = @"N?'(?:[^']|'')*'|[-+]?\d+(?:\.\d+)?|NULL|DEFAULT";
-    static readonly Regex ProcRx = new(@"^\s*(exec(?:ute)?\s+)?(?:\[?dbo\]?\.)?\[?(\w+)\]?(?:\s+(@\w+\s*=\s*(?:" + Val + @")(?:\s*,\s*@\w+\s*=\s*(?:" + Val + @"))*))?\s*;?\s*$",
+    static readonly Regex ProcRx = new(@"^\s*(exec(?:ute)?\s+)?(?:\[?dbo\]?\.)?\[?(\w+)\]?(?:\s+(@\w+\s*=\s*(?:" + Val + @")(?:\s*,\s*@\w+\s*=\s*(?:" + Val + @"))*))?\s*,?\s*;?\s*$",
         RegexOptions.IgnoreCase | RegexOptions.Singleline);
     static readonly Regex ArgRx = new(@"(@\w+)\s*=\s*(" + Val + ")", RegexOptions.IgnoreCase | RegexOptions.Singleline);
 
     void Batch(W w, string sql)
     {
         var m = ProcRx.Match(sql);
-        if (m.Success && (m.Groups[1].Success || FindProc(m.Groups[2].Value) != null))
+        if (m.Success && (m.Groups[1].Success || m.Groups[3].Success || FindProc(m.Groups[2].Value) != null))
         {
             var args = ArgRx.Matches(m.Groups[3].Value).Select(a => new Arg { Name = a.Groups[1].Value, Val = Literal(a.Groups[2].Value), Def = a.Groups[2].Value.Equals("DEFAULT", StringComparison.OrdinalIgnoreCase) }).ToList();
             RunProc(w, m.Groups[2].Value, args, false);

@@ -127,7 +127,7 @@ sealed class TT
                 s = s.Trim();
                 if (s == "") return new DateTime(1900, 1, 1);
                 if (DateTime.TryParseExact(s, DateFmts, Inv, DateTimeStyles.None, out var r) || DateTime.TryParse(s, Inv, DateTimeStyles.None, out r)
-                    || DateTime.TryParse(s, CultureInfo.GetCultureInfo("zh-CN"), DateTimeStyles.None, out r)) return r;
+                    || DateTime.TryParse(s, out r)) return r;
                 break;
         }
         throw new SqlErr(241, $"Conversion failed when converting date and/or time from character string '{v}'.");
