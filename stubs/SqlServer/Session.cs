@@ -100,7 +100,7 @@ sealed partial class Session
             else if (type == 14) Tm(w, r);
             else throw new SqlErr(50000, $"Request type {type} is not supported by the stand-in.");
         }
-        catch (Exception e) when (e is SqlErr or SqliteException or FormatException or OverflowException or InvalidCastException or ArgumentException)
+        catch (Exception e)
         {
             w.Error(e is SqlErr s ? s.Number : 50000, e.Message, "");
             w.Done(type == 3 ? 0xFE : 0xFD, 2, 0, 0);
