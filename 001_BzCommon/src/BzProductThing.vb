@@ -8,7 +8,7 @@ Public Class BzProductThing
     ''' </summary>
     Public Shared Function InsertThingText(ThingID As Long, Thingstr As String) As String
         Dim cmd As SqlClient.SqlCommand = New SqlClient.SqlCommand
-        Dim cn As SqlConnection = New SqlConnection
+        Dim cn As SqlConnection = New SqlConnection(WeltaTro.BzSQL.connectionString)
         Try
             cn.Open()
             cmd.Connection = cn

@@ -26,7 +26,7 @@ Public Class frmMakeUpReceiveList
         '键盘回车时，弹出客户列表窗体，并返回客户信息
         If e.KeyCode = Keys.Enter Then
             If ClientName.Text.Trim <> "" Then
-                Dim dr As DataRow = PopClients(ClientName.Text.Trim, ClientTypes.Supplier, False)
+                Dim dr As DataRow = BzPop.PopClients(ClientName.Text.Trim, ClientTypes.Supplier, False)
                 If dr Is Nothing Then
                     ClientName.Text = ""
                     ' Tag 0 marks that no supplier was picked.

@@ -18,7 +18,7 @@ Public Class frmMakeupSet
         If e.KeyCode = Keys.Enter Then
             ' Enter with blank text does nothing. Otherwise the supplier lookup opens.
             If Me.ClientName.Text.Trim = "" Then Exit Sub
-            Dim r As DataRow = PopClients(Me.ClientName.Text.Trim, ClientTypes.Supplier, False) '弹出供应商
+            Dim r As DataRow = BzPop.PopClients(Me.ClientName.Text.Trim, ClientTypes.Supplier, False) '弹出供应商
             ' With no match, both the name and the ClientID held in Tag are cleared.
             If r Is Nothing Then
                 Me.ClientName.Text = ""
@@ -118,7 +118,7 @@ Public Class frmMakeupSet
         Select Case Dgv.Columns(Dgv.CurrentCell.ColumnIndex).Name
             Case "PCode" '商品编码
                 If sender.Text = "" Then Exit Sub
-                Dim r As DataRow = PopProducts(sender.Text, -1, False, False, False, False) '商品编码
+                Dim r As DataRow = BzPop.PopProducts(sender.Text, -1, False, False, False, False) '商品编码
                 If r Is Nothing Then
                     ' An unmatched product code removes the row and moves the cursor to the
                     ' product code of the last row.

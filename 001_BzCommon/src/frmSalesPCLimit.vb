@@ -24,7 +24,7 @@ Public Class frmSalesPCLimit
     Private Sub BindSales()
         Dim dt As DataTable = BzSQL.GetDataTable("Select UserID,UserName from Users 
         where UserGroupID in (SELECT OptionName
-        FROM dbo.c_SystemOptions WHERE OptionName='c_Sales_GroupID'))")
+        FROM dbo.c_SystemOptions WHERE OptionName='c_Sales_GroupID')")
         Sales.DataSource = dt
         Sales.DisplayMember = "UserName"
         Sales.ValueMember = "UserID"

@@ -1,0 +1,2 @@
+Public Class frmLossCheckSet
+End Class

@@ -1,0 +1,3 @@
+Public Class frmMakeUpDetail
+    Public FID As Long
+End Class

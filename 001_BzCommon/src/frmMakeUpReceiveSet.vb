@@ -1,0 +1,2 @@
+Public Class frmMakeUpReceiveSet
+End Class
