@@ -1,0 +1,34 @@
+' Issue 4: the helpers of 001_BzCommon reach the main database through BzSQL, as the screens call them.
+Public Class BzCommonTests
+    Public Sub New()
+        TestDb.Init()
+    End Sub
+
+    <Fact>
+    Public Sub GetSettlementType_GivesTheClientsTypeInThisStore_AndZeroWithoutOne()
+        Assert.Equal(2L, CLng(SaleInformation.GetSettlementType(4)))  ' seed: client 4, store 1, type 2
+        Assert.Equal(0L, CLng(SaleInformation.GetSettlementType(1)))  ' no row for client 1
+    End Sub
+
+    <Fact>
+    Public Sub InsertThingText_InsertsANewNote_ThenUpdatesIt()
+        Dim id As Long = CLng(BzSQL.GetDataScalar("Select max(ID) from Product_Thing")) + 100
+        Dim things = Function() BzSQL.GetDataTable("Select Things from Product_Thing where ID=" & id)
+        Assert.Equal("", BzProductThing.InsertThingText(id, "首次记录"))
+        Assert.Equal("首次记录", things().Rows(0)(0))
+        Assert.Equal("", BzProductThing.InsertThingText(id, "改后记录"))
+        Dim dt = things()
+        Assert.Equal(1, dt.Rows.Count)
+        Assert.Equal("改后记录", dt.Rows(0)(0))
+    End Sub
+
+    <Fact>
+    Public Sub PopProducts_ReturnsTheOneMatch_AndNothingForAnEmptySearch()
+        Dim r = BzPop.PopProducts("1001")  ' only product 1 has a code starting 1001
+        Assert.Equal(1, CInt(r("PID")))
+        Assert.Equal("阿莫西林胶囊", r("PName"))
+        Dim shown = TestDialogs.Answer(Sub() r = BzPop.PopProducts(""))
+        Assert.Null(r)
+        Assert.Empty(shown)
+    End Sub
+End Class
