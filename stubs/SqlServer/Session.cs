@@ -267,11 +267,13 @@ sealed partial class Session
         return list;
     }
 
-    static string FindProc(string name)
+    /// <summary>Procedures/&lt;catalog&gt;/&lt;name&gt;.sql when the session's catalog has its own version, else Procedures/&lt;name&gt;.sql.</summary>
+    string FindProc(string name)
     {
         var dir = Path.Combine(Engine.Home, "Procedures");
         name = name.Trim();
-        return Directory.Exists(dir) ? Directory.GetFiles(dir, "*.sql").FirstOrDefault(f => Path.GetFileNameWithoutExtension(f).Equals(name, StringComparison.OrdinalIgnoreCase)) : null;
+        string In(string d) => Directory.Exists(d) ? Directory.GetFiles(d, "*.sql").FirstOrDefault(f => Path.GetFileNameWithoutExtension(f).Equals(name, StringComparison.OrdinalIgnoreCase)) : null;
+        return In(Path.Combine(dir, catalog)) ?? In(dir);
     }
 
     /// <summary>Runs Procedures/&lt;name&gt;.sql (CONVENTIONS.md): declared parameters with defaults, '@' columns assign, OUTPUT values returned.</summary>
