@@ -1,5 +1,8 @@
 using System;
 using System.ComponentModel;
+using System.ComponentModel.DataAnnotations.Schema;
+using System.Data.Entity.Infrastructure.Pluralization;
+using System.Reflection;
 using Pin.WinForm;
 
 namespace Pin.Repository
@@ -63,5 +66,15 @@ namespace Pin.Repository
         /// </summary>
         [Description("唯一索引")]
         Unique = 2
+    }
+    /// <summary>
+    /// 每个实体类型的属性与表名缓存；表名与 EF 映射的一致（[Table] 或复数化的类名）
+    /// </summary>
+    public static class TableCache<T>
+    {
+        public static PropertyInfo[] Propertys = typeof(T).GetProperties();
+
+        public static string TableName = typeof(T).GetCustomAttribute<TableAttribute>()?.Name
+            ?? new EnglishPluralizationService().Pluralize(typeof(T).Name);
     }
 }

@@ -1,9 +1,7 @@
-using MySql.Data.MySqlClient;
 using Pin.WinForm;
 using System;
 using System.Collections.Generic;
 using System.Data;
-using System.Data.SqlClient;
 using System.Linq;
 using System.Reflection;
 using System.Text;
