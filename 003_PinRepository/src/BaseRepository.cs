@@ -3,6 +3,8 @@ using System.Collections.Generic;
 using System.Data;
 using System.Data.Common;
 using System.Data.Entity;
+using System.Data.Entity.Infrastructure;
+using System.Data.Entity.Infrastructure.DependencyResolution;
 using System.Linq;
 using System.Linq.Expressions;
 using System.Reflection;
@@ -558,13 +560,12 @@ namespace Pin.Repository
             switch (liketype)
             {
                 case LikeType.Contain:
-                    // The + string concatenation is SQL Server syntax; in SQLite + is numeric
-                    // addition, so the pattern is built differently from a || concatenation.
-                    return KeyName + " like '%'+@" + ValueName + "+'%'";
+                    // SQLite concatenates strings with ||; + would be numeric addition.
+                    return KeyName + " like '%'||@" + ValueName + "||'%'";
                 case LikeType.StartWith:
-                    return KeyName + " like @" + ValueName + "+'%'";
+                    return KeyName + " like @" + ValueName + "||'%'";
                 case LikeType.EndWith:
-                    return KeyName + " like '%'+@" + ValueName + "";
+                    return KeyName + " like '%'||@" + ValueName + "";
             }
             // Reached only for a LikeType value outside the three handled cases.
             throw new HtmlException("like查询参数错误");
@@ -701,11 +702,13 @@ namespace Pin.Repository
                         act(sm.command);
                         // Commit marks the holder done, so Dispose does not commit again.
                         sm.Commit();
+                        DbContext.Database.UseTransaction(null);
                         DbContext.IsBeginTransaction = false;
                     }
                     catch (Exception ex)
                     {
                         sm.Rollback();
+                        DbContext.Database.UseTransaction(null);
                         DbContext.IsBeginTransaction = false;
                         throw new HtmlException(ex.Message);
                     }
@@ -726,6 +729,7 @@ namespace Pin.Repository
     /// EF context that also carries the flag and the command used to route raw SQL into an open
     /// Save transaction.
     /// </summary>
+    [DbConfigurationType(typeof(SQLiteDbConfiguration))]
     public class BzDbContext : DbContext
     {
         public BzDbContext(DbConnection existingConnection, bool contextOwnsConnection) : base(existingConnection, contextOwnsConnection)
@@ -868,7 +872,7 @@ namespace Pin.Repository
             {
                 // The adapter factory comes from the connection's provider, so Fill uses that
                 // provider's adapter type.
-                DbProviderFactory factory = System.Data.Common.DbProviderFactories.GetFactory(db.command.Connection);
+                DbProviderFactory factory = DbConfiguration.DependencyResolver.GetService<IDbProviderFactoryResolver>().ResolveProviderFactory(db.command.Connection);
                 db.command.CommandText = sql;
                 db.command.CommandType = System.Data.CommandType.Text;
                 db.command.Parameters.Clear();
@@ -885,7 +889,7 @@ namespace Pin.Repository
             else
             {
                 DbConnection connection = db.Database.Connection;
-                DbProviderFactory factory = System.Data.Common.DbProviderFactories.GetFactory(connection);
+                DbProviderFactory factory = DbConfiguration.DependencyResolver.GetService<IDbProviderFactoryResolver>().ResolveProviderFactory(connection);
                 if (connection.State != System.Data.ConnectionState.Open)
                 {
                     connection.Open();
@@ -915,7 +919,7 @@ namespace Pin.Repository
             DataSet dt = new DataSet();
             if (db.IsBeginTransaction)
             {
-                DbProviderFactory factory = System.Data.Common.DbProviderFactories.GetFactory(db.command.Connection);
+                DbProviderFactory factory = DbConfiguration.DependencyResolver.GetService<IDbProviderFactoryResolver>().ResolveProviderFactory(db.command.Connection);
                 db.command.CommandText = sql;
                 db.command.CommandType = System.Data.CommandType.Text;
                 db.command.Parameters.Clear();
@@ -932,7 +936,7 @@ namespace Pin.Repository
             else
             {
                 DbConnection connection = db.Database.Connection;
-                DbProviderFactory factory = System.Data.Common.DbProviderFactories.GetFactory(connection);
+                DbProviderFactory factory = DbConfiguration.DependencyResolver.GetService<IDbProviderFactoryResolver>().ResolveProviderFactory(connection);
                 if (connection.State != System.Data.ConnectionState.Open)
                 {
                     connection.Open();
