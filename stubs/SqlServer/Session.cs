@@ -139,8 +139,12 @@ sealed partial class Session
     /// <summary>Opens &lt;data&gt;/&lt;catalog&gt;.db, creating it from Data/schema-X.sql and seed-X.sql (X = catalog without "Bz", lower case).</summary>
     void Open()
     {
-        var file = Path.Combine(Engine.DataDir, catalog + ".db");
+        string file;
         lock (Engine.CreateLock)
+        {
+            // Catalog names are case-insensitive, as on SQL Server.
+            file = Directory.GetFiles(Engine.DataDir, "*.db").FirstOrDefault(f => Path.GetFileNameWithoutExtension(f).Equals(catalog, StringComparison.OrdinalIgnoreCase))
+                ?? Path.Combine(Engine.DataDir, catalog + ".db");
             if (!File.Exists(file))
             {
                 var tmp = file + ".new";
@@ -160,6 +164,7 @@ sealed partial class Session
                 }
                 File.Move(tmp, file);
             }
+        }
         con = new SqliteConnection($"Data Source={file};Pooling=False");
         con.Open();
         db = con.Handle;
