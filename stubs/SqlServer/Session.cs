@@ -195,11 +195,12 @@ sealed partial class Session
         w.Done(0xFD, 0, 0, 0);
     }
 
-    /// <summary>A literal: NULL, DEFAULT (null), a number, or a '...' string with '' escapes.</summary>
+    /// <summary>A literal: NULL, DEFAULT (null), getdate(), a number, or a '...' string with '' escapes.</summary>
     static object Literal(string v)
     {
         v = v.Trim();
         if (v.Equals("NULL", StringComparison.OrdinalIgnoreCase) || v.Equals("DEFAULT", StringComparison.OrdinalIgnoreCase)) return null;
+        if (v.Equals("getdate()", StringComparison.OrdinalIgnoreCase)) return DateTime.Now;
         if (v.StartsWith("N'", StringComparison.OrdinalIgnoreCase)) v = v[1..];
         if (v.StartsWith('\'')) return v[1..^1].Replace("''", "'");
         if (long.TryParse(v, out var l)) return l;
