@@ -38,7 +38,7 @@ namespace SqlServerStandIn
             {
                 var x = t[i];
                 if (x.Kind == K.Str) x.Text = DateText(x.Text);
-                else if (x.Kind == K.Word && Is(x, "dbo") && Is(Next(t, i), ".")) DropDbo(t, ref i);
+                else if (x.Kind == K.Word && x.Text.Trim('[', ']', '"').Equals("dbo", StringComparison.OrdinalIgnoreCase) && Is(Next(t, i), ".")) DropDbo(t, ref i);
                 else if (x.Kind == K.Word && Is(x, "isnull") && Is(Next(t, i), "(")) x.Text = "ifnull";
                 else if (x.Kind == K.Word && Is(x, "@@identity")) x.Text = "last_insert_rowid()";
                 else if (x.Kind == K.Word && Is(x, "scope_identity") && Is(Next(t, i), "(")) x.Text = "last_insert_rowid";
