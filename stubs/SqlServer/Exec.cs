@@ -1,4 +1,5 @@
 // Stand-in for Microsoft SQL Server: not the real product. Runs SQLite statements and turns their results into TDS tokens.
+using System.Text.RegularExpressions;
 using SQLitePCL;
 namespace SqlServerStandIn;
 
@@ -58,9 +59,11 @@ sealed partial class Session
                     continue;
                 }
                 var types = new TT[nc];
+                string text = null;
                 for (int c = 0; c < nc; c++)
                 {
-                    types[c] = TT.FromDecl(raw.sqlite3_column_decltype(st, c).utf8_to_string()) ?? Infer(rows, c);
+                    types[c] = TT.FromDecl(raw.sqlite3_column_decltype(st, c).utf8_to_string())
+                        ?? ExprType(text ??= raw.sqlite3_sql(st).utf8_to_string() ?? "", c) ?? Infer(rows, c);
                     var conv = types[c].T == 0xE7 ? TT.Str(0xFFFF) : types[c];
                     foreach (var row in rows) row[c] = conv.Conv(row[c]);
                     int max = conv == types[c] || rows.Count == 0 ? 0 : rows.Max(r => (r[c] as string)?.Length * 2 ?? 0);
@@ -87,6 +90,41 @@ sealed partial class Session
             return vals.All(v => v is string s && TT.IsDateText(s)) ? TT.Date : TT.Str(8000);
         if (vals.Any(v => v is double)) return TT.Flt;
         return TT.Int(vals.All(v => (long)v is >= int.MinValue and <= int.MaxValue) ? 4 : 8);
+    }
+
+    /// <summary>The type that the select list writes for column c: CAST(... AS type), a string or a number literal; else null.</summary>
+    static TT ExprType(string sql, int c)
+    {
+        var items = new List<string>();
+        int depth = 0, start = -1, i = 0;
+        static bool IsW(char ch) => char.IsLetterOrDigit(ch) || ch == '_';
+        for (; i < sql.Length; i++)
+        {
+            char ch = sql[i];
+            if (ch is '\'' or '"' or '[' or '`') { i = sql.IndexOf(ch == '[' ? ']' : ch, i + 1); if (i < 0) break; }
+            else if (ch == '-' && i + 1 < sql.Length && sql[i + 1] == '-') { i = sql.IndexOf('\n', i); if (i < 0) break; }
+            else if (ch == '(') depth++;
+            else if (ch == ')') depth--;
+            else if (depth == 0 && ch == ';') break;
+            else if (depth == 0 && start >= 0 && ch == ',') { items.Add(sql[start..i]); start = i + 1; }
+            else if (depth == 0 && char.IsLetter(ch) && (i == 0 || !IsW(sql[i - 1])))
+            {
+                int j = i;
+                while (j < sql.Length && IsW(sql[j])) j++;
+                string w = sql[i..j].ToLowerInvariant();
+                if (start == -1 && w == "select") start = j;
+                else if (start >= 0 && w is "from" or "where" or "group" or "order" or "limit" or "union" or "having") break;
+                i = j - 1;
+            }
+        }
+        if (start >= 0) items.Add(sql[start..Math.Clamp(i, start, sql.Length)]);
+        if (c >= items.Count) return null;
+        string e = Regex.Replace(items[c].Trim(), @"^(distinct|all)\s+", "", RegexOptions.IgnoreCase);
+        if (e.StartsWith('\'')) return TT.Str(8000);
+        var m = Regex.Match(e, @"^[-+]?(\d+)(?:\.(\d*))?(?:\s|$)");
+        if (m.Success) return m.Groups[2].Success ? TT.Dec(18, m.Groups[2].Length) : TT.Int(m.Groups[1].Length < 10 ? 4 : 8);
+        m = Regex.Match(e, @"^cast\s*\((.*)\s+as\s+(\w+(?:\s*\([^)]*\))?)\s*\)", RegexOptions.IgnoreCase | RegexOptions.Singleline);
+        return m.Success ? TT.FromDecl(m.Groups[2].Value) : null;
     }
 
     static void Bind(sqlite3_stmt st, int i, object v)
