@@ -63,7 +63,7 @@ sealed partial class Session
                 for (int c = 0; c < nc; c++)
                 {
                     types[c] = TT.FromDecl(raw.sqlite3_column_decltype(st, c).utf8_to_string())
-                        ?? ExprType(text ??= raw.sqlite3_sql(st).utf8_to_string() ?? "", c) ?? Infer(rows, c);
+                        ?? ExprType(text ??= raw.sqlite3_sql(st).utf8_to_string() ?? "", c, ps) ?? Infer(rows, c);
                     var conv = types[c].T == 0xE7 ? TT.Str(0xFFFF) : types[c];
                     foreach (var row in rows) row[c] = conv.Conv(row[c]);
                     int max = conv == types[c] || rows.Count == 0 ? 0 : rows.Max(r => (r[c] as string)?.Length * 2 ?? 0);
@@ -92,8 +92,8 @@ sealed partial class Session
         return TT.Int(vals.All(v => (long)v is >= int.MinValue and <= int.MaxValue) ? 4 : 8);
     }
 
-    /// <summary>The type that the select list writes for column c: CAST(... AS type), a string or a number literal; else null.</summary>
-    static TT ExprType(string sql, int c)
+    /// <summary>The type that the select list writes for column c: CAST(... AS type), a string or number literal, a parameter; else null.</summary>
+    static TT ExprType(string sql, int c, Dictionary<string, Par> ps)
     {
         var items = new List<string>();
         int depth = 0, start = -1, i = 0;
@@ -123,6 +123,8 @@ sealed partial class Session
         if (e.StartsWith('\'')) return TT.Str(8000);
         var m = Regex.Match(e, @"^[-+]?(\d+)(?:\.(\d*))?(?:\s|$)");
         if (m.Success) return m.Groups[2].Success ? TT.Dec(18, m.Groups[2].Length) : TT.Int(m.Groups[1].Length < 10 ? 4 : 8);
+        m = Regex.Match(e, @"^(@\w+)(?:\s+(?:as\s+)?[\w""\[\]]+)?$", RegexOptions.IgnoreCase);
+        if (m.Success && ps != null && ps.TryGetValue(m.Groups[1].Value, out var p)) return p.Type;
         m = Regex.Match(e, @"^cast\s*\((.*)\s+as\s+(\w+(?:\s*\([^)]*\))?)\s*\)", RegexOptions.IgnoreCase | RegexOptions.Singleline);
         return m.Success ? TT.FromDecl(m.Groups[2].Value) : null;
     }
