@@ -22,15 +22,9 @@ using System.Xml;
 using System.Xml.Serialization;
 using System.Resources;
 using System.ComponentModel;
-using CefSharp.WinForms;
-using CefSharp;
 using Newtonsoft.Json;
-using Microsoft.AspNet.SignalR.Client;
 using Pin.WinForm;
-using IxdaFen.Pages;
-using IxdaFen.Handler;
 using Newtonsoft.Json.Linq;
-using Pin.Repository.Core;
 using System.Runtime.CompilerServices;
 #endregion
 
