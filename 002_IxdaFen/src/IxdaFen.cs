@@ -376,7 +376,7 @@ namespace IxdaFen.SystemConfig
 
 		private static bool IsInsideDirectory(string baseDir, string path)
 		{
-			string root = Path.GetFullPath(baseDir).TrimEnd('\\', '/') + "\\";
+			string root = Path.GetFullPath(baseDir).TrimEnd('\\', '/') + Path.DirectorySeparatorChar;
 			return Path.GetFullPath(path).StartsWith(root, StringComparison.OrdinalIgnoreCase);
 		}
 
@@ -390,7 +390,7 @@ namespace IxdaFen.SystemConfig
 			string[] files = Directory.GetFiles(sourceDir);
 			foreach (string text in files)
 			{
-				string text2 = Path.Combine(targetDir, text.Substring(text.LastIndexOf("\\") + 1));
+				string text2 = Path.Combine(targetDir, Path.GetFileName(text));
 				if (File.Exists(text2))
 				{
 					if (overWrite)
@@ -412,7 +412,7 @@ namespace IxdaFen.SystemConfig
 			string[] directories = Directory.GetDirectories(sourceDir);
 			foreach (string s in directories)
 			{
-				string text3 = Path.Combine(targetDir, s.Substring(s.LastIndexOf("\\") + 1));
+				string text3 = Path.Combine(targetDir, Path.GetFileName(s));
 				if (!Directory.Exists(text3))
 				{
 					Directory.CreateDirectory(text3);
