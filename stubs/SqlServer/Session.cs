@@ -279,7 +279,8 @@ sealed partial class Session
         var dir = Path.Combine(Engine.Home, "Procedures");
         name = name.Trim();
         string In(string d) => Directory.Exists(d) ? Directory.GetFiles(d, "*.sql").FirstOrDefault(f => Path.GetFileNameWithoutExtension(f).Equals(name, StringComparison.OrdinalIgnoreCase)) : null;
-        return In(Path.Combine(dir, catalog)) ?? In(dir);
+        var own = Directory.Exists(dir) ? Directory.GetDirectories(dir).FirstOrDefault(d => Path.GetFileName(d).Equals(catalog, StringComparison.OrdinalIgnoreCase)) : null;
+        return (own == null ? null : In(own)) ?? In(dir);
     }
 
     /// <summary>Runs Procedures/&lt;name&gt;.sql (CONVENTIONS.md): declared parameters with defaults, '@' columns assign, OUTPUT values returned.</summary>

@@ -1,0 +1,163 @@
+' Issue 11: tasks, their steps, pre-tasks, assessment and progress with attachments, through the screens as the program joins them.
+Imports System.Reflection
+
+Public Class TaskTests
+    Public Sub New()
+        TestDb.Init()
+    End Sub
+
+    Private Shared Function RowOf(g As DataGridView, col As String, v As Object) As DataGridViewRow
+        Return ProductThingTests.RowOf(g, col, v)
+    End Function
+
+    <Fact>
+    Public Sub StepSavedThroughTaskSet1_IsListedByTaskSet3OfItsParent_EditedAndDeleted()
+        Dim name = "步骤" & Guid.NewGuid.ToString("N").Substring(0, 8)
+        Dim s3 As New frmTaskSet3 With {.TaskID = 4}
+        s3.Show()
+        Dim shown = TestDialogs.Answer(Sub() s3.NewTask.PerformClick(),
+            onDialog:=Sub(d)
+                          Dim f = DirectCast(d, frmTaskSet1)
+                          f.TaskCode.Text = "T002-1"
+                          f.TaskName.Text = name
+                          f.TaskType.SelectedValue = 2
+                          f.EndDate.Value = #2027-02-10#
+                          f.DelayTime.Value = 3
+                          f.BeginInvoke(Sub() f.Submit.PerformClick())
+                      End Sub)
+        Assert.Equal({"保存成功！"}, shown)
+        Dim r = RowOf(s3.Dgv, "TaskName", name)
+        Assert.Equal("销售任务", r.Cells("TaskTypeName").Value)
+        Assert.Equal(#2027-02-10#, r.Cells("EndDate").Value)
+        Assert.Equal(3, CInt(r.Cells("DelayTime").Value))
+        Assert.Equal(DBNull.Value, r.Cells("BeginDate").Value)   ' not started
+        Dim id = CLng(r.Cells("TaskID").Value)
+        Assert.Equal(4L, CLng(BzSQL.GetDataScalar("Select RelatedID from Task_Form where TaskID=" & id)))
+
+        Dim loaded As String = ""
+        TestDialogs.Answer(Sub() s3.EditTask.PerformClick(),
+            onDialog:=Sub(d)
+                          Dim f = DirectCast(d, frmTaskSet1)
+                          loaded = f.TaskName.Text & "|" & f.TaskType.Text & "|" & f.DelayTime.Value
+                          f.Note.Text = "改期"
+                          f.BeginInvoke(Sub() f.Submit.PerformClick())
+                      End Sub)
+        Assert.Equal(name & "|销售任务|3", loaded)
+        Assert.Equal("改期", RowOf(s3.Dgv, "TaskID", id).Cells("Note").Value)
+        Assert.Equal(1, CInt(BzSQL.GetDataScalar("Select count(*) from Task_Form where TaskName='" & name & "'")))
+
+        RowOf(s3.Dgv, "TaskID", id)
+        shown = TestDialogs.Answer(Sub() s3.DeleteTask.PerformClick(), DialogResult.Yes)
+        Assert.Equal({"确认要删除步骤【" & name & "】吗？", "删除成功！"}, shown)
+        Assert.Null(RowOf(s3.Dgv, "TaskID", id))
+        s3.Close()
+        s3 = New frmTaskSet3 With {.TaskID = 4}
+        s3.Show()
+        Assert.Null(RowOf(s3.Dgv, "TaskID", id))
+        s3.Close()
+    End Sub
+
+    <Fact>
+    Public Sub PreTaskPickedInTaskSet2_IsSavedAndListed()
+        Dim s2 As New frmTaskSet2 With {.TaskID = 2, .RelatedID = 1}
+        s2.Show()
+        Dim g = s2.Dgv
+        g.CurrentCell = g.Rows(g.Rows.Count - 1).Cells("TaskName")   ' the new row
+        g.BeginEdit(True)
+        g.EditingControl.Text = "春季"
+        Dim offered As Integer
+        TestDialogs.Answer(Sub() GetType(DataGridViewEX).GetMethod("ProcessDialogKey", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(g, {Keys.Enter}),
+            onDialog:=Sub(d)
+                          Dim p = DirectCast(d, popType)
+                          offered = p.dt.Rows.Count
+                          p.btnSubmit.PerformClick()
+                      End Sub)
+        Assert.Equal(1, offered)   ' only 春季采购计划 matches
+        Assert.Equal(4, CInt(g.CurrentRow.Cells("RTaskID").Value))
+        g.CurrentRow.Cells("Note").Value = "先做采购计划"
+        g.EndEdit()
+        Assert.Equal({"保存成功！"}, TestDialogs.Answer(Sub() s2.Submit.PerformClick()))
+        s2.Close()
+
+        s2 = New frmTaskSet2 With {.TaskID = 2, .RelatedID = 1}
+        s2.Show()
+        Dim r = RowOf(s2.Dgv, "Note", "先做采购计划")
+        Assert.Equal("春季采购计划", r.Cells("TaskName").Value)
+        Assert.Equal(4, CInt(r.Cells("RTaskID").Value))
+        Assert.Equal(#2027-02-28#, r.Cells("EndDate").Value)
+        s2.Close()
+    End Sub
+
+    <Fact>
+    Public Sub PointsSavedThroughTaskAssessSet2_AreListedWhenItReopens()
+        Dim a As New frmTaskAssessSet2 With {.TaskID = 3}
+        a.Show()
+        a.UserName.Text = "wang"
+        Dim offered As String = ""
+        TestDialogs.Answer(Sub() ProductThingTests.Key(a.UserName, Keys.Enter),
+            onDialog:=Sub(d)
+                          Dim p = DirectCast(d, popType)
+                          For Each x As DataRow In p.dt.Rows
+                              offered &= x("UserName") & "/" & x("StoreName") & ";"
+                          Next
+                          p.btnSubmit.PerformClick()
+                      End Sub)
+        Assert.Equal("王五/东城分店;", offered)
+        Dim r = RowOf(a.Dgv, "UserName", "王五")
+        r.Cells("Integral").Value = 15
+        r.Cells("Note").Value = "配合盘点"
+        Assert.Equal({"保存成功！"}, TestDialogs.Answer(Sub() a.Submit.PerformClick()))
+
+        a = New frmTaskAssessSet2 With {.TaskID = 3}
+        a.Show()
+        r = RowOf(a.Dgv, "UserName", "王五")
+        Assert.Equal(15, CInt(r.Cells("Integral").Value))
+        Assert.Equal("配合盘点", r.Cells("Note").Value)
+        ' Saving again changes the saved row instead of adding one.
+        r.Cells("Integral").Value = 20
+        TestDialogs.Answer(Sub() a.Submit.PerformClick())
+        Dim dt = BzSQL.GetDataTable("Select Integral from Task_Integral where TaskID=3 and UserID=4")
+        Assert.Equal(1, dt.Rows.Count)
+        Assert.Equal(20, CInt(dt.Rows(0)(0)))
+    End Sub
+
+    <Fact>
+    Public Sub ProgressWithAttachment_IsListedWithItsDownload_AndCompletingFinishesTheTask()
+        Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "盘点表" & Guid.NewGuid.ToString("N").Substring(0, 6) & ".txt")
+        Dim bytes = Text.Encoding.UTF8.GetBytes("药品区 120 项" & vbCrLf & Guid.NewGuid.ToString)
+        IO.File.WriteAllBytes(file, bytes)
+        Dim p As New frmTaskProgressDetail With {.TaskID = 2}
+        p.Show()
+        Dim shown = TestDialogs.Answer(Sub() p.NewTask.PerformClick(),
+            onDialog:=Sub(d)
+                          Dim s = DirectCast(d, frmTaskProgressDetailSet)
+                          s.Note.Text = "器械区附件"
+                          s.Progress.Value = 30
+                          s.LinkLabel1.Text = file   ' as AddFile sets it after its file dialog
+                          s.BeginInvoke(Sub() s.Submit.PerformClick())
+                      End Sub)
+        Assert.Equal({"保存成功！"}, shown)
+        Dim r = RowOf(p.Dgv, "Note", "器械区附件")
+        Dim url = CStr(r.Cells("FileName").Value)
+        Assert.StartsWith(Module1.DlWebServerURL, url)
+        Assert.EndsWith(".txt", url)
+        Assert.Equal(bytes, New Net.WebClient().DownloadData(url))
+
+        Dim progress As Decimal
+        shown = TestDialogs.Answer(Sub() p.NewTask.PerformClick(),
+            onDialog:=Sub(d)
+                          Dim s = DirectCast(d, frmTaskProgressDetailSet)
+                          s.Note.Text = "全部完成"
+                          s.CompleteTask.Checked = True
+                          progress = s.Progress.Value
+                          s.BeginInvoke(Sub() s.Submit.PerformClick())
+                      End Sub)
+        Assert.Equal({"保存成功！"}, shown)
+        Assert.Equal(30D, progress)   ' what the seed's 40 and the 30 above leave
+        Assert.Equal("", RowOf(p.Dgv, "Note", "全部完成").Cells("FileName").Value)
+        Assert.Equal(9, CInt(BzSQL.GetDataScalar("Select Status from Task_Form where TaskID=2")))
+        RowOf(p.Dgv, "Note", "全部完成")
+        Assert.Equal({"该任务已经完结无法修改！"}, TestDialogs.Answer(Sub() p.DeleteTask.PerformClick()))
+        IO.File.Delete(file)
+    End Sub
+End Class
