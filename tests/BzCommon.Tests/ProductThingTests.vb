@@ -26,6 +26,7 @@ Public Class ProductThingTests
     Friend Shared Sub ClickCell(g As DataGridView, r As DataGridViewRow, col As String)
         g.CurrentCell = r.Cells(col)
         Dim e As New DataGridViewCellMouseEventArgs(g.Columns(col).Index, r.Index, 1, 1, New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0))
+        GetType(DataGridView).GetMethod("OnCellClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(g, {New DataGridViewCellEventArgs(e.ColumnIndex, e.RowIndex)})
         GetType(DataGridView).GetMethod("OnCellMouseClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(g, {e})
     End Sub
 
@@ -74,9 +75,29 @@ Public Class ProductThingTests
         Assert.Equal("1002", r.Cells("PCode").Value)
         Assert.Equal(2, CInt(r.Cells("WarnCycle").Value))
         Assert.Equal("国药控股股份有限公司", r.Cells("ClientName").Value)
+        l.ExecutorName.Text = "张三"
+        l.BTSearch.PerformClick()
+        Assert.Null(RowOf(l.Dgv, "Things", text))
+        l.ExecutorName.Text = ""
         l.PName.Text = "阿莫西林"
         l.BTSearch.PerformClick()
         Assert.Null(RowOf(l.Dgv, "Things", text))
+
+        ' 修改 opens the note; saving it changes the note in place.
+        l.PName.Text = "1002"
+        l.BTSearch.PerformClick()
+        Dim count = l.Dgv.Rows.Count, opened As String = ""
+        text &= "改"
+        TestDialogs.Answer(Sub() ClickCell(l.Dgv, RowOf(l.Dgv, "Things", text.TrimEnd("改"c)), "btn"),
+            onDialog:=Sub(d)
+                          Dim e = DirectCast(d, frmThingInsert)
+                          opened = e.PCode.Text & "|" & e.ClientName.Text & "|" & e.WarnCycle.Text
+                          e.Things.Text = text
+                          e.BeginInvoke(Sub() e.SubMit.PerformClick())
+                      End Sub)
+        Assert.Equal("1002|国药控股股份有限公司|每周", opened)
+        Assert.Equal(count, l.Dgv.Rows.Count)
+        Assert.NotNull(RowOf(l.Dgv, "Things", text))
 
         l.PName.Text = ""
         l.BTSearch.PerformClick()
@@ -188,7 +209,7 @@ Public Class ProductThingTests
         Assert.Equal("上门拜访", d0.Cells("ExecutTypeName").Value)
         Assert.Equal("管理员", d0.Cells("UserName").Value)
 
-        r = RowOf(l.Dgv, "Things", text2)
+        l.Dgv.CurrentCell = RowOf(l.Dgv, "Things", text2).Cells("LastTaxTotal")
         Assert.Equal({"删除成功！"}, TestDialogs.Answer(Sub() l.设置失效ToolStripMenuItem.PerformClick()))
         Assert.Null(RowOf(l.Dgv, "Things", text2))
         Assert.Equal(Today, BzLocal.GetDataTable("Select UpdateDate from Product_Thing where ID=" & id2).Rows(0)(0))

@@ -35,6 +35,7 @@ Public Class TaskTests
         Assert.Equal(4L, CLng(BzSQL.GetDataScalar("Select RelatedID from Task_Form where TaskID=" & id)))
 
         Dim loaded As String = ""
+        s3.Dgv.CurrentCell = r.Cells("Note")   ' the user clicked the row's note
         TestDialogs.Answer(Sub() s3.EditTask.PerformClick(),
             onDialog:=Sub(d)
                           Dim f = DirectCast(d, frmTaskSet1)
