@@ -181,7 +181,7 @@ Public Class RMPrint
             Dim url As String = Application.StartupPath & "\Template" & "\" & RMFFileName
             Dim bytes As Integer
             Dim fs As New IO.FileStream(url, IO.FileMode.Open, IO.FileAccess.Read)
-            Dim a(CInt(fs.Length)) As Byte
+            Dim a(CInt(fs.Length) - 1) As Byte
             bytes = fs.Read(a, 0, fs.Length)
             fs.Dispose()
             ' conn is opened here and always closed in Finally, even when the save fails.
@@ -246,7 +246,7 @@ Public Class RMPrint
         Dim bs() As Byte = CType(Obj, Byte())
         If bs.Length > 0 Then
             Dim fs As IO.FileStream = IO.File.Create(FileName)
-            fs.Write(bs, 0, bs.GetUpperBound(0))
+            fs.Write(bs, 0, bs.Length)
             fs.Dispose()
         Else
             Err.Raise(1, , "系统模版加载失败,对象SystemTemplate")

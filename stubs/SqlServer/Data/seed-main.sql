@@ -53,6 +53,10 @@ INSERT INTO Stock (StockID, FormNumber, StoreID, ClientID, SystemDate) VALUES
 INSERT INTO CostPrices (CostID, CostPrice) VALUES (1,18.50),(2,24.00),(3,10.20);
 INSERT INTO StockDetail (DetailID, StockID, PBID, CostID, Quantity, Quantity2, PaidTaxTotal) VALUES
  (1,1,1,1,98,100,37.00),(2,1,4,3,195,200,51.00),(3,2,3,2,80,80,NULL);
+-- Stock-in 3 of supplier 3: line 4 lost 3 units at 12.00 (36.00) and nothing of it is collected yet.
+INSERT INTO Stock (StockID, FormNumber, StoreID, ClientID, SystemDate) VALUES (3,202612050001,1,3,'2026-12-05 00:00:00.000');
+INSERT INTO CostPrices (CostID, CostPrice) VALUES (4,12.00);
+INSERT INTO StockDetail (DetailID, StockID, PBID, CostID, Quantity, Quantity2, PaidTaxTotal) VALUES (4,3,5,4,57,60,NULL);
 INSERT INTO PayTypes (PayTypeID, PayTypeName) VALUES (1,'现金'),(2,'银行转账'),(3,'冲抵货款');
 -- A loss-check document of supplier 1 collecting the losses of stock lines 1 and 2.
 INSERT INTO LossCheck_Form (FID, FormNumber, FormTypeID, RelatedFID, StoreID, ClientID, PayTypeID, PayDate, SystemDate, SystemTime, CreatorID, TaxSum, NoTaxSum) VALUES

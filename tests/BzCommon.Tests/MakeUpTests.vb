@@ -1,0 +1,216 @@
+' Issue 8: price-difference documents, rules, receipts and printing, through the forms against the SQL Server stand-in.
+Imports System.Data.SqlClient
+Imports Bz_Common
+Imports Xunit
+
+Public Class MakeUpTests
+    Friend Shared ReadOnly Host As New Form With {.IsMdiContainer = True}
+    Private Const Main As String = "Data Source=127.0.0.1,14330;Initial Catalog=BzMain;User ID=sa;Password=sa"
+
+    Shared Sub New()
+        WeltaTro.BzSQL.connectionString = Main
+        Module1.conn = New SqlConnection(Main)
+        Module1.StoreID = 1 : Module1.UserID = 2 : Module1.UserName = "张三"
+    End Sub
+
+    Friend Shared Function Q(sql As String) As Object
+        Return BzSQL.GetDataScalar(sql)
+    End Function
+
+    ''' <summary>Saves a document of supplier 1003 through frmMakeupSet, one line per (PID, Quantity, TaxPrice); returns its FID.</summary>
+    Friend Shared Function NewDoc(ParamArray lines As Double()()) As Integer
+        Dim f As New frmMakeupSet With {.MdiParent = Host}
+        f.Show()
+        f.ClientName.Text = "九州通医药集团" : f.ClientName.Tag = 3
+        Dim t As DataTable = CType(f.Dgv.DataSource, DataView).Table
+        For Each l In lines
+            Dim r = t.NewRow
+            r("PID") = l(0) : r("PName") = "P" & l(0) : r("Quantity") = l(1) : r("TaxPrice") = l(2)
+            r("TaxTotal") = l(1) * l(2) : r("PuRate") = 13 : r("RelatedID") = 0
+            t.Rows.Add(r)
+        Next
+        Dim msgs = TestDialogs.Answer(Sub() f.btnSubmit.PerformClick())
+        f.Close()
+        Assert.StartsWith("补差单申请成功！单据编号", msgs.Single())
+        Return CInt(Q("select FID from MakeUp_Form where FormNumber=" & msgs(0).Substring(12)))
+    End Function
+
+    Private Shared Function Rows(dgv As DataGridView) As List(Of DataGridViewRow)
+        Return dgv.Rows.Cast(Of DataGridViewRow).ToList()
+    End Function
+
+    <Fact>
+    Public Sub SavedDocumentIsListedWithItsSum()
+        Dim fid = NewDoc({4, 10, 1.5}, {5, 4, 0.5})
+        Assert.Equal(17D, CDec(Q("select TaxSum from MakeUp_Form where FID=" & fid)))
+        Dim l As New frmMakeupList With {.MdiParent = Host}
+        l.Show()
+        l.FormNumber.Text = Q("select FormNumber from MakeUp_Form where FID=" & fid).ToString
+        l.Search.PerformClick()
+        Dim r = Rows(l.Dgv)
+        Assert.Equal(2, r.Count)
+        Assert.Equal(fid, CInt(r(0).Cells("FID").Value))
+        Assert.Equal("九州通医药集团", r(0).Cells("ClientName").Value)
+        Assert.Equal("合计", r(1).Cells("ClientName").Value)
+        Assert.Equal(17D, CDec(r(1).Cells("TaxSum").Value))
+        l.Close()
+    End Sub
+
+    <Fact>
+    Public Sub MissingPriceIsRefusedAndNothingSaved()
+        Dim n = CInt(Q("select count(*) from MakeUp_Form"))
+        Dim f As New frmMakeupSet With {.MdiParent = Host}
+        f.Show()
+        f.ClientName.Tag = 3
+        Dim t As DataTable = CType(f.Dgv.DataSource, DataView).Table
+        Dim r = t.NewRow : r("PID") = 4 : r("PName") = "感冒灵颗粒" : r("Quantity") = 3 : r("PuRate") = 13 : t.Rows.Add(r)
+        Dim msgs = TestDialogs.Answer(Sub() f.btnSubmit.PerformClick())
+        f.Close()
+        Assert.Contains("感冒灵颗粒-单价未输入", msgs.Single())
+        Assert.Equal(n, CInt(Q("select count(*) from MakeUp_Form")))
+    End Sub
+
+    <Fact>
+    Public Sub ReversalWritesTheNegativeDocumentAndMarksTheLines()
+        Dim fid = NewDoc({4, 10, 1.5}, {5, 4, 0.5})
+        Dim l As New frmMakeupList With {.MdiParent = Host}
+        l.Show()
+        l.DgvDetail.Tag = fid
+        l.BindDetail()
+        l.tlReverse.PerformClick()
+        l.DgvDetail.Rows(0).Cells("Reverse").Value = 1
+        Dim msgs = TestDialogs.Answer(Sub() l.tlReverse2.PerformClick(), DialogResult.Yes)
+        Assert.Equal("确定要冲票？", msgs(0))
+        Assert.StartsWith("冲票成功", msgs(1))
+        Dim rev = BzSQL.GetDataTable("select FID,TaxSum,NoTaxSum from MakeUp_Form where FormTypeID=110 and RelatedFID=" & fid)
+        Assert.Equal(1, rev.Rows.Count)
+        Assert.Equal(-15D, CDec(rev.Rows(0)("TaxSum")))
+        Assert.Equal(-13.27D, CDec(rev.Rows(0)("NoTaxSum")))
+        Dim d = BzSQL.GetDataTable("select Quantity,TaxTotal,bReverse,RelatedID from MakeUp_Detail where FID=" & rev.Rows(0)("FID"))
+        Assert.Equal(-10D, CDec(d.Rows.Cast(Of DataRow).Single()("Quantity")))
+        Assert.Equal(-15D, CDec(d.Rows(0)("TaxTotal")))
+        Assert.Equal(1, CInt(d.Rows(0)("bReverse")))
+        Assert.Equal("1,0", CStr(Q("select group_concat(ifnull(bReverse,0)) from (select bReverse from MakeUp_Detail where FID=" & fid & " order by DetailID)")))
+        ' The reversed line is greyed and cannot be reversed twice.
+        Assert.Equal(Color.DarkGray, l.DgvDetail.Rows(0).DefaultCellStyle.BackColor)
+        l.DgvDetail.Rows(0).Cells("Reverse").Value = 1
+        msgs = TestDialogs.Answer(Sub() l.tlReverse2.PerformClick(), DialogResult.Yes)
+        Assert.Equal("不能对同一笔数据进行重复冲票！", msgs.Single())
+        Assert.Equal(1, CInt(Q("select count(*) from MakeUp_Form where RelatedFID=" & fid)))
+        l.Close()
+    End Sub
+
+    ''' <summary>Runs MakeUp.Add and returns the product codes of the frmMakeupSet it opened, or Nothing.</summary>
+    Private Shared Function AddShows(contractID As Long, always As Boolean) As String
+        Dim shown As String = Nothing
+        TestDialogs.Answer(Sub() MakeUp.Add(contractID, always),
+            onDialog:=Sub(f)
+                          Dim s = CType(f, frmMakeupSet)
+                          Dim lines = CType(s.Dgv.DataSource, DataView).ToTable().Rows.Cast(Of DataRow).Select(Function(r) r("PCode") & "=" & If(IsDBNull(r("TaxTotal")), "", CDec(r("TaxTotal")).ToString("0.##")))
+                          shown = s.ClientName.Text & ":" & String.Join(",", lines)
+                          f.Close()
+                      End Sub)
+        Return shown
+    End Function
+
+    <Fact>
+    Public Sub AddOpensTheSetOnlyForARuleType1ContractUnlessAlwaysShow()
+        ' Contract 1 (supplier 1001): product 1001 has a RuleType 1 rule of 1.50, product 1003 none.
+        Assert.Equal("华润医药有限公司:1001=150", AddShows(1, False))
+        Assert.Equal("华润医药有限公司:1001=150,1003=", AddShows(1, True))
+        ' Contract 2 (supplier 1002) has only a RuleType 2 rule.
+        Assert.Null(AddShows(2, False))
+        Assert.Equal("国药控股股份有限公司:1002=", AddShows(2, True))
+    End Sub
+
+    <Fact>
+    Public Sub RuleSetIsFoundBySearchAndUpdatedInPlace()
+        Dim f As New frmMakeupruleSet With {.MdiParent = Host}
+        f.Show()
+        f.ClientName.Text = "1003" : f.PName.Text = "感冒灵"
+        f.Search.PerformClick()
+        Dim r = Rows(f.Dgv).Single()
+        Assert.True(IsDBNull(r.Cells("FID").Value))
+        r.Cells("RuleType").Value = 2 : r.Cells("RulePara").Value = 2.5 : r.Cells("flg").Value = 1
+        Assert.Equal("保存成功！", TestDialogs.Answer(Sub() f.Submit.PerformClick()).Single())
+        f.CheckSelect.Checked = True : f.ClientName.Text = "九州通"
+        f.PName.Text = ""
+        f.Search.PerformClick()
+        r = Rows(f.Dgv).Single()
+        Assert.Equal("1004", r.Cells("PCode").Value)
+        Assert.Equal(2.5D, CDec(r.Cells("RulePara").Value))
+        Assert.Equal(2, CInt(r.Cells("RuleType").Value))
+        ' Saving the found rule again changes it instead of adding a second one.
+        r.Cells("RulePara").Value = 3 : r.Cells("flg").Value = 1
+        TestDialogs.Answer(Sub() f.Submit.PerformClick())
+        Assert.Equal("1:3", CStr(Q("select count(*) || ':' || max(RulePara) from MakeUp_Rule where ClientID=3 and PID=4")))
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ReceiptRaisesPaidSumIsListedAndItsReversalLowersIt()
+        Dim fid = NewDoc({4, 10, 1.5})
+        Dim s As New frmMakeUpReceiveSet With {.MdiParent = Host}
+        s.Show()
+        s.ClientName.Text = "九州通医药集团" : s.ClientName.Tag = 3
+        s.Bind()
+        Dim r = Rows(s.Dgv).Single(Function(x) CInt(x.Cells("FID").Value) = fid)
+        Assert.Equal(15D, CDec(r.Cells("TaxTotal").Value))
+        r.Cells("TaxTotal").Value = 10 : r.Cells("flg").Value = 1
+        Dim msgs = TestDialogs.Answer(Sub() s.btnSubmit.PerformClick())
+        s.Close()
+        Assert.StartsWith("补差收款成功！单据编号", msgs.Single())
+        Assert.Equal(10D, CDec(Q("select TaxPaidSum from MakeUp_Form where FID=" & fid)))
+
+        Dim l As New frmMakeUpReceiveList With {.MdiParent = Host}
+        l.Show()
+        l.C_FormNumber.Text = Q("select FormNumber from MakeUp_Form where FID=" & fid).ToString
+        l.Search.PerformClick()
+        Dim lr = Rows(l.Dgv)
+        Assert.Equal(2, lr.Count)
+        Assert.Equal(msgs(0).Substring(11), lr(0).Cells("FormNumber").Value.ToString)
+        Assert.Equal(10D, CDec(lr(0).Cells("TaxSum").Value))
+        l.DgvDetail.Tag = lr(0).Cells("FID").Value
+        l.tlReverse.PerformClick()
+        l.DgvDetail.Rows(0).Cells("Reverse").Value = 1
+        msgs = TestDialogs.Answer(Sub() l.tlReverse2.PerformClick(), DialogResult.Yes)
+        Assert.StartsWith("冲票成功", msgs(1))
+        Assert.Equal(0D, CDec(Q("select TaxPaidSum from MakeUp_Form where FID=" & fid)))
+        Assert.Equal(-10D, CDec(Q("select TaxSum from MakeUp_Form where FormTypeID=111 and RelatedFID=" & l.DgvDetail.Tag)))
+        l.Close()
+    End Sub
+
+    Friend Shared Function PrintOut(tid As Integer) As String
+        Dim p = IO.Path.Combine(Application.StartupPath, "Template", "RPT" & tid & ".txt")
+        If Not IO.File.Exists(p) Then p = Application.StartupPath & "\Template\RPT" & tid & ".txt"
+        Dim s = IO.File.ReadAllText(p)
+        IO.File.Delete(p)
+        Return s
+    End Function
+
+    <Fact>
+    Public Sub MsPrintWritesTheDocumentLinesAndNeedsATemplate()
+        Dim fid = NewDoc({4, 10, 1.5}, {5, 4, 0.5})
+        Assert.Empty(TestDialogs.Answer(Sub() BzPrint.MsPrint(55, fid, "显示打印预览")))
+        Dim out = PrintOut(1)
+        Assert.StartsWith("Preview", out)
+        Assert.Contains("stand-in template 1: MakeUp document" & vbLf, out.Replace(vbCr, ""))
+        Assert.Contains("感冒灵颗粒", out)
+        Assert.Contains("医用外科口罩", out)
+        Assert.Contains(Q("select FormNumber from MakeUp_Form where FID=" & fid).ToString, out)
+        Assert.Equal("打印模板未设置", TestDialogs.Answer(Sub() BzPrint.MsPrint(99, fid)).Single())
+    End Sub
+
+    <Fact>
+    Public Sub DesignerOfUser1SavesTheTemplateBackUnchanged()
+        Dim before = CType(Q("select Template from RPT_PrintTemplate where TID=2"), Byte())
+        Module1.UserID = 1
+        Try
+            Assert.Empty(TestDialogs.Answer(Sub() BzPrint.MsPrint(56, 2, "直接打印")))
+        Finally
+            Module1.UserID = 2
+        End Try
+        Assert.StartsWith("Design", PrintOut(2))
+        Assert.Equal(before, CType(Q("select Template from RPT_PrintTemplate where TID=2"), Byte()))
+    End Sub
+End Class
