@@ -44,7 +44,7 @@ Public Class frmMakeUpReceiveSet
         Dim p As New List(Of SqlParameter)
         p.Add(GetSqlParameter("@StoreID", SqlDbType.Int, StoreID))
         p.Add(GetSqlParameter("@ClientID", SqlDbType.Int, Me.ClientName.Tag))
-        Dim dt As DataTable = GetDataTableBySQL("Select f.FormNumber,f.SystemDate,f.PurDate,f.TaxSum,IsNull(f.TaxPaidSum,0) as TaxPaidSum,f.TaxSum-IsNull(f.TaxPaidSum,0) as TaxTotal,'' as SubNote,0 as flg,f.FID 
+        Dim dt As DataTable = GetDataTableBySQL("Select f.FormNumber,f.SystemDate,f.PurDate,f.TaxSum,IsNull(f.TaxPaidSum,0) as TaxPaidSum,Round(f.TaxSum-IsNull(f.TaxPaidSum,0),2) as TaxTotal,'' as SubNote,0 as flg,f.FID 
             from MakeUp_Form f where f.FormTypeID=110 and f.StoreID=@StoreID and f.ClientID=@ClientID and f.TaxSum-IsNull(f.TaxPaidSum,0)<>0 order by f.FID", p)
         With Me.Dgv
             .Columns.Clear()

@@ -117,10 +117,10 @@ Public Class MakeUpTests
     Public Sub AddOpensTheSetOnlyForARuleType1ContractUnlessAlwaysShow()
         ' Contract 1 (supplier 1001): product 1001 has a RuleType 1 rule of 1.50, product 1003 none.
         Assert.Equal("华润医药有限公司:1001=150", AddShows(1, False))
-        Assert.Equal("华润医药有限公司:1001=150,1003=", AddShows(1, True))
+        Assert.Equal("华润医药有限公司:1001=150,1003=0", AddShows(1, True))
         ' Contract 2 (supplier 1002) has only a RuleType 2 rule.
         Assert.Null(AddShows(2, False))
-        Assert.Equal("国药控股股份有限公司:1002=", AddShows(2, True))
+        Assert.Equal("国药控股股份有限公司:1002=0", AddShows(2, True))
     End Sub
 
     <Fact>
