@@ -225,7 +225,7 @@ Public Class frmLossCheckList
         ' ticked, and it stops if a ticked line was already reversed.
         For gi As Integer = 0 To DgvDetail.RowCount - 1
             If Module1.CNull2(DgvDetail.Rows(gi).Cells("Reverse").Value, 0) = 1 Then reverseTag = 1
-            If DgvDetail.Rows(gi).Cells("bReverse").Value = True _
+            If CBool(DgvDetail.Rows(gi).Cells("bReverse").Value) = True _
                 And Module1.CNull2(DgvDetail.Rows(gi).Cells("Reverse").Value, 0) = 1 Then
                 Module1.ShowMsg("不能对同一笔数据进行重复冲票！")
                 Exit Sub

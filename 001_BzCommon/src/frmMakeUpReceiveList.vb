@@ -309,7 +309,7 @@ Public Class frmMakeUpReceiveList
             End If
             ' One ticked line that was already reversed stops the whole run before anything is
             ' written.
-            If DgvDetail.Rows(i).Cells("bReverse").Value = True And CNull2(DgvDetail.Rows(i).Cells("Reverse").Value, 0) = 1 Then
+            If CBool(DgvDetail.Rows(i).Cells("bReverse").Value) = True And CNull2(DgvDetail.Rows(i).Cells("Reverse").Value, 0) = 1 Then
                 Module1.ShowMsg("不能对同一笔数据进行重复冲票！")
                 Exit Sub
             End If

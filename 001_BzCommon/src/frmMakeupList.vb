@@ -270,7 +270,7 @@ Public Class frmMakeupList
             If CNull2(DgvDetail.Rows(i).Cells("Reverse").Value, 0) = 1 Then
                 Reverse = 1
             End If
-            If DgvDetail.Rows(i).Cells("bReverse").Value = True And CNull2(DgvDetail.Rows(i).Cells("Reverse").Value, 0) = 1 Then
+            If CBool(DgvDetail.Rows(i).Cells("bReverse").Value) = True And CNull2(DgvDetail.Rows(i).Cells("Reverse").Value, 0) = 1 Then
                 ShowMsg("不能对同一笔数据进行重复冲票！")
                 Exit Sub
             End If

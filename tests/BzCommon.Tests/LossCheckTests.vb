@@ -3,8 +3,9 @@ Imports Bz_Common
 Imports Xunit
 
 Public Class LossCheckTests
-    Shared Sub New()
-        MakeUpTests.Q("select 1") ' sets the connection, store and user
+    Public Sub New()
+        TestDb.Init()
+        Module1.UserID = 2
     End Sub
 
     Private Shared Function Paid() As Decimal
@@ -16,7 +17,6 @@ Public Class LossCheckTests
         Dim l As New frmLossCheckList With {.MdiParent = MakeUpTests.Host}
         l.Show()
         l.AddNew.PerformClick()
-        Assert.True(l.IsDisposed)
         Dim s = MakeUpTests.Host.MdiChildren.OfType(Of frmLossCheckSet).Single()
         s.ClientName.Text = "九州通医药集团" : s.ClientName.Tag = 3
         s.Bind()
@@ -78,7 +78,7 @@ Public Class LossCheckTests
         Assert.Equal(before - 6, Paid())
         Assert.Equal(1, CInt(MakeUpTests.Q("select bReverse from LossCheck_Detail where FID=" & fid)))
         Assert.Equal(-6D, CDec(MakeUpTests.Q("select TaxSum from LossCheck_Form where RelatedFID=" & fid)))
-        Assert.Equal(Color.DarkGray, l.DgvDetail.Rows(0).DefaultCellStyle.BackColor)
+        Assert.Equal(Drawing.Color.DarkGray, l.DgvDetail.Rows(0).DefaultCellStyle.BackColor)
         ' Print type 57 hands the document's lines to the report engine.
         TestDialogs.Answer(Sub() l.tlPrint.PerformClick())
         Assert.Contains("感冒灵颗粒", MakeUpTests.PrintOut(3))

@@ -1,16 +1,20 @@
 ' Issue 8: price-difference documents, rules, receipts and printing, through the forms against the SQL Server stand-in.
-Imports System.Data.SqlClient
 Imports Bz_Common
 Imports Xunit
 
 Public Class MakeUpTests
-    Friend Shared ReadOnly Host As New Form With {.IsMdiContainer = True}
-    Private Const Main As String = "Data Source=127.0.0.1,14330;Initial Catalog=BzMain;User ID=sa;Password=sa"
+    Private Shared _host As Form
+    ''' <summary>The main window stand-in: a shown MDI container (buttons click only on visible forms).</summary>
+    Friend Shared ReadOnly Property Host As Form
+        Get
+            If _host Is Nothing OrElse _host.IsDisposed Then _host = New Form With {.IsMdiContainer = True} : _host.Show()
+            Return _host
+        End Get
+    End Property
 
-    Shared Sub New()
-        WeltaTro.BzSQL.connectionString = Main
-        Module1.conn = New SqlConnection(Main)
-        Module1.StoreID = 1 : Module1.UserID = 2 : Module1.UserName = "张三"
+    Public Sub New()
+        TestDb.Init()
+        Module1.UserID = 2 : Module1.UserName = "张三" ' user 1 would get the report designer
     End Sub
 
     Friend Shared Function Q(sql As String) As Object
@@ -22,6 +26,7 @@ Public Class MakeUpTests
         Dim f As New frmMakeupSet With {.MdiParent = Host}
         f.Show()
         f.ClientName.Text = "九州通医药集团" : f.ClientName.Tag = 3
+        f.Dgv.AllowUserToAddRows = False ' Mono's grid shows rows added to its table only without the new-row line
         Dim t As DataTable = CType(f.Dgv.DataSource, DataView).Table
         For Each l In lines
             Dim r = t.NewRow
@@ -62,6 +67,7 @@ Public Class MakeUpTests
         Dim f As New frmMakeupSet With {.MdiParent = Host}
         f.Show()
         f.ClientName.Tag = 3
+        f.Dgv.AllowUserToAddRows = False ' Mono's grid shows rows added to its table only without the new-row line
         Dim t As DataTable = CType(f.Dgv.DataSource, DataView).Table
         Dim r = t.NewRow : r("PID") = 4 : r("PName") = "感冒灵颗粒" : r("Quantity") = 3 : r("PuRate") = 13 : t.Rows.Add(r)
         Dim msgs = TestDialogs.Answer(Sub() f.btnSubmit.PerformClick())
@@ -92,10 +98,10 @@ Public Class MakeUpTests
         Assert.Equal(1, CInt(d.Rows(0)("bReverse")))
         Assert.Equal("1,0", CStr(Q("select group_concat(ifnull(bReverse,0)) from (select bReverse from MakeUp_Detail where FID=" & fid & " order by DetailID)")))
         ' The reversed line is greyed and cannot be reversed twice.
-        Assert.Equal(Color.DarkGray, l.DgvDetail.Rows(0).DefaultCellStyle.BackColor)
+        Assert.Equal(Drawing.Color.DarkGray, l.DgvDetail.Rows(0).DefaultCellStyle.BackColor)
         l.DgvDetail.Rows(0).Cells("Reverse").Value = 1
         msgs = TestDialogs.Answer(Sub() l.tlReverse2.PerformClick(), DialogResult.Yes)
-        Assert.Equal("不能对同一笔数据进行重复冲票！", msgs.Single())
+        Assert.Equal("不能对同一笔数据进行重复冲票！", String.Join("|", msgs))
         Assert.Equal(1, CInt(Q("select count(*) from MakeUp_Form where RelatedFID=" & fid)))
         l.Close()
     End Sub
