@@ -69,8 +69,9 @@ Public Class LossCheckTests
         Dim before = Paid()
         Dim l As New frmLossCheckList With {.MdiParent = MakeUpTests.Host}
         l.Show()
-        l.DgvDetail.Tag = fid
-        l.BindDetail()
+        l.FormNumber.Text = MakeUpTests.Q("select FormNumber from LossCheck_Form where FID=" & fid).ToString
+        l.Search.PerformClick()
+        MakeUpTests.DoubleClick(l.Dgv, 0, "FormNumber")
         l.tlReverse.PerformClick()
         l.DgvDetail.Rows(0).Cells("Reverse").Value = 1
         Dim msgs = TestDialogs.Answer(Sub() l.tlReverse2.PerformClick(), DialogResult.Yes)

@@ -40,6 +40,13 @@ Public Class MakeUpTests
         Return CInt(Q("select FID from MakeUp_Form where FormNumber=" & msgs(0).Substring(12)))
     End Function
 
+    ''' <summary>Double-clicks a cell as the user does: makes it current and raises the grid's CellMouseDoubleClick.</summary>
+    Friend Shared Sub DoubleClick(g As DataGridView, row As Integer, col As String)
+        g.CurrentCell = g.Rows(row).Cells(col)
+        GetType(DataGridView).GetMethod("OnCellMouseDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(g,
+            {New DataGridViewCellMouseEventArgs(g.Columns(col).Index, row, 0, 0, New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0))})
+    End Sub
+
     Private Shared Function Rows(dgv As DataGridView) As List(Of DataGridViewRow)
         Return dgv.Rows.Cast(Of DataGridViewRow).ToList()
     End Function
@@ -81,8 +88,10 @@ Public Class MakeUpTests
         Dim fid = NewDoc({4, 10, 1.5}, {5, 4, 0.5})
         Dim l As New frmMakeupList With {.MdiParent = Host}
         l.Show()
-        l.DgvDetail.Tag = fid
-        l.BindDetail()
+        l.FormNumber.Text = Q("select FormNumber from MakeUp_Form where FID=" & fid).ToString
+        l.Search.PerformClick()
+        DoubleClick(l.Dgv, 0, "FormNumber")
+        Assert.Equal("感冒灵颗粒|医用外科口罩", String.Join("|", Rows(l.DgvDetail).Select(Function(x) x.Cells("PName").Value)))
         l.tlReverse.PerformClick()
         l.DgvDetail.Rows(0).Cells("Reverse").Value = 1
         Dim msgs = TestDialogs.Answer(Sub() l.tlReverse2.PerformClick(), DialogResult.Yes)
@@ -127,6 +136,12 @@ Public Class MakeUpTests
         ' Contract 2 (supplier 1002) has only a RuleType 2 rule.
         Assert.Null(AddShows(2, False))
         Assert.Equal("国药控股股份有限公司:1002=0", AddShows(2, True))
+        ' Submitting the contract's document saves its rule line against the contract line and closes the form.
+        Dim msgs As List(Of String) = Nothing
+        TestDialogs.Answer(Sub() MakeUp.Add(1, False), onDialog:=Sub(f) msgs = TestDialogs.Answer(Sub() CType(f, frmMakeupSet).btnSubmit.PerformClick()))
+        Assert.StartsWith("补差单申请成功！单据编号", msgs.Single())
+        Dim d = BzSQL.GetDataTable("select f.ClientID,d.RelatedID,d.PID,d.TaxTotal from MakeUp_Form f join MakeUp_Detail d on d.FID=f.FID where f.FormNumber=" & msgs(0).Substring(12)).Rows(0)
+        Assert.Equal("1|1|1|150", String.Join("|", d.ItemArray.Select(Function(x) CDec(x).ToString("0.##"))))
     End Sub
 
     <Fact>
@@ -176,7 +191,17 @@ Public Class MakeUpTests
         Assert.Equal(2, lr.Count)
         Assert.Equal(msgs(0).Substring(11), lr(0).Cells("FormNumber").Value.ToString)
         Assert.Equal(10D, CDec(lr(0).Cells("TaxSum").Value))
-        l.DgvDetail.Tag = lr(0).Cells("FID").Value
+        DoubleClick(l.Dgv, 0, "FormNumber")
+        Assert.Equal(lr(0).Cells("FID").Value, l.DgvDetail.Tag)
+        Assert.Equal("感冒灵颗粒", Rows(l.DgvDetail).Single().Cells("PName").Value)
+        Dim viewed As String = Nothing
+        TestDialogs.Answer(Sub() DoubleClick(l.DgvDetail, 0, "FormNumber"),
+            onDialog:=Sub(f)
+                          Dim v = CType(f, frmMakeUpDetail)
+                          viewed = v.FormNumber.Text & "|" & v.ClientName.Text & "|" & v.TaxSum.Text & "|" & v.TaxPaidSum.Text & "|" & Rows(v.Dgv).Single().Cells("PCode").Value
+                          f.Close()
+                      End Sub)
+        Assert.Equal(l.C_FormNumber.Text & "|九州通医药集团|15.00|10.00|1004", viewed)
         l.tlReverse.PerformClick()
         l.DgvDetail.Rows(0).Cells("Reverse").Value = 1
         msgs = TestDialogs.Answer(Sub() l.tlReverse2.PerformClick(), DialogResult.Yes)
