@@ -89,6 +89,12 @@ INSERT INTO SalePlan (FID, StoreID, TypeID, PlanTitle, BeginDate, EndDate, Statu
  (2,1,2,'买感冒灵送口罩','2026-01-01 00:00:00.000','2099-12-31 00:00:00.000',0,1,'2026-12-01 09:10:00.000',0);
 INSERT INTO SalePlanDetail (FID, PID, SalePrice, SaleRebate, SaleOrder, Quantity) VALUES
  (1,2,0,0,1,1),(1,2,0,5,2,2),(2,4,1,0,1,2),(2,5,0,0,0,1);
+-- Products 7 and 8, in no plan yet: the purchase conditions of the sale-plan tests' combination plan.
+INSERT INTO Products (PID, PCode, PCode5, PName, PYName, Model, FromPlace, ShortFromPlace, BaseUnit, UnitType, MidUnitRate, PuRate, ParentID, Status) VALUES
+ (7,'1007','100007','复方甘草片','ffgcp','100片','北京双鹤药业股份有限公司','北京','瓶','片剂',10,13,1,1),
+ (8,'1008','100008','创可贴','ckt','100片','云南白药集团股份有限公司','昆明','盒','器械',10,13,3,1);
+INSERT INTO Level5Products (PID, PCode5, PName, PYName, Model, FromPlace, BaseUnit, UnitType, PuRate, Alias, RetailUnitRate, RetailUnit, NBYB_YBTypeID, OldPCode5, Status)
+ SELECT PID, PCode5, PName, PYName, Model, FromPlace, BaseUnit, UnitType, PuRate, '国药准字H2026000' || PID, 1, BaseUnit, 1, '', Status FROM Products WHERE PID IN (7,8);
 INSERT INTO SaleLimits (StoreID, PID, ClientID, TypeID, Note, UserID) VALUES (1,1,4,1,'商品限制销售',1),(1,3,5,2,'商品只限销售',1);
 -- Vending machines: track A02 holds 3 on sale against 4 shelved (count differs from Quantity).
 INSERT INTO VendingTrackStock (matname, tname, productName, name, serial, count, PID, PBID, Quantity) VALUES
