@@ -23,7 +23,7 @@ Public Class frmSalesPCLimit
     End Sub
     Private Sub BindSales()
         Dim dt As DataTable = BzSQL.GetDataTable("Select UserID,UserName from Users 
-        where UserGroupID in (SELECT OptionName
+        where UserGroupID in (SELECT OptionValue
         FROM dbo.c_SystemOptions WHERE OptionName='c_Sales_GroupID')")
         Sales.DataSource = dt
         Sales.DisplayMember = "UserName"

@@ -1,0 +1,251 @@
+' Issue 7: the sale-plan screens and SalePlan_BLL against the SQL Server stand-in, driven as a user drives them.
+Imports System.Reflection
+
+''' <summary>Finds a form's controls by name and raises the protected events a user's key or mouse raises.</summary>
+Public Module SaleUi
+    Public Function Ctl(Of T)(f As Control, name As String) As T
+        Return CType(CObj(f.Controls.Find(name, True)(0)), T)
+    End Function
+
+    Public Sub Raise(target As Object, method As String, arg As Object)
+        target.GetType().GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {arg.GetType()}, Nothing).Invoke(target, {arg})
+    End Sub
+
+    ''' <summary>Types text into a cell of a DataGridViewEX and presses Enter there.</summary>
+    Public Sub EnterCell(g As DataGridView, row As Integer, col As String, text As String)
+        g.CurrentCell = g.Rows(row).Cells(col)
+        g.BeginEdit(True)
+        g.EditingControl.Text = text
+        Raise(g, "ProcessDialogKey", Keys.Enter)
+    End Sub
+
+    ''' <summary>Double-clicks (or, with click, clicks) a cell the way the grid reports it.</summary>
+    Public Sub ClickCell(g As DataGridView, row As Integer, col As String, Optional dbl As Boolean = False)
+        g.CurrentCell = g.Rows(row).Cells(col)
+        Dim c = g.Columns(col).Index
+        If dbl Then
+            Raise(g, "OnCellMouseDoubleClick", New DataGridViewCellMouseEventArgs(c, row, 1, 1, New MouseEventArgs(MouseButtons.Left, 2, 1, 1, 0)))
+        Else
+            Raise(g, "OnCellClick", New DataGridViewCellEventArgs(c, row))
+        End If
+    End Sub
+
+    Public Function Column(g As DataGridView, col As String) As List(Of String)
+        Return (From r As DataGridViewRow In g.Rows Where Not r.IsNewRow Select CStr(r.Cells(col).FormattedValue)).ToList()
+    End Function
+
+    ''' <summary>TestDialogs.Answer whose dialog handler runs from the dialog's own message loop, so the
+    ''' message boxes it causes are answered too.</summary>
+    Public Function Dialog(act As Action, onDialog As Action(Of Form), Optional reply As DialogResult = DialogResult.OK) As List(Of String)
+        Return TestDialogs.Answer(act, reply, Sub(f) f.BeginInvoke(New MethodInvoker(Sub() onDialog(f))))
+    End Function
+
+    ''' <summary>A shown main window for MDI children (a hidden one leaves its children hidden and their buttons dead).</summary>
+    Public Function Host() As Form
+        Dim h As New Form With {.IsMdiContainer = True}
+        h.Show()
+        Return h
+    End Function
+
+    Public Function Scalar(sql As String) As Object
+        Return BzSQL.GetDataScalar(sql)
+    End Function
+End Module
+
+Public Class SalePlanTests
+    Public Sub New()
+        TestDb.Init()
+    End Sub
+
+    ''' <summary>Saves a type 1 plan on a product through frmSalePlanInsert: 1st unit at the original price,
+    ''' 2nd at a rebate of 8 tenths, 3rd at 8.00. Returns the messages shown and the new plan's FID.</summary>
+    Private Shared Function SaveSingle(title As String, pcode5 As String, ByRef msgs As List(Of String)) As Long
+        Dim f As New frmSalePlanInsert With {.PlanTypeID = 1}
+        f.Show()
+        Ctl(Of TextBox)(f, "PlanTitle").Text = title
+        Dim pcode = Ctl(Of TextBox)(f, "PCode")
+        pcode.Text = pcode5
+        Raise(pcode, "OnKeyDown", New KeyEventArgs(Keys.Enter))
+        Ctl(Of CheckBox)(f, "OriginalPrice").Checked = True
+        Ctl(Of Button)(f, "AddPrice").PerformClick()
+        Ctl(Of NumericUpDown)(f, "SaleRebate").Value = 8
+        Ctl(Of Button)(f, "AddPrice").PerformClick()
+        Ctl(Of NumericUpDown)(f, "SalePrice").Value = 8
+        Ctl(Of Button)(f, "AddPrice").PerformClick()
+        msgs = TestDialogs.Answer(Sub() Ctl(Of Button)(f, "SubmitSingle").PerformClick())
+        Return CLng(CNull2(Scalar("SELECT max(FID) FROM SalePlan WHERE PlanTitle='" & title & "'"), 0))
+    End Function
+
+    ''' <summary>The shared type 1 plan on product 1 (code 100001), saved once.</summary>
+    Private Shared Function Plan1() As Long
+        Dim fid = CLng(CNull2(Scalar("SELECT max(FID) FROM SalePlan WHERE PlanTitle='阿莫西林阶梯价' AND Status=0"), 0))
+        If fid = 0 Then fid = SaveSingle("阿莫西林阶梯价", "100001", Nothing)
+        Return fid
+    End Function
+
+    Private Shared Function OpenList(title As String) As frmSalePlanList
+        Dim l As New frmSalePlanList With {.MdiParent = Host()}
+        l.Show()
+        Ctl(Of TextBox)(l, "PlanTitle").Text = title
+        Ctl(Of Button)(l, "Seach").PerformClick()
+        Return l
+    End Function
+
+    ''' <summary>A sale table as the selling screen hands it over: rows of {PID, Quantity, Price}.</summary>
+    Private Shared Function Sale(ParamArray rows As Double()()) As DataTable
+        Dim dt As New DataTable
+        dt.Columns.Add("PID", GetType(Integer))
+        For Each c In {"PName", "Model", "FromPlace", "BaseUnit", "RPrice", "Medicare", "Batch", "InvPrice", "TaxInPrice", "ExpiryDate"}
+            dt.Columns.Add(c)
+        Next
+        For Each c In {"Quantity", "Price", "TaxTotal"}
+            dt.Columns.Add(c, GetType(Double))
+        Next
+        For Each r In rows
+            Dim dr = dt.NewRow
+            dr("PID") = r(0) : dr("Quantity") = r(1) : dr("Price") = r(2) : dr("TaxTotal") = r(1) * r(2)
+            dt.Rows.Add(dr)
+        Next
+        Return dt
+    End Function
+
+    Private Shared Function Check(dt As DataTable, button As String, Optional bll As SalePlan_BLL = Nothing) As SalePlan_BLL
+        If bll Is Nothing Then bll = New SalePlan_BLL With {.PriceTypeID = 1, .WarehouseID = 1}
+        bll.Saledt = dt
+        Dialog(Sub() bll.CheckPlan(), Sub(f) Ctl(Of Button)(f, button).PerformClick())
+        Return bll
+    End Function
+
+    Private Shared Function Rows(dt As DataTable) As String
+        Return String.Join(";", From r As DataRow In dt.Rows Select $"{r("PID")}x{r("Quantity")}@{CDbl(r("Price")):0.00}/{CNull3(r("FID"), 0)}")
+    End Function
+
+    <Fact>
+    Public Sub SinglePlan_SavedThroughInsert_IsListedBySearch_AndShowsItsTiers()
+        Dim msgs As List(Of String) = Nothing
+        Dim fid = SaveSingle("单品保存测试", "100003", msgs)
+        Assert.Equal({"保存成功！"}, msgs)
+        Assert.Equal("√", Scalar("SELECT OldPCode5 FROM Level5Products WHERE PID=3"))
+        Dim l = OpenList("保存测试")
+        Dim g = Ctl(Of DataGridView)(l, "Dgv")
+        Assert.Equal({"单品保存测试"}, Column(g, "PlanTitle"))
+        Assert.Equal({"单品优惠"}, Column(g, "PlanTypeName"))
+        ClickCell(g, 0, "PlanTitle", dbl:=True)
+        Dim d = Ctl(Of DataGridView)(l, "DgvDetail")
+        Assert.Equal({"第1件", "第2件", "第3件"}, Column(d, "SaleOrder"))
+        Assert.Equal({"100003", "100003", "100003"}, Column(d, "PCode5"))
+        Assert.Equal({"True", "False", "False"}, (From r As DataGridViewRow In d.Rows Select CStr(CInt(r.Cells("OriginalPrice").Value) = 1)).ToArray())
+        Assert.Equal({"0", "8", "0"}, Column(d, "SaleRebate"))
+        Assert.Equal({"0", "0", "8"}, Column(d, "SalePrice"))
+        ' the type filter: the combination type does not list it
+        Ctl(Of ComboBox)(l, "PlanType").SelectedValue = 2
+        Ctl(Of Button)(l, "Seach").PerformClick()
+        Assert.Empty(Column(g, "PlanTitle"))
+    End Sub
+
+    <Fact>
+    Public Sub SinglePlan_NeedsAProduct_AndSavesNothingWithout()
+        Dim f As New frmSalePlanInsert With {.PlanTypeID = 1}
+        f.Show()
+        Ctl(Of TextBox)(f, "PlanTitle").Text = "无商品方案"
+        Dim msgs = TestDialogs.Answer(Sub() Ctl(Of Button)(f, "SubmitSingle").PerformClick())
+        Assert.Equal({"方案商品不能为空价格方案不能为空"}, msgs)
+        Assert.Equal(0L, CLng(Scalar("SELECT count(*) FROM SalePlan WHERE PlanTitle='无商品方案'")))
+    End Sub
+
+    <Fact>
+    Public Sub CheckPlan_SplitsTheRowsAtThePlansPrices_WhenConfirmed()
+        Dim fid = Plan1()
+        Dim bll = Check(Sale({1, 3, 25.0}), "Confirm")
+        Assert.True(bll.UsePlan)
+        ' 1st unit at 25 stays, 2nd at 8/10 of 25, 3rd at 8.00
+        Assert.Equal($"1x1@25.00/0;1x1@20.00/{fid};1x1@8.00/{fid}", Rows(bll.Saledt))
+        Assert.Equal("阿莫西林阶梯价", bll.GetPlanTitle(fid))
+    End Sub
+
+    <Fact>
+    Public Sub CheckPlan_LeavesTheTableAsItWas_WhenDeclined()
+        Plan1()
+        Dim bll = Check(Sale({1, 3, 25.0}, {2, 1, 32.5}), "Cancel")
+        Assert.False(bll.UsePlan)
+        Assert.Equal("1x3@25.00/0;2x1@32.50/0", Rows(bll.Saledt))
+    End Sub
+
+    ''' <summary>Saves through frmSalePlanInsert a type 2 plan: buy 2 of product 7 and 1 of product 8, get 1 of product 3.</summary>
+    Private Shared Function Plan2() As Long
+        Dim fid = CLng(CNull2(Scalar("SELECT max(FID) FROM SalePlan WHERE PlanTitle='甘草片配创可贴送板蓝根' AND Status=0"), 0))
+        If fid <> 0 Then Return fid
+        Dim f As New frmSalePlanInsert With {.PlanTypeID = 2}
+        f.Show()
+        Ctl(Of TextBox)(f, "PlanTitle").Text = "甘草片配创可贴送板蓝根"
+        Dim m = Ctl(Of DataGridView)(f, "DgvMain"), g = Ctl(Of DataGridView)(f, "DgvGive")
+        EnterCell(m, 0, "PCode", "100007") : EnterCell(m, 0, "Quantity", "2")
+        EnterCell(m, 1, "PCode", "100008") : EnterCell(m, 1, "Quantity", "1")
+        EnterCell(g, 0, "PCode", "100003") : EnterCell(g, 0, "Quantity", "1")
+        Assert.Equal({"保存成功！"}, TestDialogs.Answer(Sub() Ctl(Of Button)(f, "SubmitCom").PerformClick()))
+        Return CLng(Scalar("SELECT max(FID) FROM SalePlan WHERE PlanTitle='甘草片配创可贴送板蓝根'"))
+    End Function
+
+    <Fact>
+    Public Sub CombinationPlan_AddsItsGift_OnlyWhenEveryConditionIsMet()
+        Dim fid = Plan2()
+        Assert.Equal("√", Scalar("SELECT OldPCode5 FROM Level5Products WHERE PID=7"))
+        Dim asked As New List(Of Long)
+        Dim bll As New SalePlan_BLL With {.PriceTypeID = 1, .WarehouseID = 1}
+        AddHandler bll.popbatch, Sub(pid As Long, ByRef dr As DataRow, title As String)
+                                     asked.Add(pid)
+                                     Dim b As New DataTable
+                                     For Each c In {"PName", "Model", "FromPlace", "Batch", "InPrice", "TaxInPrice", "ExpiryDate", "Quantity"}
+                                         b.Columns.Add(c)
+                                     Next
+                                     dr = b.Rows.Add("板蓝根颗粒", "10g*20袋", "广州", "K2604", 10, 11.3, "2027-09-30", 200)
+                                 End Sub
+        Check(Sale({7, 2, 6.5}, {8, 1, 3.0}), "Confirm", bll)
+        Assert.Equal({3L}, asked)
+        Assert.Equal($"7x2@6.50/0;8x1@3.00/0;3x1@0.01/{fid}", Rows(bll.Saledt))
+        Assert.Equal("K2604", bll.Saledt.Rows(2)("Batch"))
+        Assert.Equal("15.00", bll.Saledt.Rows(2)("RPrice"))  ' price type 1 of product 3
+
+        ' one condition short (no product 8): no gift, no dialog
+        asked.Clear()
+        Dim bll2 As New SalePlan_BLL With {.PriceTypeID = 1, .WarehouseID = 1}
+        bll2.Saledt = Sale({7, 2, 6.5})
+        Assert.Empty(TestDialogs.Answer(Sub() bll2.CheckPlan()))
+        Assert.Equal("7x2@6.50/0", Rows(bll2.Saledt))
+    End Sub
+
+    <Fact>
+    Public Sub DeletingAPlan_DropsItFromTheList_AndClearsTheProductFlag()
+        SaveSingle("待删除方案", "100003", Nothing)
+        Dim l = OpenList("待删除")
+        Dim g = Ctl(Of DataGridView)(l, "Dgv")
+        ClickCell(g, 0, "PlanTitle", dbl:=True)
+        Dim msgs = TestDialogs.Answer(Sub() Ctl(Of BindingNavigator)(l, "BN").Items("DeletePlan").PerformClick(), DialogResult.Yes)
+        Assert.Equal({"是否确认删除方案待删除方案？", "方案删除成功！"}, msgs)
+        Assert.Empty(Column(g, "PlanTitle"))
+        Assert.Equal(99L, CLng(Scalar("SELECT max(Status) FROM SalePlan WHERE PlanTitle='待删除方案'")))
+        Assert.Equal("", Scalar("SELECT OldPCode5 FROM Level5Products WHERE PID=3"))
+    End Sub
+
+    <Fact>
+    Public Sub ChangingTheDates_ToThePast_EndsThePlan()
+        SaveSingle("改期方案", "100003", Nothing)
+        Dim l = OpenList("改期方案")
+        Dim eff = Ctl(Of CheckBox)(l, "Effective")
+        eff.Checked = True
+        Ctl(Of Button)(l, "Seach").PerformClick()
+        Dim g = Ctl(Of DataGridView)(l, "Dgv")
+        Assert.Equal({"改期方案"}, Column(g, "PlanTitle"))
+        ClickCell(g, 0, "PlanTitle", dbl:=True)
+        Dim msgs = Dialog(Sub() Ctl(Of BindingNavigator)(l, "BN").Items("ChangeTime").PerformClick(), Sub(f)
+                                                    Ctl(Of DateTimePicker)(f, "BeginDate").Value = Today.AddDays(-10)
+                                                    Ctl(Of DateTimePicker)(f, "EndDate").Value = Today.AddDays(-1)
+                                                    Ctl(Of Button)(f, "Update").PerformClick()
+                                                End Sub)
+        Assert.Equal({"信息修改成功！"}, msgs)
+        Assert.Empty(Column(g, "PlanTitle"))  ' no longer effective today
+        Assert.Equal("", Scalar("SELECT OldPCode5 FROM Level5Products WHERE PID=3"))
+        Dim bll As New SalePlan_BLL
+        Assert.DoesNotContain("改期方案", From r As DataRow In bll.GetPlanData().Rows Select CStr(r("PlanTitle")))
+    End Sub
+End Class
