@@ -11,12 +11,21 @@ Public Module SaleUi
         target.GetType().GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {arg.GetType()}, Nothing).Invoke(target, {arg})
     End Sub
 
-    ''' <summary>Types text into a cell of a DataGridViewEX and presses Enter there.</summary>
-    Public Sub EnterCell(g As DataGridView, row As Integer, col As String, text As String)
+    ''' <summary>Types text into a cell of a DataGridViewEX and presses Enter there (or, without enter, just ends the edit).</summary>
+    Public Sub EnterCell(g As DataGridView, row As Integer, col As String, text As String, Optional enter As Boolean = True)
         g.CurrentCell = g.Rows(row).Cells(col)
         g.BeginEdit(True)
         g.EditingControl.Text = text
-        Raise(g, "ProcessDialogKey", Keys.Enter)
+        If enter Then Raise(g, "ProcessDialogKey", Keys.Enter) Else g.EndEdit()
+    End Sub
+
+    ''' <summary>Opens n blank rows in a grid bound to a DataTable, as its new-row line would (Mono's new-row line
+    ''' adds stray rows when cells are set from code, so it is switched off).</summary>
+    Public Sub OpenRows(g As DataGridView, n As Integer)
+        g.AllowUserToAddRows = False
+        For i = 1 To n
+            CType(g.DataSource, DataTable).Rows.Add()
+        Next
     End Sub
 
     ''' <summary>Double-clicks (or, with click, clicks) a cell the way the grid reports it.</summary>
@@ -60,8 +69,7 @@ Public Class SalePlanTests
     ''' <summary>Saves a type 1 plan on a product through frmSalePlanInsert: 1st unit at the original price,
     ''' 2nd at a rebate of 8 tenths, 3rd at 8.00. Returns the messages shown and the new plan's FID.</summary>
     Private Shared Function SaveSingle(title As String, pcode5 As String, ByRef msgs As List(Of String)) As Long
-        Dim f As New frmSalePlanInsert With {.PlanTypeID = 1}
-        f.Show()
+        Dim f = NewPlan()
         Ctl(Of TextBox)(f, "PlanTitle").Text = title
         Dim pcode = Ctl(Of TextBox)(f, "PCode")
         pcode.Text = pcode5
@@ -74,6 +82,14 @@ Public Class SalePlanTests
         Ctl(Of Button)(f, "AddPrice").PerformClick()
         msgs = TestDialogs.Answer(Sub() Ctl(Of Button)(f, "SubmitSingle").PerformClick())
         Return CLng(CNull2(Scalar("SELECT max(FID) FROM SalePlan WHERE PlanTitle='" & title & "'"), 0))
+    End Function
+
+    ''' <summary>frmSalePlanInsert as the list's New button opens it, in the main window.</summary>
+    Private Shared Function NewPlan() As frmSalePlanInsert
+        Dim l As New frmSalePlanList With {.MdiParent = Host()}
+        l.Show()
+        Ctl(Of Button)(l, "AddNew").PerformClick()
+        Return l.MdiParent.MdiChildren.OfType(Of frmSalePlanInsert).Single()
     End Function
 
     ''' <summary>The shared type 1 plan on product 1 (code 100001), saved once.</summary>
@@ -145,8 +161,7 @@ Public Class SalePlanTests
 
     <Fact>
     Public Sub SinglePlan_NeedsAProduct_AndSavesNothingWithout()
-        Dim f As New frmSalePlanInsert With {.PlanTypeID = 1}
-        f.Show()
+        Dim f = NewPlan()
         Ctl(Of TextBox)(f, "PlanTitle").Text = "无商品方案"
         Dim msgs = TestDialogs.Answer(Sub() Ctl(Of Button)(f, "SubmitSingle").PerformClick())
         Assert.Equal({"方案商品不能为空价格方案不能为空"}, msgs)
@@ -175,13 +190,15 @@ Public Class SalePlanTests
     Private Shared Function Plan2() As Long
         Dim fid = CLng(CNull2(Scalar("SELECT max(FID) FROM SalePlan WHERE PlanTitle='甘草片配创可贴送板蓝根' AND Status=0"), 0))
         If fid <> 0 Then Return fid
-        Dim f As New frmSalePlanInsert With {.PlanTypeID = 2}
-        f.Show()
+        Dim f = NewPlan()
+        Ctl(Of TabControl)(f, "TabSalePlan").SelectedIndex = 1
         Ctl(Of TextBox)(f, "PlanTitle").Text = "甘草片配创可贴送板蓝根"
         Dim m = Ctl(Of DataGridView)(f, "DgvMain"), g = Ctl(Of DataGridView)(f, "DgvGive")
+        OpenRows(m, 2) : OpenRows(g, 1)
         EnterCell(m, 0, "PCode", "100007") : EnterCell(m, 0, "Quantity", "2")
-        EnterCell(m, 1, "PCode", "100008") : EnterCell(m, 1, "Quantity", "1")
-        EnterCell(g, 0, "PCode", "100003") : EnterCell(g, 0, "Quantity", "1")
+        EnterCell(m, 1, "PCode", "100008") : EnterCell(m, 1, "Quantity", "1", enter:=False)
+        EnterCell(g, 0, "PCode", "100003") : EnterCell(g, 0, "Quantity", "1", enter:=False)
+        Assert.Equal({"复方甘草片", "创可贴"}, Column(m, "PName"))
         Assert.Equal({"保存成功！"}, TestDialogs.Answer(Sub() Ctl(Of Button)(f, "SubmitCom").PerformClick()))
         Return CLng(Scalar("SELECT max(FID) FROM SalePlan WHERE PlanTitle='甘草片配创可贴送板蓝根'"))
     End Function
