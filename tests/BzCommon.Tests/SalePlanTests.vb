@@ -245,24 +245,28 @@ Public Class SalePlanTests
     End Sub
 
     <Fact>
-    Public Sub ChangingTheDates_ToThePast_EndsThePlan()
+    Public Sub ChangingTheDates_EndsThePlan_AndStartsItAgain()
         SaveSingle("改期方案", "100003", Nothing)
         Dim l = OpenList("改期方案")
-        Dim eff = Ctl(Of CheckBox)(l, "Effective")
-        eff.Checked = True
+        Ctl(Of CheckBox)(l, "Effective").Checked = True
         Ctl(Of Button)(l, "Seach").PerformClick()
         Dim g = Ctl(Of DataGridView)(l, "Dgv")
         Assert.Equal({"改期方案"}, Column(g, "PlanTitle"))
         ClickCell(g, 0, "PlanTitle", dbl:=True)
-        Dim msgs = Dialog(Sub() Ctl(Of BindingNavigator)(l, "BN").Items("ChangeTime").PerformClick(), Sub(f)
-                                                    Ctl(Of DateTimePicker)(f, "BeginDate").Value = Today.AddDays(-10)
-                                                    Ctl(Of DateTimePicker)(f, "EndDate").Value = Today.AddDays(-1)
-                                                    Ctl(Of Button)(f, "Update").PerformClick()
-                                                End Sub)
-        Assert.Equal({"信息修改成功！"}, msgs)
+        Dim change = Function(b As Date, e As Date) Dialog(Sub() Ctl(Of BindingNavigator)(l, "BN").Items("ChangeTime").PerformClick(),
+                                                           Sub(f)
+                                                               Ctl(Of DateTimePicker)(f, "BeginDate").Value = b
+                                                               Ctl(Of DateTimePicker)(f, "EndDate").Value = e
+                                                               Ctl(Of Button)(f, "Update").PerformClick()
+                                                           End Sub)
+        Dim active = Function() (From r As DataRow In New SalePlan_BLL().GetPlanData().Rows Select CStr(r("PlanTitle"))).Contains("改期方案")
+        Assert.Equal({"信息修改成功！"}, change(Today.AddDays(-10), Today.AddDays(-1)))
         Assert.Empty(Column(g, "PlanTitle"))  ' no longer effective today
         Assert.Equal("", Scalar("SELECT OldPCode5 FROM Level5Products WHERE PID=3"))
-        Dim bll As New SalePlan_BLL
-        Assert.DoesNotContain("改期方案", From r As DataRow In bll.GetPlanData().Rows Select CStr(r("PlanTitle")))
+        Assert.False(active())
+        change(Today, Today.AddDays(3))
+        Assert.Equal({"改期方案"}, Column(g, "PlanTitle"))
+        Assert.Equal("√", Scalar("SELECT OldPCode5 FROM Level5Products WHERE PID=3"))
+        Assert.True(active())
     End Sub
 End Class
