@@ -18,13 +18,13 @@ Public Class SaleLimitTests
     Public Sub PopClients_Picker_ReturnsTheChosenClient_AndRefusesAStoppedOneWithShowStop()
         Dim r As DataRow = Nothing, listed As List(Of String) = Nothing
         Dim msgs = Dialog(Sub() r = BzPop.PopClients("200", BzPop.ClientTypes.Customer, True), Sub(f)
-                                                    Dim g = Ctl(Of DataGridView)(f, "Dgv")
-                                                    listed = Column(g, "ClientCode")
-                                                    g.CurrentCell = g.Rows(2).Cells("ClientCode")  ' 2003, stopped
-                                                    Ctl(Of Button)(f, "btnSubmit").PerformClick()
-                                                    g.CurrentCell = g.Rows(1).Cells("ClientCode")
-                                                    Ctl(Of Button)(f, "btnSubmit").PerformClick()
-                                                End Sub)
+            Dim g = Ctl(Of DataGridView)(f, "Dgv")
+            listed = Column(g, "ClientCode")
+            g.CurrentCell = g.Rows(2).Cells("ClientCode")  ' 2003, stopped
+            Ctl(Of Button)(f, "btnSubmit").PerformClick()
+            g.CurrentCell = g.Rows(1).Cells("ClientCode")
+            Ctl(Of Button)(f, "btnSubmit").PerformClick()
+        End Sub)
         Assert.Equal({"2001", "2002", "2003"}, listed)
         Assert.Equal({"客户已停售。"}, msgs)
         Assert.Equal("2002", r("ClientCode"))
@@ -106,13 +106,13 @@ Public Class SaleLimitTests
         Dim area = Ctl(Of TextBox)(f, "Area"), preTicked As List(Of String) = Nothing
         area.Text = "上海"
         Dialog(Sub() Ctl(Of Button)(f, "btnArea").PerformClick(), Sub(d)
-                                         Dim g = Ctl(Of DataGridView)(d, "Dgv")
-                                         preTicked = (From r As DataGridViewRow In g.Rows Where CInt(r.Cells("flg").Value) = 1 Select CStr(r.Cells("Area").Value)).ToList()
-                                         For Each r As DataGridViewRow In g.Rows
-                                             If CStr(r.Cells("Area").Value) = "杭州" Then r.Cells("flg").Value = 1
-                                         Next
-                                         Ctl(Of Button)(d, "btnSubmit").PerformClick()
-                                     End Sub)
+            Dim g = Ctl(Of DataGridView)(d, "Dgv")
+            preTicked = (From r As DataGridViewRow In g.Rows Where CInt(r.Cells("flg").Value) = 1 Select CStr(r.Cells("Area").Value)).ToList()
+            For Each r As DataGridViewRow In g.Rows
+                If CStr(r.Cells("Area").Value) = "杭州" Then r.Cells("flg").Value = 1
+            Next
+            Ctl(Of Button)(d, "btnSubmit").PerformClick()
+        End Sub)
         Assert.Equal({"上海"}, preTicked)
         Assert.Equal("上海,杭州", area.Text)
         Ctl(Of Button)(f, "SearchClient").PerformClick()
@@ -123,16 +123,16 @@ Public Class SaleLimitTests
     Public Sub PopPutOnList_Confirm_ReturnsOnlyTheTickedRows()
         Dim f As New frmPopPutOnList, listed As List(Of String) = Nothing, differing As List(Of String) = Nothing
         Dialog(Sub() f.ShowDialog(), Sub(d)
-                                         Dim g = Ctl(Of DataGridView)(d, "Dgv")
-                                         listed = Column(g, "tname")
-                                         Ctl(Of CheckBox)(d, "NoEqual").Checked = True
-                                         Ctl(Of Button)(d, "Seach").PerformClick()
-                                         differing = Column(g, "tname")
-                                         Ctl(Of CheckBox)(d, "NoEqual").Checked = False
-                                         Ctl(Of Button)(d, "Seach").PerformClick()
-                                         g.Rows(2).Cells("flg").Value = 1
-                                         Ctl(Of Button)(d, "confirm").PerformClick()
-                                     End Sub)
+            Dim g = Ctl(Of DataGridView)(d, "Dgv")
+            listed = Column(g, "tname")
+            Ctl(Of CheckBox)(d, "NoEqual").Checked = True
+            Ctl(Of Button)(d, "Seach").PerformClick()
+            differing = Column(g, "tname")
+            Ctl(Of CheckBox)(d, "NoEqual").Checked = False
+            Ctl(Of Button)(d, "Seach").PerformClick()
+            g.Rows(2).Cells("flg").Value = 1
+            Ctl(Of Button)(d, "confirm").PerformClick()
+        End Sub)
         Assert.Equal({"A01", "A02", "B01"}, listed)
         Assert.Equal({"A02"}, differing)
         Assert.Equal({"板蓝根颗粒"}, From r As DataRow In f.retdt.Rows Select CStr(r("PName")))
@@ -146,11 +146,11 @@ Public Class SaleLimitTests
         dt.Rows.Add(3, "医院") : dt.Rows.Add(5, "药店") : dt.Rows.Add(7, "诊所")
         Dim f As New popTypes With {.dt = dt, .OpName = "类型"}
         Dialog(Sub() f.ShowDialog(), Sub(d)
-                                         Dim g = Ctl(Of DataGridView)(d, "Dgv")
-                                         g.Rows(0).Cells("flg").Value = 1
-                                         g.Rows(2).Cells("flg").Value = 1
-                                         Ctl(Of Button)(d, "btnSubmit").PerformClick()
-                                     End Sub)
+            Dim g = Ctl(Of DataGridView)(d, "Dgv")
+            g.Rows(0).Cells("flg").Value = 1
+            g.Rows(2).Cells("flg").Value = 1
+            Ctl(Of Button)(d, "btnSubmit").PerformClick()
+        End Sub)
         Assert.Equal("3,7", f.IDs)
         Assert.Equal("医院,诊所", f.OPNames)
     End Sub
