@@ -207,6 +207,11 @@ Public Class SalePlanTests
     Public Sub CombinationPlan_AddsItsGift_OnlyWhenEveryConditionIsMet()
         Dim fid = Plan2()
         Assert.Equal("√", Scalar("SELECT OldPCode5 FROM Level5Products WHERE PID=7"))
+        Dim l = OpenList("甘草片")
+        ClickCell(Ctl(Of DataGridView)(l, "Dgv"), 0, "PlanTitle", dbl:=True)
+        Dim d = Ctl(Of DataGridView)(l, "DgvDetail")
+        Assert.Equal({"买", "买", "送"}, Column(d, "SaleType"))
+        Assert.Equal({"2", "1", "1"}, Column(d, "Quantity"))
         Dim asked As New List(Of Long)
         Dim bll As New SalePlan_BLL With {.PriceTypeID = 1, .WarehouseID = 1}
         AddHandler bll.popbatch, Sub(pid As Long, ByRef dr As DataRow, title As String)
