@@ -100,7 +100,7 @@ sealed partial class Session
             else if (type == 14) Tm(w, r);
             else throw new SqlErr(50000, $"Request type {type} is not supported by the stand-in.");
         }
-        catch (Exception e) when (e is SqlErr or SqliteException or FormatException or OverflowException or InvalidCastException or ArgumentException)
+        catch (Exception e)
         {
             w.Error(e is SqlErr s ? s.Number : 50000, e.Message, "");
             w.Done(type == 3 ? 0xFE : 0xFD, 2, 0, 0);
@@ -139,8 +139,12 @@ sealed partial class Session
     /// <summary>Opens &lt;data&gt;/&lt;catalog&gt;.db, creating it from Data/schema-X.sql and seed-X.sql (X = catalog without "Bz", lower case).</summary>
     void Open()
     {
-        var file = Path.Combine(Engine.DataDir, catalog + ".db");
+        string file;
         lock (Engine.CreateLock)
+        {
+            // Catalog names are case-insensitive, as on SQL Server.
+            file = Directory.GetFiles(Engine.DataDir, "*.db").FirstOrDefault(f => Path.GetFileNameWithoutExtension(f).Equals(catalog, StringComparison.OrdinalIgnoreCase))
+                ?? Path.Combine(Engine.DataDir, catalog + ".db");
             if (!File.Exists(file))
             {
                 var tmp = file + ".new";
@@ -160,6 +164,7 @@ sealed partial class Session
                 }
                 File.Move(tmp, file);
             }
+        }
         con = new SqliteConnection($"Data Source={file};Pooling=False");
         con.Open();
         db = con.Handle;
@@ -174,14 +179,14 @@ sealed partial class Session
     // ---- SQL batches ----
 
     const string Val = @"N?'(?:[^']|'')*'|[-+]?\d+(?:\.\d+)?|NULL|DEFAULT";
-    static readonly Regex ProcRx = new(@"^\s*(exec(?:ute)?\s+)?(?:\[?dbo\]?\.)?\[?(\w+)\]?(?:\s+(@\w+\s*=\s*(?:" + Val + @")(?:\s*,\s*@\w+\s*=\s*(?:" + Val + @"))*))?\s*;?\s*$",
+    static readonly Regex ProcRx = new(@"^\s*(exec(?:ute)?\s+)?(?:\[?dbo\]?\.)?\[?(\w+)\]?(?:\s+(@\w+\s*=\s*(?:" + Val + @")(?:\s*,\s*@\w+\s*=\s*(?:" + Val + @"))*))?\s*,?\s*;?\s*$",
         RegexOptions.IgnoreCase | RegexOptions.Singleline);
     static readonly Regex ArgRx = new(@"(@\w+)\s*=\s*(" + Val + ")", RegexOptions.IgnoreCase | RegexOptions.Singleline);
 
     void Batch(W w, string sql)
     {
         var m = ProcRx.Match(sql);
-        if (m.Success && (m.Groups[1].Success || FindProc(m.Groups[2].Value) != null))
+        if (m.Success && (m.Groups[1].Success || m.Groups[3].Success || FindProc(m.Groups[2].Value) != null))
         {
             var args = ArgRx.Matches(m.Groups[3].Value).Select(a => new Arg { Name = a.Groups[1].Value, Val = Literal(a.Groups[2].Value), Def = a.Groups[2].Value.Equals("DEFAULT", StringComparison.OrdinalIgnoreCase) }).ToList();
             RunProc(w, m.Groups[2].Value, args, false);
@@ -190,11 +195,12 @@ sealed partial class Session
         w.Done(0xFD, 0, 0, 0);
     }
 
-    /// <summary>A literal: NULL, DEFAULT (null), a number, or a '...' string with '' escapes.</summary>
+    /// <summary>A literal: NULL, DEFAULT (null), getdate(), a number, or a '...' string with '' escapes.</summary>
     static object Literal(string v)
     {
         v = v.Trim();
         if (v.Equals("NULL", StringComparison.OrdinalIgnoreCase) || v.Equals("DEFAULT", StringComparison.OrdinalIgnoreCase)) return null;
+        if (v.Equals("getdate()", StringComparison.OrdinalIgnoreCase)) return DateTime.Now;
         if (v.StartsWith("N'", StringComparison.OrdinalIgnoreCase)) v = v[1..];
         if (v.StartsWith('\'')) return v[1..^1].Replace("''", "'");
         if (long.TryParse(v, out var l)) return l;
@@ -292,7 +298,9 @@ sealed partial class Session
         }
         foreach (var p in decl.Where(p => !set.Contains(p))) p.Val = p.Type.Conv(p.Default);
         bool own = raw.sqlite3_get_autocommit(db) != 0;
-        Exec1(own ? "BEGIN IMMEDIATE" : "SAVEPOINT standin_proc");
+        // A procedure that writes takes the write lock at once; one that only reads does not block other sessions.
+        bool writes = Regex.IsMatch(body, @"\b(insert|update|delete|replace)\b", RegexOptions.IgnoreCase);
+        Exec1(!own ? "SAVEPOINT standin_proc" : writes ? "BEGIN IMMEDIATE" : "BEGIN");
         try
         {
             Exec(w, body, ps, 0xFF);
