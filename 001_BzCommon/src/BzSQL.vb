@@ -1,5 +1,3 @@
-Imports System.Data.SqlClient
-
 ''' <summary>
 ''' The main database's helper as the screens call it: each member hands on to WeltaTro.BzSQL, whose
 ''' connectionString it uses.

@@ -1,5 +1,3 @@
-Imports System.Data.SqlClient
-
 ''' <summary>
 ''' The program's shared values (set by its start) and the message and null helpers the screens call.
 ''' </summary>

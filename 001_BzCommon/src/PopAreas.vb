@@ -1,4 +1,3 @@
-Imports System.Data.SqlClient
 ''' <summary>
 ''' Area multi-picker of frmSalesPCLimit. The caller sets ParentIDs (the areas already chosen, comma
 ''' separated) and TypeID (the kind of areas listed from Areas), shows the form, then reads Domain:

@@ -1,5 +1,3 @@
-Imports System.Data.SqlClient
-
 ''' <summary>
 ''' 报损勾兑-新建：按供应商列出有报损的入库明细，勾选并输入收款金额后生成报损勾兑单
 ''' </summary>

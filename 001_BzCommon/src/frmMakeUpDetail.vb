@@ -1,4 +1,3 @@
-Imports System.Data.SqlClient
 ''' <summary>
 ''' 采购补差单查看：只读显示一张补差单的表头与明细
 ''' </summary>

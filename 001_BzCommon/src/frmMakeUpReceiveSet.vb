@@ -1,5 +1,3 @@
-Imports System.Data.SqlClient
-
 ''' <summary>
 ''' 补差收款：按供应商列出未收完的采购补差单，勾选并输入收款金额后生成收款单
 ''' </summary>

@@ -1,5 +1,3 @@
-Imports System.Data.SqlClient
-
 ''' <summary>
 ''' One step of a task: RelatedID is the parent task, TaskID the step to edit (0 = a new step).
 ''' </summary>

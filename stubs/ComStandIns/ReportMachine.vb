@@ -1,9 +1,6 @@
 ' Stand-in for the ReportMachine report engine (My_ReportMachine.ReportMachine): not the real product.
 ' It draws nothing: whatever it is asked to preview, print or design it writes as text - the action,
 ' the template file's text and every data set it was given - to <template name>.txt beside the template.
-Imports System.Globalization
-Imports System.IO
-Imports System.Text
 
 Namespace My_ReportMachine
     Public Class ReportMachine

@@ -1,6 +1,4 @@
 ' Issue 9: loss-check documents through frmLossCheckList and frmLossCheckSet against the SQL Server stand-in.
-Imports Bz_Common
-Imports Xunit
 
 Public Class LossCheckTests
     Public Sub New()

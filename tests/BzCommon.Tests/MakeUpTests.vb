@@ -1,6 +1,4 @@
 ' Issue 8: price-difference documents, rules, receipts and printing, through the forms against the SQL Server stand-in.
-Imports Bz_Common
-Imports Xunit
 
 Public Class MakeUpTests
     Private Shared _host As Form

@@ -1,5 +1,4 @@
 ' Issue 10: product notes on the main and the local database, through the screens as the program joins them.
-Imports System.Reflection
 
 Public Class ProductThingTests
     Public Sub New()

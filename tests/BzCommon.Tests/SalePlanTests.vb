@@ -1,5 +1,4 @@
 ' Issue 7: the sale-plan screens and SalePlan_BLL against the SQL Server stand-in, driven as a user drives them.
-Imports System.Reflection
 
 ''' <summary>Finds a form's controls by name and raises the protected events a user's key or mouse raises.</summary>
 Public Module SaleUi

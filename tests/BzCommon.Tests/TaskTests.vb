@@ -1,5 +1,4 @@
 ' Issue 11: tasks, their steps, pre-tasks, assessment and progress with attachments, through the screens as the program joins them.
-Imports System.Reflection
 
 Public Class TaskTests
     Public Sub New()

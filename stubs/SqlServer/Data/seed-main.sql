@@ -60,7 +60,7 @@ INSERT INTO StockDetail (DetailID, StockID, PBID, CostID, Quantity, Quantity2, P
 INSERT INTO PayTypes (PayTypeID, PayTypeName) VALUES (1,'现金'),(2,'银行转账'),(3,'冲抵货款');
 -- A loss-check document of supplier 1 collecting the losses of stock lines 1 and 2.
 INSERT INTO LossCheck_Form (FID, FormNumber, FormTypeID, RelatedFID, StoreID, ClientID, PayTypeID, PayDate, SystemDate, SystemTime, CreatorID, TaxSum, NoTaxSum) VALUES
- (1,202612010001,110,0,1,1,1,'2026-12-01 00:00:00.000','2026-12-01 00:00:00.000','2026-12-01 10:15:00.000',1,88.00,77.88);
+ (1,202612010001,111,0,1,1,1,'2026-12-01 00:00:00.000','2026-12-01 00:00:00.000','2026-12-01 10:15:00.000',1,88.00,77.88);
 INSERT INTO LossCheck_Detail (DetailID, FID, RelatedID, PBID, TaxTotal, NoTaxTotal, SubNote, bReverse) VALUES
  (1,1,1,1,37.00,32.74,'',NULL),(2,1,2,4,51.00,45.14,'',NULL);
 
