@@ -7,7 +7,7 @@ data=${BZ_DATA:-$HOME/.bzerp}
 mkdir -p "$data/sql" "$data/web"
 # the version the upgrade stand-in offers: the program's own, so the start goes on (a tester edits it to try an upgrade)
 [ -f "$data/web/upgrade.json" ] || echo '{ "IxdaFen": { "AppFileName": "IxdaFen.exe", "UpgradeZipName": "IxdaFen.zip", "Version": "1.0.0.0" } }' >"$data/web/upgrade.json"
-dotnet build -nologo -v q Erp.sln >/dev/null
+dotnet build -nologo -v q 002_IxdaFen
 dotnet build -c Release -nologo -v q stubs/SqlServer >/dev/null
 dotnet build -c Release -nologo -v q stubs/WebServer >/dev/null
 dotnet stubs/SqlServer/bin/Release/net10.0/SqlServerStandIn.dll --port 14330 --data "$data/sql" >"$data/sql.log" 2>&1 &

@@ -18,8 +18,8 @@ namespace IxdaFen
             MenuStrip menu = new MenuStrip();
             ToolStripMenuItem screens = new ToolStripMenuItem("功能");
             Add(screens, "销售方案", () => new frmSalePlanList());
-            Add(screens, "采购补差", () => Hook(new frmMakeupList()));
-            Add(screens, "补差收款", () => Hook(new frmMakeUpReceiveList()));
+            Add(screens, "采购补差", () => new frmMakeupList());
+            Add(screens, "补差收款", () => new frmMakeUpReceiveList());
             Add(screens, "损耗核对", () => new frmLossCheckList());
             Add(screens, "补差规则", () => new frmMakeupruleSet());
             Add(screens, "产品备注", () => new frmProductThing());
@@ -31,7 +31,6 @@ namespace IxdaFen
             Add(screens, "任务进度", () => PickTask(id => new frmTaskProgressDetail { TaskID = id }));
             Add(screens, "任务考核", () => PickTask(id => new frmTaskAssessSet2 { TaskID = id }));
             menu.Items.Add(screens);
-            menu.MdiWindowListItem = screens;
             MainMenuStrip = menu;
             Controls.Add(menu);
         }
@@ -42,10 +41,14 @@ namespace IxdaFen
         }
 
         /// <summary>
-        /// 以MDI子窗口显示
+        /// 以MDI子窗口显示；列表的"新增"(OpenNew)由主窗口打开
         /// </summary>
         public Form Open(Form f)
         {
+            if (f is frmMakeupList ml)
+                ml.OpenNew += OpenNew;
+            else if (f is frmMakeUpReceiveList rl)
+                rl.OpenNew += OpenNew;
             if (f != null)
             {
                 f.MdiParent = this;
@@ -70,20 +73,7 @@ namespace IxdaFen
         /// </summary>
         public Form OpenScreen(Type t)
         {
-            Form f = (Form)Activator.CreateInstance(t);
-            return Open(f is frmMakeupList ml ? Hook(ml) : f is frmMakeUpReceiveList rl ? Hook(rl) : f);
-        }
-
-        private Form Hook(frmMakeupList f)
-        {
-            f.OpenNew += OpenNew;
-            return f;
-        }
-
-        private Form Hook(frmMakeUpReceiveList f)
-        {
-            f.OpenNew += OpenNew;
-            return f;
+            return Open((Form)Activator.CreateInstance(t));
         }
 
         private void OpenNew(Form NewF, string FName)

@@ -42,12 +42,6 @@ namespace SqlServerStandIn
                 else if (x.Kind == K.Word && Is(x, "isnull") && Is(Next(t, i), "(")) x.Text = "ifnull";
                 else if (x.Kind == K.Word && Is(x, "@@identity")) x.Text = "last_insert_rowid()";
                 else if (x.Kind == K.Word && Is(x, "scope_identity") && Is(Next(t, i), "(")) x.Text = "last_insert_rowid";
-                else if (x.Kind == K.Word && Is(x, "getdate") && Is(Next(t, i), "(") && Is(Next(t, NextIndex(t, i)), ")"))
-                {
-                    int close = NextIndex(t, NextIndex(t, i));
-                    t.RemoveRange(i + 1, close - i);
-                    t[i] = new T(K.Word, "'" + DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss.fff", CultureInfo.InvariantCulture) + "'");
-                }
             }
             Concat(t);
             Converts(t);

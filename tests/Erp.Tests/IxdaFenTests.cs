@@ -137,8 +137,7 @@ public class AutoUpgradeTests : IDisposable
         CheckVersion();
         ServerVersion("1.0.0.1");
         CheckVersion();
-        for (int i = 0; i < 100 && !File.Exists(P("HFUpgrade.log")); i++) Thread.Sleep(100);
-        Thread.Sleep(500);
+        for (int i = 0; i < 100 && !(File.Exists(P("HFUpgrade.log")) && File.ReadAllLines(P("HFUpgrade.log")).Length > 0); i++) Thread.Sleep(100);
         Assert.Equal(new[] { $"IxdaFen.exe IxdaFen_1.0.0.1.zip {Web}files/" }, File.ReadAllLines(P("HFUpgrade.log")));
     }
 
