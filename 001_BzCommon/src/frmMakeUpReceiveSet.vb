@@ -83,7 +83,7 @@ Public Class frmMakeUpReceiveSet
     Public Sub Count()
         Dim m As Double
         For i As Integer = 0 To Dgv.Rows.Count - 1
-            If CNull2(Dgv.Rows(i).Cells("flg").Value, 0) = 1 Then m += CNull2(Dgv.Rows(i).Cells("TaxTotal").Value, 0)
+            If CNull2(Dgv.Rows(i).Cells("flg").Value, 0) = 1 Then m += Math.Round(CDbl(CNull2(Dgv.Rows(i).Cells("TaxTotal").Value, 0)), 2)
         Next
         Me.lblTaxSum.Text = Format(m, "0.00")
     End Sub
@@ -172,7 +172,7 @@ Public Class frmMakeUpReceiveSet
                         .Parameters.Add("@DetailID", SqlDbType.Int).Direction = ParameterDirection.Output
                         .Parameters.Add("@FID", SqlDbType.Int).Value = fid
                         .Parameters.Add("@RelatedID", SqlDbType.Int).Value = Dgv.Rows(i).Cells("FID").Value
-                        .Parameters.Add("@TaxTotal", SqlDbType.Money).Value = Dgv.Rows(i).Cells("TaxTotal").Value
+                        .Parameters.Add("@TaxTotal", SqlDbType.Money).Value = Math.Round(CDbl(Dgv.Rows(i).Cells("TaxTotal").Value), 2)
                         .Parameters.Add("@SubNote", SqlDbType.NVarChar, 50).Value = CNull(Dgv.Rows(i).Cells("SubNote").Value, "")
                         .Parameters.Add("@bReverse", SqlDbType.TinyInt).Value = 0
                         .ExecuteNonQuery()
@@ -180,7 +180,7 @@ Public Class frmMakeUpReceiveSet
                         .CommandText = "Update MakeUp_Form Set TaxPaidSum=IsNull(TaxPaidSum,0)+@PaySum where FID=@FID " '已回款
                         .Parameters.Clear()
                         .Parameters.Add("@FID", SqlDbType.Int).Value = Dgv.Rows(i).Cells("FID").Value
-                        .Parameters.Add("@PaySum", SqlDbType.Money).Value = Dgv.Rows(i).Cells("TaxTotal").Value
+                        .Parameters.Add("@PaySum", SqlDbType.Money).Value = Math.Round(CDbl(Dgv.Rows(i).Cells("TaxTotal").Value), 2)
                         .ExecuteNonQuery()
                     End If
                 Next

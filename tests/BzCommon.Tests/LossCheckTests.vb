@@ -7,15 +7,15 @@ Public Class LossCheckTests
     End Sub
 
     Private Shared Function Paid() As Decimal
-        Return CDec(If(MakeUpTests.Q("select ifnull(PaidTaxTotal,0) from StockDetail where DetailID=4"), 0))
+        Return CDec(If(Scalar("select ifnull(PaidTaxTotal,0) from StockDetail where DetailID=4"), 0))
     End Function
 
     ''' <summary>Opens frmLossCheckSet from the list's New button and saves amount against stock line 4 of supplier 1003; returns the new FID.</summary>
     Private Shared Function NewLossCheck(amount As Decimal) As Integer
-        Dim l As New frmLossCheckList With {.MdiParent = MakeUpTests.Host}
+        Dim l As New frmLossCheckList With {.MdiParent = Host}
         l.Show()
         l.AddNew.PerformClick()
-        Dim s = MakeUpTests.Host.MdiChildren.OfType(Of frmLossCheckSet).Single()
+        Dim s = Host.MdiChildren.OfType(Of frmLossCheckSet).Single()
         s.ClientName.Text = "九州通医药集团" : s.ClientName.Tag = 3
         s.Bind()
         Dim r = s.Dgv.Rows.Cast(Of DataGridViewRow).Single()
@@ -26,7 +26,7 @@ Public Class LossCheckTests
         Dim msgs = TestDialogs.Answer(Sub() s.btnSubmit.PerformClick())
         s.Close()
         Assert.StartsWith("报损勾兑成功，单据编号为：", msgs.Single())
-        Return CInt(MakeUpTests.Q("select FID from LossCheck_Form where FormNumber=" & msgs(0).Substring(13)))
+        Return CInt(Scalar("select FID from LossCheck_Form where FormNumber=" & msgs(0).Substring(13)))
     End Function
 
     <Fact>
@@ -36,7 +36,7 @@ Public Class LossCheckTests
         Assert.Equal(before + 20, Paid())
         Dim f = BzSQL.GetDataTable("select TaxSum,NoTaxSum,ClientID,PayTypeID from LossCheck_Form where FID=" & fid).Rows(0)
         Assert.Equal("20.00|17.70|3|1", Format(f("TaxSum"), "0.00") & "|" & Format(f("NoTaxSum"), "0.00") & "|" & f("ClientID") & "|" & f("PayTypeID"))
-        Dim l As New frmLossCheckList With {.MdiParent = MakeUpTests.Host}
+        Dim l As New frmLossCheckList With {.MdiParent = Host}
         l.Show()
         l.PName.Text = "感冒灵" : l.ClientName.Text = "1003"
         l.Search.PerformClick()
@@ -51,36 +51,36 @@ Public Class LossCheckTests
 
     <Fact>
     Public Sub NothingTickedIsRefused()
-        Dim n = CInt(MakeUpTests.Q("select count(*) from LossCheck_Form"))
-        Dim s As New frmLossCheckSet With {.MdiParent = MakeUpTests.Host}
+        Dim n = CInt(Scalar("select count(*) from LossCheck_Form"))
+        Dim s As New frmLossCheckSet With {.MdiParent = Host}
         s.Show()
         s.ClientName.Tag = 3 : s.Bind()
         Dim msgs = TestDialogs.Answer(Sub() s.btnSubmit.PerformClick())
         s.Close()
         Assert.Equal("请选择要勾兑的报损记录。", msgs.Single().Trim())
-        Assert.Equal(n, CInt(MakeUpTests.Q("select count(*) from LossCheck_Form")))
+        Assert.Equal(n, CInt(Scalar("select count(*) from LossCheck_Form")))
     End Sub
 
     <Fact>
     Public Sub ReversalLowersPaidAndMarksTheLine()
         Dim fid = NewLossCheck(6)
         Dim before = Paid()
-        Dim l As New frmLossCheckList With {.MdiParent = MakeUpTests.Host}
+        Dim l As New frmLossCheckList With {.MdiParent = Host}
         l.Show()
-        l.FormNumber.Text = MakeUpTests.Q("select FormNumber from LossCheck_Form where FID=" & fid).ToString
+        l.FormNumber.Text = Scalar("select FormNumber from LossCheck_Form where FID=" & fid).ToString
         l.Search.PerformClick()
-        MakeUpTests.DoubleClick(l.Dgv, 0, "FormNumber")
+        ClickCell(l.Dgv, 0, "FormNumber", dbl:=True)
         l.tlReverse.PerformClick()
         l.DgvDetail.Rows(0).Cells("Reverse").Value = 1
         Dim msgs = TestDialogs.Answer(Sub() l.tlReverse2.PerformClick(), DialogResult.Yes)
         Assert.StartsWith("冲票成功", msgs(1))
         Assert.Equal(before - 6, Paid())
-        Assert.Equal(1, CInt(MakeUpTests.Q("select bReverse from LossCheck_Detail where FID=" & fid)))
-        Assert.Equal(-6D, CDec(MakeUpTests.Q("select TaxSum from LossCheck_Form where RelatedFID=" & fid)))
+        Assert.Equal(1, CInt(Scalar("select bReverse from LossCheck_Detail where FID=" & fid)))
+        Assert.Equal(-6D, CDec(Scalar("select TaxSum from LossCheck_Form where RelatedFID=" & fid)))
         Assert.Equal(Drawing.Color.DarkGray, l.DgvDetail.Rows(0).DefaultCellStyle.BackColor)
         ' Print type 57 hands the document's lines to the report engine.
         TestDialogs.Answer(Sub() l.tlPrint.PerformClick())
-        Assert.Contains("感冒灵颗粒", MakeUpTests.PrintOut(3))
+        Assert.Contains("感冒灵颗粒", PrintOut(3))
         l.Close()
     End Sub
 End Class

@@ -1,23 +1,10 @@
 ' Issue 8: price-difference documents, rules, receipts and printing, through the forms against the SQL Server stand-in.
 
 Public Class MakeUpTests
-    Private Shared _host As Form
-    ''' <summary>The main window stand-in: a shown MDI container (buttons click only on visible forms).</summary>
-    Friend Shared ReadOnly Property Host As Form
-        Get
-            If _host Is Nothing OrElse _host.IsDisposed Then _host = New Form With {.IsMdiContainer = True} : _host.Show()
-            Return _host
-        End Get
-    End Property
-
     Public Sub New()
         TestDb.Init()
         Module1.UserID = 2 : Module1.UserName = "张三" ' user 1 would get the report designer
     End Sub
-
-    Friend Shared Function Q(sql As String) As Object
-        Return BzSQL.GetDataScalar(sql)
-    End Function
 
     ''' <summary>Saves a document of supplier 1003 through frmMakeupSet, one line per (PID, Quantity, TaxPrice); returns its FID.</summary>
     Friend Shared Function NewDoc(ParamArray lines As Double()()) As Integer
@@ -35,15 +22,8 @@ Public Class MakeUpTests
         Dim msgs = TestDialogs.Answer(Sub() f.btnSubmit.PerformClick())
         f.Close()
         Assert.StartsWith("补差单申请成功！单据编号", msgs.Single())
-        Return CInt(Q("select FID from MakeUp_Form where FormNumber=" & msgs(0).Substring(12)))
+        Return CInt(Scalar("select FID from MakeUp_Form where FormNumber=" & msgs(0).Substring(12)))
     End Function
-
-    ''' <summary>Double-clicks a cell as the user does: makes it current and raises the grid's CellMouseDoubleClick.</summary>
-    Friend Shared Sub DoubleClick(g As DataGridView, row As Integer, col As String)
-        g.CurrentCell = g.Rows(row).Cells(col)
-        GetType(DataGridView).GetMethod("OnCellMouseDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(g,
-            {New DataGridViewCellMouseEventArgs(g.Columns(col).Index, row, 0, 0, New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0))})
-    End Sub
 
     Private Shared Function Rows(dgv As DataGridView) As List(Of DataGridViewRow)
         Return dgv.Rows.Cast(Of DataGridViewRow).ToList()
@@ -52,10 +32,10 @@ Public Class MakeUpTests
     <Fact>
     Public Sub SavedDocumentIsListedWithItsSum()
         Dim fid = NewDoc({4, 10, 1.5}, {5, 4, 0.5})
-        Assert.Equal(17D, CDec(Q("select TaxSum from MakeUp_Form where FID=" & fid)))
+        Assert.Equal(17D, CDec(Scalar("select TaxSum from MakeUp_Form where FID=" & fid)))
         Dim l As New frmMakeupList With {.MdiParent = Host}
         l.Show()
-        l.FormNumber.Text = Q("select FormNumber from MakeUp_Form where FID=" & fid).ToString
+        l.FormNumber.Text = Scalar("select FormNumber from MakeUp_Form where FID=" & fid).ToString
         l.Search.PerformClick()
         Dim r = Rows(l.Dgv)
         Assert.Equal(2, r.Count)
@@ -68,7 +48,7 @@ Public Class MakeUpTests
 
     <Fact>
     Public Sub MissingPriceIsRefusedAndNothingSaved()
-        Dim n = CInt(Q("select count(*) from MakeUp_Form"))
+        Dim n = CInt(Scalar("select count(*) from MakeUp_Form"))
         Dim f As New frmMakeupSet With {.MdiParent = Host}
         f.Show()
         f.ClientName.Tag = 3
@@ -78,7 +58,7 @@ Public Class MakeUpTests
         Dim msgs = TestDialogs.Answer(Sub() f.btnSubmit.PerformClick())
         f.Close()
         Assert.Contains("感冒灵颗粒-单价未输入", msgs.Single())
-        Assert.Equal(n, CInt(Q("select count(*) from MakeUp_Form")))
+        Assert.Equal(n, CInt(Scalar("select count(*) from MakeUp_Form")))
     End Sub
 
     <Fact>
@@ -86,10 +66,10 @@ Public Class MakeUpTests
         Dim fid = NewDoc({4, 10, 1.5}, {5, 4, 0.5})
         Dim l As New frmMakeupList With {.MdiParent = Host}
         l.Show()
-        l.FormNumber.Text = Q("select FormNumber from MakeUp_Form where FID=" & fid).ToString
+        l.FormNumber.Text = Scalar("select FormNumber from MakeUp_Form where FID=" & fid).ToString
         l.Search.PerformClick()
-        DoubleClick(l.Dgv, 0, "FormNumber")
-        Assert.Equal("感冒灵颗粒|医用外科口罩", String.Join("|", Rows(l.DgvDetail).Select(Function(x) x.Cells("PName").Value)))
+        ClickCell(l.Dgv, 0, "FormNumber", dbl:=True)
+        Assert.Equal("感冒灵颗粒|医用外科口罩", String.Join("|", Column(l.DgvDetail, "PName")))
         l.tlReverse.PerformClick()
         l.DgvDetail.Rows(0).Cells("Reverse").Value = 1
         Dim msgs = TestDialogs.Answer(Sub() l.tlReverse2.PerformClick(), DialogResult.Yes)
@@ -103,13 +83,13 @@ Public Class MakeUpTests
         Assert.Equal(-10D, CDec(d.Rows.Cast(Of DataRow).Single()("Quantity")))
         Assert.Equal(-15D, CDec(d.Rows(0)("TaxTotal")))
         Assert.Equal(1, CInt(d.Rows(0)("bReverse")))
-        Assert.Equal("1,0", CStr(Q("select group_concat(ifnull(bReverse,0)) from (select bReverse from MakeUp_Detail where FID=" & fid & " order by DetailID)")))
+        Assert.Equal("1,0", CStr(Scalar("select group_concat(ifnull(bReverse,0)) from (select bReverse from MakeUp_Detail where FID=" & fid & " order by DetailID)")))
         ' The reversed line is greyed and cannot be reversed twice.
         Assert.Equal(Drawing.Color.DarkGray, l.DgvDetail.Rows(0).DefaultCellStyle.BackColor)
         l.DgvDetail.Rows(0).Cells("Reverse").Value = 1
         msgs = TestDialogs.Answer(Sub() l.tlReverse2.PerformClick(), DialogResult.Yes)
         Assert.Equal("不能对同一笔数据进行重复冲票！", String.Join("|", msgs))
-        Assert.Equal(1, CInt(Q("select count(*) from MakeUp_Form where RelatedFID=" & fid)))
+        Assert.Equal(1, CInt(Scalar("select count(*) from MakeUp_Form where RelatedFID=" & fid)))
         l.Close()
     End Sub
 
@@ -162,7 +142,7 @@ Public Class MakeUpTests
         ' Saving the found rule again changes it instead of adding a second one.
         r.Cells("RulePara").Value = 3 : r.Cells("flg").Value = 1
         TestDialogs.Answer(Sub() f.Submit.PerformClick())
-        Assert.Equal("1:3", CStr(Q("select count(*) || ':' || max(RulePara) from MakeUp_Rule where ClientID=3 and PID=4")))
+        Assert.Equal("1:3", CStr(Scalar("select count(*) || ':' || max(RulePara) from MakeUp_Rule where ClientID=3 and PID=4")))
         f.Close()
     End Sub
 
@@ -179,24 +159,24 @@ Public Class MakeUpTests
         Dim msgs = TestDialogs.Answer(Sub() s.btnSubmit.PerformClick())
         s.Close()
         Assert.StartsWith("补差收款成功！单据编号", msgs.Single())
-        Assert.Equal(10D, CDec(Q("select TaxPaidSum from MakeUp_Form where FID=" & fid)))
+        Assert.Equal(10D, CDec(Scalar("select TaxPaidSum from MakeUp_Form where FID=" & fid)))
 
         Dim l As New frmMakeUpReceiveList With {.MdiParent = Host}
         l.Show()
-        l.C_FormNumber.Text = Q("select FormNumber from MakeUp_Form where FID=" & fid).ToString
+        l.C_FormNumber.Text = Scalar("select FormNumber from MakeUp_Form where FID=" & fid).ToString
         l.Search.PerformClick()
         Dim lr = Rows(l.Dgv)
         Assert.Equal(2, lr.Count)
         Assert.Equal(msgs(0).Substring(11), lr(0).Cells("FormNumber").Value.ToString)
         Assert.Equal(10D, CDec(lr(0).Cells("TaxSum").Value))
-        DoubleClick(l.Dgv, 0, "FormNumber")
+        ClickCell(l.Dgv, 0, "FormNumber", dbl:=True)
         Assert.Equal(lr(0).Cells("FID").Value, l.DgvDetail.Tag)
-        Assert.Equal("感冒灵颗粒", Rows(l.DgvDetail).Single().Cells("PName").Value)
+        Assert.Equal({"感冒灵颗粒"}, Column(l.DgvDetail, "PName"))
         Dim viewed As String = Nothing
-        TestDialogs.Answer(Sub() DoubleClick(l.DgvDetail, 0, "FormNumber"),
+        TestDialogs.Answer(Sub() ClickCell(l.DgvDetail, 0, "FormNumber", dbl:=True),
             onDialog:=Sub(f)
                           Dim v = CType(f, frmMakeUpDetail)
-                          viewed = v.FormNumber.Text & "|" & v.ClientName.Text & "|" & v.TaxSum.Text & "|" & v.TaxPaidSum.Text & "|" & Rows(v.Dgv).Single().Cells("PCode").Value
+                          viewed = v.FormNumber.Text & "|" & v.ClientName.Text & "|" & v.TaxSum.Text & "|" & v.TaxPaidSum.Text & "|" & Column(v.Dgv, "PCode").Single()
                           f.Close()
                       End Sub)
         Assert.Equal(l.C_FormNumber.Text & "|九州通医药集团|15.00|10.00|1004", viewed)
@@ -204,18 +184,10 @@ Public Class MakeUpTests
         l.DgvDetail.Rows(0).Cells("Reverse").Value = 1
         msgs = TestDialogs.Answer(Sub() l.tlReverse2.PerformClick(), DialogResult.Yes)
         Assert.StartsWith("冲票成功", msgs(1))
-        Assert.Equal(0D, CDec(Q("select TaxPaidSum from MakeUp_Form where FID=" & fid)))
-        Assert.Equal(-10D, CDec(Q("select TaxSum from MakeUp_Form where FormTypeID=111 and RelatedFID=" & l.DgvDetail.Tag)))
+        Assert.Equal(0D, CDec(Scalar("select TaxPaidSum from MakeUp_Form where FID=" & fid)))
+        Assert.Equal(-10D, CDec(Scalar("select TaxSum from MakeUp_Form where FormTypeID=111 and RelatedFID=" & l.DgvDetail.Tag)))
         l.Close()
     End Sub
-
-    Friend Shared Function PrintOut(tid As Integer) As String
-        Dim p = IO.Path.Combine(Application.StartupPath, "Template", "RPT" & tid & ".txt")
-        If Not IO.File.Exists(p) Then p = Application.StartupPath & "\Template\RPT" & tid & ".txt"
-        Dim s = IO.File.ReadAllText(p)
-        IO.File.Delete(p)
-        Return s
-    End Function
 
     <Fact>
     Public Sub MsPrintWritesTheDocumentLinesAndNeedsATemplate()
@@ -226,13 +198,13 @@ Public Class MakeUpTests
         Assert.Contains("stand-in template 1: MakeUp document" & vbLf, out.Replace(vbCr, ""))
         Assert.Contains("感冒灵颗粒", out)
         Assert.Contains("医用外科口罩", out)
-        Assert.Contains(Q("select FormNumber from MakeUp_Form where FID=" & fid).ToString, out)
+        Assert.Contains(Scalar("select FormNumber from MakeUp_Form where FID=" & fid).ToString, out)
         Assert.Equal("打印模板未设置", TestDialogs.Answer(Sub() BzPrint.MsPrint(99, fid)).Single())
     End Sub
 
     <Fact>
     Public Sub DesignerOfUser1SavesTheTemplateBackUnchanged()
-        Dim before = CType(Q("select Template from RPT_PrintTemplate where TID=2"), Byte())
+        Dim before = CType(Scalar("select Template from RPT_PrintTemplate where TID=2"), Byte())
         Module1.UserID = 1
         Try
             Assert.Empty(TestDialogs.Answer(Sub() BzPrint.MsPrint(56, 2, "直接打印")))
@@ -240,6 +212,6 @@ Public Class MakeUpTests
             Module1.UserID = 2
         End Try
         Assert.StartsWith("Design", PrintOut(2))
-        Assert.Equal(before, CType(Q("select Template from RPT_PrintTemplate where TID=2"), Byte()))
+        Assert.Equal(before, CType(Scalar("select Template from RPT_PrintTemplate where TID=2"), Byte()))
     End Sub
 End Class

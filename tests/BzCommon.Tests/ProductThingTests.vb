@@ -5,30 +5,6 @@ Public Class ProductThingTests
         TestDb.Init()
     End Sub
 
-    ''' <summary>Presses a key in a control, as the user does.</summary>
-    Friend Shared Sub Key(c As Control, k As Keys)
-        GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {New KeyEventArgs(k)})
-    End Sub
-
-    ''' <summary>The grid row whose cell col shows v (Nothing when none), made the current row.</summary>
-    Friend Shared Function RowOf(g As DataGridView, col As String, v As Object) As DataGridViewRow
-        For Each r As DataGridViewRow In g.Rows
-            If Not r.IsNewRow AndAlso CStr(If(r.Cells(col).Value, "").ToString) = CStr(v) Then
-                g.CurrentCell = r.Cells.Cast(Of DataGridViewCell).First(Function(c) c.Visible)
-                Return r
-            End If
-        Next
-        Return Nothing
-    End Function
-
-    ''' <summary>Clicks a cell of the grid with the mouse.</summary>
-    Friend Shared Sub ClickCell(g As DataGridView, r As DataGridViewRow, col As String)
-        g.CurrentCell = r.Cells(col)
-        Dim e As New DataGridViewCellMouseEventArgs(g.Columns(col).Index, r.Index, 1, 1, New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0))
-        GetType(DataGridView).GetMethod("OnCellClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(g, {New DataGridViewCellEventArgs(e.ColumnIndex, e.RowIndex)})
-        GetType(DataGridView).GetMethod("OnCellMouseClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(g, {e})
-    End Sub
-
     ''' <summary>Picks the first client the client picker offers.</summary>
     Friend Shared Sub PickFirst(d As Form)
         Dim o As Object = d
@@ -43,11 +19,11 @@ Public Class ProductThingTests
     ' Fills a note form (frmThingInsert or frmThingInsertLocal): product 1002 by code, supplier 1002 when asked, cycle 每周.
     Private Shared Function FillNote(pName As TextBox, clientName As TextBox, warn As ComboBox, isWarn As CheckBox, things As TextBox, text As String, withClient As Boolean) As List(Of String)
         pName.Text = "1002"
-        Key(pName, Keys.Enter)
+        Raise(pName, "OnKeyDown", New KeyEventArgs(Keys.Enter))
         Dim shown As New List(Of String)
         If withClient Then
             clientName.Text = "1002"
-            shown = TestDialogs.Answer(Sub() Key(clientName, Keys.Enter), onDialog:=AddressOf PickFirst)
+            shown = TestDialogs.Answer(Sub() Raise(clientName, "OnKeyDown", New KeyEventArgs(Keys.Enter)), onDialog:=AddressOf PickFirst)
         End If
         warn.SelectedIndex = 2
         isWarn.Checked = True
@@ -87,7 +63,7 @@ Public Class ProductThingTests
         l.BTSearch.PerformClick()
         Dim count = l.Dgv.Rows.Count, opened As String = ""
         text &= "改"
-        TestDialogs.Answer(Sub() ClickCell(l.Dgv, RowOf(l.Dgv, "Things", text.TrimEnd("改"c)), "btn"),
+        TestDialogs.Answer(Sub() ClickCell(l.Dgv, RowOf(l.Dgv, "Things", text.TrimEnd("改"c)).Index, "btn"),
             onDialog:=Sub(d)
                           Dim e = DirectCast(d, frmThingInsert)
                           opened = e.PCode.Text & "|" & e.ClientName.Text & "|" & e.WarnCycle.Text
@@ -138,7 +114,7 @@ Public Class ProductThingTests
         Assert.Equal(Today, r.Cells("LastExecutDate").Value)
 
         Dim listed As DataGridViewRow = Nothing, detailID As Long
-        TestDialogs.Answer(Sub() ClickCell(l.Dgv, r, "LastTaxTotal"),
+        TestDialogs.Answer(Sub() ClickCell(l.Dgv, r.Index, "LastTaxTotal"),
             onDialog:=Sub(d)
                           listed = RowOf(DirectCast(d, frmProductThing_Detail_List).Dgv, "Note", note)
                           d.Close()

@@ -31,7 +31,7 @@ Public Class SaleLimitTests
     End Sub
 
     Private Shared Function SaleInfo(search As String) As frmSaleInformation
-        Dim f As New frmSaleInformation With {.MdiParent = Host()}
+        Dim f As New frmSaleInformation With {.MdiParent = Host}
         f.Show()
         Ctl(Of TextBox)(f, "ClientName").Text = search
         Ctl(Of Button)(f, "Search").PerformClick()
@@ -64,7 +64,7 @@ Public Class SaleLimitTests
     End Sub
 
     Private Shared Function Limits(model As Integer) As frmSalesPCLimit
-        Dim f As New frmSalesPCLimit With {.LimitModel = model, .MdiParent = Host()}
+        Dim f As New frmSalesPCLimit With {.LimitModel = model, .MdiParent = Host}
         f.Show()
         Ctl(Of ComboBox)(f, "StoreType").SelectedValue = 0
         Return f

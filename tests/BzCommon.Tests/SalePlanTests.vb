@@ -1,65 +1,5 @@
 ' Issue 7: the sale-plan screens and SalePlan_BLL against the SQL Server stand-in, driven as a user drives them.
 
-''' <summary>Finds a form's controls by name and raises the protected events a user's key or mouse raises.</summary>
-Public Module SaleUi
-    Public Function Ctl(Of T)(f As Control, name As String) As T
-        Return CType(CObj(f.Controls.Find(name, True)(0)), T)
-    End Function
-
-    Public Sub Raise(target As Object, method As String, arg As Object)
-        target.GetType().GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {arg.GetType()}, Nothing).Invoke(target, {arg})
-    End Sub
-
-    ''' <summary>Types text into a cell of a DataGridViewEX and presses Enter there (or, without enter, just ends the edit).</summary>
-    Public Sub EnterCell(g As DataGridView, row As Integer, col As String, text As String, Optional enter As Boolean = True)
-        g.CurrentCell = g.Rows(row).Cells(col)
-        g.BeginEdit(True)
-        g.EditingControl.Text = text
-        If enter Then Raise(g, "ProcessDialogKey", Keys.Enter) Else g.EndEdit()
-    End Sub
-
-    ''' <summary>Opens n blank rows in a grid bound to a DataTable, as its new-row line would (Mono's new-row line
-    ''' adds stray rows when cells are set from code, so it is switched off).</summary>
-    Public Sub OpenRows(g As DataGridView, n As Integer)
-        g.AllowUserToAddRows = False
-        For i = 1 To n
-            CType(g.DataSource, DataTable).Rows.Add()
-        Next
-    End Sub
-
-    ''' <summary>Double-clicks (or, with click, clicks) a cell the way the grid reports it.</summary>
-    Public Sub ClickCell(g As DataGridView, row As Integer, col As String, Optional dbl As Boolean = False)
-        g.CurrentCell = g.Rows(row).Cells(col)
-        Dim c = g.Columns(col).Index
-        If dbl Then
-            Raise(g, "OnCellMouseDoubleClick", New DataGridViewCellMouseEventArgs(c, row, 1, 1, New MouseEventArgs(MouseButtons.Left, 2, 1, 1, 0)))
-        Else
-            Raise(g, "OnCellClick", New DataGridViewCellEventArgs(c, row))
-        End If
-    End Sub
-
-    Public Function Column(g As DataGridView, col As String) As List(Of String)
-        Return (From r As DataGridViewRow In g.Rows Where Not r.IsNewRow Select CStr(r.Cells(col).FormattedValue)).ToList()
-    End Function
-
-    ''' <summary>TestDialogs.Answer whose dialog handler runs from the dialog's own message loop, so the
-    ''' message boxes it causes are answered too.</summary>
-    Public Function Dialog(act As Action, onDialog As Action(Of Form), Optional reply As DialogResult = DialogResult.OK) As List(Of String)
-        Return TestDialogs.Answer(act, reply, Sub(f) f.BeginInvoke(New MethodInvoker(Sub() onDialog(f))))
-    End Function
-
-    ''' <summary>A shown main window for MDI children (a hidden one leaves its children hidden and their buttons dead).</summary>
-    Public Function Host() As Form
-        Dim h As New Form With {.IsMdiContainer = True}
-        h.Show()
-        Return h
-    End Function
-
-    Public Function Scalar(sql As String) As Object
-        Return BzSQL.GetDataScalar(sql)
-    End Function
-End Module
-
 Public Class SalePlanTests
     Public Sub New()
         TestDb.Init()
@@ -85,10 +25,11 @@ Public Class SalePlanTests
 
     ''' <summary>frmSalePlanInsert as the list's New button opens it, in the main window.</summary>
     Private Shared Function NewPlan() As frmSalePlanInsert
-        Dim l As New frmSalePlanList With {.MdiParent = Host()}
+        Dim l As New frmSalePlanList With {.MdiParent = Host}
         l.Show()
+        Dim open = Host.MdiChildren
         Ctl(Of Button)(l, "AddNew").PerformClick()
-        Return l.MdiParent.MdiChildren.OfType(Of frmSalePlanInsert).Single()
+        Return Host.MdiChildren.Except(open).OfType(Of frmSalePlanInsert).Single()
     End Function
 
     ''' <summary>The shared type 1 plan on product 1 (code 100001), saved once.</summary>
@@ -99,7 +40,7 @@ Public Class SalePlanTests
     End Function
 
     Private Shared Function OpenList(title As String) As frmSalePlanList
-        Dim l As New frmSalePlanList With {.MdiParent = Host()}
+        Dim l As New frmSalePlanList With {.MdiParent = Host}
         l.Show()
         Ctl(Of TextBox)(l, "PlanTitle").Text = title
         Ctl(Of Button)(l, "Seach").PerformClick()

@@ -5,10 +5,6 @@ Public Class TaskTests
         TestDb.Init()
     End Sub
 
-    Private Shared Function RowOf(g As DataGridView, col As String, v As Object) As DataGridViewRow
-        Return ProductThingTests.RowOf(g, col, v)
-    End Function
-
     <Fact>
     Public Sub StepSavedThroughTaskSet1_IsListedByTaskSet3OfItsParent_EditedAndDeleted()
         Dim name = "步骤" & Guid.NewGuid.ToString("N").Substring(0, 8)
@@ -62,11 +58,8 @@ Public Class TaskTests
         Dim s2 As New frmTaskSet2 With {.TaskID = 2, .RelatedID = 1}
         s2.Show()
         Dim g = s2.Dgv
-        g.CurrentCell = g.Rows(g.Rows.Count - 1).Cells("TaskName")   ' the new row
-        g.BeginEdit(True)
-        g.EditingControl.Text = "春季"
         Dim offered As Integer
-        TestDialogs.Answer(Sub() GetType(DataGridViewEX).GetMethod("ProcessDialogKey", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(g, {Keys.Enter}),
+        TestDialogs.Answer(Sub() EnterCell(g, g.Rows.Count - 1, "TaskName", "春季"),   ' in the new row
             onDialog:=Sub(d)
                           Dim p = DirectCast(d, popType)
                           offered = p.dt.Rows.Count
@@ -94,7 +87,7 @@ Public Class TaskTests
         a.Show()
         a.UserName.Text = "wang"
         Dim offered As String = ""
-        TestDialogs.Answer(Sub() ProductThingTests.Key(a.UserName, Keys.Enter),
+        TestDialogs.Answer(Sub() Raise(a.UserName, "OnKeyDown", New KeyEventArgs(Keys.Enter)),
             onDialog:=Sub(d)
                           Dim p = DirectCast(d, popType)
                           For Each x As DataRow In p.dt.Rows
