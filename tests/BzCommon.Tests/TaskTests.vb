@@ -58,8 +58,11 @@ Public Class TaskTests
         Dim s2 As New frmTaskSet2 With {.TaskID = 2, .RelatedID = 1}
         s2.Show()
         Dim g = s2.Dgv
+        g.CurrentCell = g.Rows(g.Rows.Count - 1).Cells("TaskName")   ' the new row
+        g.BeginEdit(True)
+        g.EditingControl.Text = "春季"
         Dim offered As Integer
-        TestDialogs.Answer(Sub() EnterCell(g, g.Rows.Count - 1, "TaskName", "春季"),   ' in the new row
+        TestDialogs.Answer(Sub() Raise(g, "ProcessDialogKey", Keys.Enter),
             onDialog:=Sub(d)
                           Dim p = DirectCast(d, popType)
                           offered = p.dt.Rows.Count
