@@ -129,7 +129,7 @@ Public Class frmProductThing
     End Sub
 
     Private Sub NewThing_Click(sender As Object, e As EventArgs) Handles NewThing.Click
-        Dim fm As New frmThingInsertLocal
+        Dim fm As New frmThingInsert
         fm.ID = 0
         fm.StartPosition = FormStartPosition.CenterScreen
         fm.ShowDialog()

@@ -75,8 +75,8 @@ Public Class frmTaskProgressDetailSet
     End Sub
 
     Private Sub frmTaskProgressDetailSet_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        ' Starting at 1 lets a new entry pass the non-zero check.
-        Me.Progress.Value = 1
+        ' A new entry starts at 1 to pass the non-zero check; an edited one keeps its own.
+        If DetailID = 0 Then Me.Progress.Value = 1
         Call Bind()
     End Sub
     Public Sub Bind()

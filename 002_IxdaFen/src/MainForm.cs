@@ -28,6 +28,7 @@ namespace IxdaFen
             Add(screens, "限制销售", () => new frmSalesPCLimit { LimitModel = 1 });
             Add(screens, "独家销售", () => new frmSalesPCLimit { LimitModel = 2 });
             Add(screens, "任务", () => new frmTaskSet3 { TaskID = 0 });
+            Add(screens, "任务步骤", () => PickTask(id => new frmTaskSet3 { TaskID = id }));
             Add(screens, "任务进度", () => PickTask(id => new frmTaskProgressDetail { TaskID = id }));
             Add(screens, "任务考核", () => PickTask(id => new frmTaskAssessSet2 { TaskID = id }));
             menu.Items.Add(screens);

@@ -138,18 +138,30 @@ Public Class ProductThingTests
 
     <Fact>
     Public Sub LocalNotes_LandInTheLocalDatabase_AndShowTheMainDatabasesNames()
-        ' The main list's New button opens the local note form, as written; this note has no client.
-        Dim text1 = Unique("本地无供应商")
+        ' 新增 on each list opens the note form of its own database; these notes have no client.
+        Dim text0 = Unique("主库新增")
         Dim m As New frmProductThing
         m.Show()
         Dim shown = TestDialogs.Answer(Sub() m.NewThing.PerformClick(),
+            onDialog:=Sub(d)
+                          Dim n = TryCast(d, frmThingInsert)
+                          If n Is Nothing Then d.Close() : Exit Sub   ' not the main database's form: nothing is saved
+                          FillNote(n.PName, n.ClientName, n.WarnCycle, n.IsWarn, n.Things, text0, False)
+                          n.BeginInvoke(Sub() n.SubMit.PerformClick())
+                      End Sub)
+        Assert.Equal({"保存成功！"}, shown)
+        Assert.NotNull(RowOf(m.Dgv, "Things", text0))
+        m.Close()
+        Dim text1 = Unique("本地无供应商")
+        Dim l As New frmProductThingLocal
+        l.Show()
+        shown = TestDialogs.Answer(Sub() l.NewThing.PerformClick(),
             onDialog:=Sub(d)
                           Dim n = DirectCast(d, frmThingInsertLocal)
                           FillNote(n.PName, n.ClientName, n.WarnCycle, n.IsWarn, n.Things, text1, False)
                           n.BeginInvoke(Sub() n.SubMit.PerformClick())
                       End Sub)
         Assert.Equal({"保存成功！"}, shown)
-        m.Close()
         Dim text2 = Unique("本地国药")
         Dim f As New frmThingInsertLocal
         f.Show()
@@ -165,8 +177,7 @@ Public Class ProductThingTests
         a.Note.Text = "上门"
         Assert.Equal({"保存成功！"}, TestDialogs.Answer(Sub() a.Submit.PerformClick()))
 
-        Dim l As New frmProductThingLocal
-        l.Show()
+        l.BTSearch.PerformClick()
         Assert.Equal("布洛芬缓释胶囊", RowOf(l.Dgv, "Things", text1).Cells("PName").Value)
         Dim r = RowOf(l.Dgv, "Things", text2)
         Assert.Equal("1002", r.Cells("PCode").Value)

@@ -54,6 +54,22 @@ Public Class TaskTests
     End Sub
 
     <Fact>
+    Public Sub StepsEntryOfTheMainWindow_OpensTaskSet3OnThePickedTask()
+        Dim main As New IxdaFen.MainForm
+        main.Show()
+        Dim entry = CType(main.MainMenuStrip.Items(0), ToolStripMenuItem).DropDownItems.Cast(Of ToolStripItem).First(Function(i) i.Text = "任务步骤")
+        Dialog(Sub() entry.PerformClick(), Sub(d)
+                                               Dim pop = DirectCast(d, popType)
+                                               pop.Ret = pop.dt.Select("TaskID=1")(0)
+                                               pop.Close()
+                                           End Sub)
+        Dim s3 = DirectCast(Assert.Single(main.MdiChildren), frmTaskSet3)
+        Assert.Equal(1L, s3.TaskID)
+        Assert.Equal({"药品区盘点", "器械区盘点"}, Column(s3.Dgv, "TaskName"))
+        main.Close()
+    End Sub
+
+    <Fact>
     Public Sub PreTaskPickedInTaskSet2_IsSavedAndListed()
         Dim s2 As New frmTaskSet2 With {.TaskID = 2, .RelatedID = 1}
         s2.Show()
@@ -138,6 +154,18 @@ Public Class TaskTests
         Assert.StartsWith(Module1.DlWebServerURL, url)
         Assert.EndsWith(".txt", url)
         Assert.Equal(bytes, New Net.WebClient().DownloadData(url))
+
+        ' 编辑 opens the record with its own progress, and saving keeps it.
+        Dim opened As Decimal
+        RowOf(p.Dgv, "Note", "器械区附件")
+        TestDialogs.Answer(Sub() p.EditTask.PerformClick(),
+            onDialog:=Sub(d)
+                          Dim s = DirectCast(d, frmTaskProgressDetailSet)
+                          opened = s.Progress.Value
+                          s.BeginInvoke(Sub() s.Submit.PerformClick())
+                      End Sub)
+        Assert.Equal(30D, opened)
+        Assert.Equal(30, CInt(RowOf(p.Dgv, "Note", "器械区附件").Cells("Progress").Value))
 
         Dim progress As Decimal
         shown = TestDialogs.Answer(Sub() p.NewTask.PerformClick(),

@@ -85,20 +85,29 @@ public class BzHttpServiceTests : IDisposable
     }
 }
 
-// AutoUpgrade.CheckVersion against the web stand-in (stubs/WebServer) on 127.0.0.1:18080, run by tests/IxdaFenHost in the
-// test output folder (its Application.StartupPath), with stubs/HFUpgrade beside it.
+// AutoUpgrade.CheckVersion against the web stand-in (stubs/WebServer) on 127.0.0.1:18080, run by tests/IxdaFenHost in a
+// fresh copy of the test output folder as built (its Application.StartupPath), with stubs/HFUpgrade beside it.
 [Collection("IxdaFen")]
 public class AutoUpgradeTests : IDisposable
 {
     const string Web = "http://127.0.0.1:18080/", AppCode = "IxdaFenTest";
-    static string P(string name) => Path.Combine(AppDomain.CurrentDomain.BaseDirectory, name);
+    static readonly string Built = AppDomain.CurrentDomain.BaseDirectory;
     readonly string tmp = Path.Combine(Path.GetTempPath(), "ixdafen-" + Guid.NewGuid().ToString("N"));
+    string P(string name) => Path.Combine(tmp, "app", name);
 
     public AutoUpgradeTests()
     {
-        Directory.CreateDirectory(tmp);
-        foreach (var f in new[] { "WebConfig.json", "HFUpgrade.log" }) File.Delete(P(f));
-        foreach (var d in new[] { "page", "temppage" }) if (Directory.Exists(P(d))) Directory.Delete(P(d), true);
+        // the program's files and its page/ folder, as the build left them
+        Directory.CreateDirectory(P(""));
+        foreach (var f in Directory.GetFiles(Built).Where(f => !f.EndsWith(".log") && !f.EndsWith("WebConfig.json")))
+            File.Copy(f, P(Path.GetFileName(f)));
+        string page = Path.Combine(Built, "page");
+        if (Directory.Exists(page))
+            foreach (var f in Directory.GetFiles(page, "*", SearchOption.AllDirectories))
+            {
+                Directory.CreateDirectory(Path.GetDirectoryName(P("page" + f.Substring(page.Length))));
+                File.Copy(f, P("page" + f.Substring(page.Length)));
+            }
         Config(Web + "upgrade");
     }
 
@@ -107,9 +116,9 @@ public class AutoUpgradeTests : IDisposable
         Directory.Delete(tmp, true);
     }
 
-    static void Config(string url) => File.WriteAllText(P("UpgradeConfig.xml"), $"<root><AppCode>{AppCode}</AppCode><UpgradeUrl>{url}</UpgradeUrl></root>");
+    void Config(string url) => File.WriteAllText(P("UpgradeConfig.xml"), $"<root><AppCode>{AppCode}</AppCode><UpgradeUrl>{url}</UpgradeUrl></root>");
 
-    static void CheckVersion(string args = "")
+    void CheckVersion(string args = "")
     {
         using (var p = Process.Start(new ProcessStartInfo(P("IxdaFenHost.exe"), args) { UseShellExecute = false }))
             if (!p.WaitForExit(60000)) { p.Kill(); Assert.Fail("CheckVersion did not return (a message box?)"); }
@@ -166,6 +175,23 @@ public class AutoUpgradeTests : IDisposable
         Assert.Equal("js", File.ReadAllText(P("page/js/app.js")));
         Assert.Equal(7, (int)JObject.Parse(File.ReadAllText(P("WebConfig.json")))["AppWebId"]);
         Assert.False(File.Exists(P("web7.zip")));
+    }
+
+    [Fact]
+    public void FirstWebPackageAppliesToThePageFolderAsBuilt()
+    {
+        string pkg = Path.Combine(tmp, "pkg");
+        Directory.CreateDirectory(pkg);
+        File.WriteAllText(Path.Combine(pkg, "remove.log"), "");
+        File.WriteAllText(Path.Combine(pkg, "index.html"), "web3");
+        new FastZip { Password = "<zip-password>" }.CreateZip(Path.Combine(tmp, "web3.zip"), pkg, true, null);
+        Upload("web3.zip", Path.Combine(tmp, "web3.zip"));
+        ServerVersion("1.0.0.0", 3);
+
+        CheckVersion();
+
+        Assert.Equal("web3", File.ReadAllText(P("page/index.html")));
+        Assert.Equal(3, (int)JObject.Parse(File.ReadAllText(P("WebConfig.json")))["AppWebId"]);
     }
 
     [Theory]
