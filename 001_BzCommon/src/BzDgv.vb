@@ -14,13 +14,13 @@ Public NotInheritable Class BzDgv
 
     ''' <summary>A check box column whose ticked value is 1 and unticked 0.</summary>
     Public Shared Function NewChekColumn(header As String, name As String, width As Integer, isReadOnly As Boolean) As DataGridViewCheckBoxColumn
-        Return New DataGridViewCheckBoxColumn With {.HeaderText = header, .Name = name, .DataPropertyName = name, .Width = width,
+        Return New DataGridViewCheckBoxColumn With {.CellTemplate = New TickCell, .HeaderText = header, .Name = name, .DataPropertyName = name, .Width = width,
             .ReadOnly = isReadOnly, .TrueValue = 1, .FalseValue = 0}
     End Function
 
     Public Shared Function NewComboBoxColumn(header As String, name As String, width As Integer, dataSource As DataTable,
                                              displayMember As String, valueMember As String) As DataGridViewComboBoxColumn
-        Return New DataGridViewComboBoxColumn With {.HeaderText = header, .Name = name, .DataPropertyName = name, .Width = width,
+        Return New DataGridViewComboBoxColumn With {.CellTemplate = New OptionCell, .HeaderText = header, .Name = name, .DataPropertyName = name, .Width = width,
             .DataSource = dataSource, .DisplayMember = displayMember, .ValueMember = valueMember}
     End Function
 
@@ -35,7 +35,77 @@ Public NotInheritable Class BzDgv
         For Each c As DataGridViewColumn In dgv.Columns
             c.HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
         Next
+        ' Every Bind clears the columns and calls this; under Mono a grid keeps its horizontal scroll then, and paints
+        ' columns it no longer has, so the scroll goes back to the first column when the columns are cleared.
+        RemoveHandler dgv.Columns.CollectionChanged, AddressOf ColumnsChanged
+        AddHandler dgv.Columns.CollectionChanged, AddressOf ColumnsChanged
     End Sub
+
+    Private Shared Sub ColumnsChanged(sender As Object, e As ComponentModel.CollectionChangeEventArgs)
+        Const Hidden = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        If CType(sender, DataGridViewColumnCollection).Count = 0 Then
+            GetType(DataGridView).GetField("first_col_index", Hidden)?.SetValue(
+                GetType(DataGridViewColumnCollection).GetProperty("DataGridView", Hidden).GetValue(sender), 0)
+        End If
+    End Sub
+End Class
+
+''' <summary>
+''' The check box cell of NewChekColumn. Mono ticks a cell only for a Boolean value and keeps a click in the cell's
+''' editor; this one is ticked when its value is TrueValue, and a click or a value set from code reaches the bound row
+''' at once.
+''' </summary>
+Friend Class TickCell
+    Inherits DataGridViewCheckBoxCell
+
+    Private Function Ticked(rowIndex As Integer) As Boolean
+        Dim v = GetValue(rowIndex)
+        Return If(TypeOf v Is Boolean, CBool(v), Convert.ToString(v) = Convert.ToString(TrueValue))
+    End Function
+
+    Protected Overrides Sub Paint(graphics As Graphics, clipBounds As Rectangle, cellBounds As Rectangle, rowIndex As Integer,
+                                  elementState As DataGridViewElementStates, value As Object, formattedValue As Object, errorText As String,
+                                  cellStyle As DataGridViewCellStyle, advancedBorderStyle As DataGridViewAdvancedBorderStyle, paintParts As DataGridViewPaintParts)
+        MyBase.Paint(graphics, clipBounds, cellBounds, rowIndex, elementState, value, formattedValue, errorText, cellStyle, advancedBorderStyle,
+                     paintParts And Not DataGridViewPaintParts.ContentForeground)
+        CheckBoxRenderer.DrawCheckBox(graphics, New Point(cellBounds.X + (cellBounds.Width - 13) \ 2, cellBounds.Y + (cellBounds.Height - 13) \ 2),
+                                      If(Ticked(rowIndex), VisualStyles.CheckBoxState.CheckedNormal, VisualStyles.CheckBoxState.UncheckedNormal))
+    End Sub
+
+    Protected Overrides Sub OnContentClick(e As DataGridViewCellEventArgs)
+        If Not [ReadOnly] Then Value = If(Ticked(e.RowIndex), FalseValue, TrueValue)
+    End Sub
+
+    Protected Overrides Function SetValue(rowIndex As Integer, value As Object) As Boolean
+        SetValue = MyBase.SetValue(rowIndex, value)
+        TryCast(DataGridView.Rows(rowIndex).DataBoundItem, DataRowView)?.EndEdit()
+    End Function
+End Class
+
+''' <summary>
+''' The combo box cell of NewComboBoxColumn. Mono shows a combo cell's raw value and stores the name picked; this one
+''' shows the name of the option its value stands for, and stores the value of the option picked.
+''' </summary>
+Friend Class OptionCell
+    Inherits DataGridViewComboBoxCell
+
+    Private Function Look(v As Object, fromMember As String, toMember As String) As Object
+        For Each r As DataRow In CType(DataSource, DataTable).Rows
+            If Convert.ToString(r(fromMember)) = Convert.ToString(v) Then Return r(toMember)
+        Next
+        Return Nothing
+    End Function
+
+    Protected Overrides Function GetFormattedValue(value As Object, rowIndex As Integer, ByRef cellStyle As DataGridViewCellStyle,
+                                                   valueTypeConverter As ComponentModel.TypeConverter, formattedValueTypeConverter As ComponentModel.TypeConverter,
+                                                   context As DataGridViewDataErrorContexts) As Object
+        Return If(Look(value, ValueMember, DisplayMember), MyBase.GetFormattedValue(value, rowIndex, cellStyle, valueTypeConverter, formattedValueTypeConverter, context))
+    End Function
+
+    Public Overrides Function ParseFormattedValue(formattedValue As Object, cellStyle As DataGridViewCellStyle,
+                                                  formattedValueTypeConverter As ComponentModel.TypeConverter, valueTypeConverter As ComponentModel.TypeConverter) As Object
+        Return If(Look(formattedValue, DisplayMember, ValueMember), DBNull.Value)
+    End Function
 End Class
 
 ''' <summary>Option texts (Option_Text) for lists and combo boxes.</summary>
@@ -68,9 +138,25 @@ Public Class DataGridViewEX
 
     Protected Overrides Function ProcessDialogKey(keyData As Keys) As Boolean
         If keyData = Keys.Enter AndAlso TypeOf EditingControl Is DataGridViewTextBoxEditingControl Then
+            If CurrentRow.IsNewRow AndAlso DataSource IsNot Nothing Then
+                ' The text was typed into the new line: it becomes a row of the data source here, as on Windows
+                ' at the first keystroke, and the text moves into that row's editor.
+                Dim col = CurrentCell.ColumnIndex, text = EditingControl.Text
+                CancelEdit()
+                Dim view = CType(CType(BindingContext(DataSource, DataMember), CurrencyManager).List, DataView)
+                view.Table.Rows.Add(view.Table.NewRow())
+                CurrentCell = Rows(NewRowIndex - 1).Cells(col)
+                BeginEdit(True)
+                EditingControl.Text = text
+            End If
             RaiseEvent EnterPress(EditingControl)
             Return True
         End If
         Return MyBase.ProcessDialogKey(keyData)
     End Function
+
+    ''' <summary>Mono adds rows to the data source when the new line is entered (two at a click, and after a rebind
+    ''' the new line is gone); here the new line stays the grid's own until Enter.</summary>
+    Protected Overrides Sub OnUserAddedRow(e As DataGridViewRowEventArgs)
+    End Sub
 End Class

@@ -16,6 +16,8 @@ namespace IxdaFen
         public static void Main()
         {
             Application.EnableVisualStyles();
+            // an exception that escapes an event handler is shown and the program goes on, as on Windows (Mono ends it)
+            Application.ThreadException += (s, e) => BzMsg.ShowMsg(e.Exception.Message);
             Configure();
             new AutoUpgrade().CheckVersion();
             MainForm main = new MainForm();
