@@ -34,6 +34,7 @@ Public NotInheritable Class BzDgv
         dgv.ColumnHeadersDefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
         For Each c As DataGridViewColumn In dgv.Columns
             c.HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
+            If Not c.Visible Then c.Width = c.MinimumWidth ' Mono counts hidden columns in the scroll width, hiding visible ones
         Next
         ' Every Bind clears the columns and calls this; under Mono a grid keeps its horizontal scroll then, and paints
         ' columns it no longer has, so the scroll goes back to the first column when the columns are cleared.

@@ -37,7 +37,6 @@ Public Class frmProductThing
         dt = ds.Tables.Item(0)
 
         With Dgv
-            If .RowCount > 0 Then .CurrentCell = .Rows(0).Cells(0) ' under Mono a current cell past the first column breaks the re-added columns
             .Columns.Clear()
 
             .MultiSelect = False

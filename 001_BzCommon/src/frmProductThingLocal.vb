@@ -87,7 +87,6 @@ Public Class frmProductThingLocal
 
         'DgvConfig
         With Dgv
-            If .RowCount > 0 Then .CurrentCell = .Rows(0).Cells(0) ' under Mono a current cell past the first column breaks the re-added columns
             .Columns.Clear()
             .MultiSelect = False
             .AutoGenerateColumns = False

@@ -22,7 +22,7 @@ Public Class frmProductThing_Detail_Add
         ' filled.
         Dim Dr As DataRow = BzSQL.GetDataTableBySQL(sqltext, SqlText2).Rows(0)
         ' Setting SelectedValue only works because BindCombox has already bound the list in Load.
-        ExecutType.SelectedValue = Dr("ExecutType")
+        ExecutType.SelectedValue = CInt(Dr("ExecutType"))
         ExecutDate.Value = Dr("ExecutDate")
         TaxTotal.Value = Dr("TaxTotal")
         TaxNumber.Text = Dr("TaxNumber")

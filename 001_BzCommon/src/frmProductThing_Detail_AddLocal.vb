@@ -19,7 +19,7 @@ Public Class frmProductThing_Detail_AddLocal
         ListP.Add(BzSQL.GetSqlParameter("DetailID", SqlDbType.Int, DetailID))
         ' Rows(0) throws if no row has this DetailID.
         Dim dr As DataRow = BzLocal.GetDataTableBySQL(sql, ListP).Rows(0)
-        ExecutType.SelectedValue = dr("ExecutType")
+        ExecutType.SelectedValue = CInt(dr("ExecutType"))
         ExecutDate.Value = dr("ExecutDate")
         TaxTotal.Value = dr("TaxTotal")
         TaxNumber.Text = dr("TaxNumber")

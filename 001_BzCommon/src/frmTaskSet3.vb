@@ -17,7 +17,6 @@ Public Class frmTaskSet3
         With Dgv
             ' Bind runs again after every dialog, so old columns must go first or each refresh
             ' would add a second set.
-            If .RowCount > 0 Then .CurrentCell = .Rows(0).Cells(0) ' under Mono a current cell past the first column breaks the re-added columns
             .Columns.Clear()
             .MultiSelect = False
             .AutoGenerateColumns = False

@@ -71,7 +71,9 @@ Public Class LossCheckTests
         l.Search.PerformClick()
         ClickCell(l.Dgv, 0, "FormNumber", dbl:=True)
         l.tlReverse.PerformClick()
-        l.DgvDetail.Rows(0).Cells("Reverse").Value = 1
+        ' The user ticks the line: the tick column, past the first columns, stays current while both grids are rebound.
+        ClickCell(l.DgvDetail, 0, "Reverse")
+        Raise(l.DgvDetail, "OnCellContentClick", New DataGridViewCellEventArgs(l.DgvDetail.Columns("Reverse").Index, 0))
         Dim msgs = TestDialogs.Answer(Sub() l.tlReverse2.PerformClick(), DialogResult.Yes)
         Assert.StartsWith("冲票成功", msgs(1))
         Assert.Equal(before - 6, Paid())

@@ -132,6 +132,7 @@ Public Class ProductThingTests
         ed.TaxTotal.Value = 90D
         TestDialogs.Answer(Sub() ed.Submit.PerformClick())
         Assert.Equal(count, BzSQL.GetDataScalar("Select count(*) from Product_Thing_Detail where FID=2"))
+        Assert.Equal(3, CInt(Scalar("Select ExecutType from Product_Thing_Detail where DetailID=" & detailID)))   ' its type kept
         Assert.Equal(90D, CDec(BzSQL.GetDataScalar("Select LastTaxTotal from Product_Thing where ID=2")))
         l.Close()
     End Sub

@@ -17,6 +17,8 @@ Public Class SaleLimitTests
     <Fact>
     Public Sub PopClients_Picker_ReturnsTheChosenClient_AndRefusesAStoppedOneWithShowStop()
         Dim r As DataRow = Nothing, listed As List(Of String) = Nothing
+        Dialog(Sub() r = BzPop.PopClients("200", BzPop.ClientTypes.Customer, True), Sub(f) Ctl(Of Button)(f, "btnSubmit").PerformClick())
+        Assert.Equal("2001", r("ClientCode"))   ' 确定 at once returns the highlighted first row
         Dim msgs = Dialog(Sub() r = BzPop.PopClients("200", BzPop.ClientTypes.Customer, True), Sub(f)
             Dim g = Ctl(Of DataGridView)(f, "Dgv")
             listed = Column(g, "ClientCode")
@@ -43,12 +45,14 @@ Public Class SaleLimitTests
         Dim f = SaleInfo("3001")
         Dim g = Ctl(Of DataGridView)(f, "Dgv")
         Assert.Equal({"3001"}, Column(g, "ClientCode"))
-        Assert.Equal(0, g.Rows(0).Cells("SettlementType").Value)
-        g.Rows(0).Cells("SettlementType").Value = 3
-        g.Rows(0).Cells("flg").Value = 1
+        Assert.Equal("未设置", g.Rows(0).Cells("SettlementType").FormattedValue)
+        g.CurrentCell = g.Rows(0).Cells("SettlementType")   ' 货到付款 picked from the cell's list
+        g.BeginEdit(True)
+        CType(g.EditingControl, ComboBox).Text = "货到付款"
+        g.EndEdit()
         Assert.Equal({"保存成功！"}, TestDialogs.Answer(Sub() Ctl(Of Button)(f, "Submit").PerformClick()))
         Assert.Equal(3L, CLng(SaleInformation.GetSettlementType(7)))
-        Assert.Equal(3, Ctl(Of DataGridView)(SaleInfo("3001"), "Dgv").Rows(0).Cells("SettlementType").Value)
+        Assert.Equal("货到付款", Ctl(Of DataGridView)(SaleInfo("3001"), "Dgv").Rows(0).Cells("SettlementType").FormattedValue)
     End Sub
 
     <Fact>
@@ -136,6 +140,12 @@ Public Class SaleLimitTests
         Assert.Equal({"A01", "A02", "B01"}, listed)
         Assert.Equal({"A02"}, differing)
         Assert.Equal({"板蓝根颗粒"}, From r As DataRow In f.retdt.Rows Select CStr(r("PName")))
+        f = New frmPopPutOnList
+        Dialog(Sub() f.ShowDialog(), Sub(d)
+            Ctl(Of CheckBox)(d, "AllCheck").Checked = True
+            Ctl(Of Button)(d, "confirm").PerformClick()
+        End Sub)
+        Assert.Equal(3, f.retdt.Rows.Count)   ' 全选 returns every track
     End Sub
 
     <Fact>

@@ -134,11 +134,12 @@ Public Class SalePlanTests
         Ctl(Of TabControl)(f, "TabSalePlan").SelectedIndex = 1
         Ctl(Of TextBox)(f, "PlanTitle").Text = "甘草片配创可贴送板蓝根"
         Dim m = Ctl(Of DataGridView)(f, "DgvMain"), g = Ctl(Of DataGridView)(f, "DgvGive")
-        OpenRows(m, 2) : OpenRows(g, 1)
+        ' Each code is typed into the grid's new line.
         EnterCell(m, 0, "PCode", "100007") : EnterCell(m, 0, "Quantity", "2")
         EnterCell(m, 1, "PCode", "100008") : EnterCell(m, 1, "Quantity", "1", enter:=False)
         EnterCell(g, 0, "PCode", "100003") : EnterCell(g, 0, "Quantity", "1", enter:=False)
         Assert.Equal({"复方甘草片", "创可贴"}, Column(m, "PName"))
+        Assert.Equal(2, CType(m.DataSource, DataTable).Rows.Count)
         Assert.Equal({"保存成功！"}, TestDialogs.Answer(Sub() Ctl(Of Button)(f, "SubmitCom").PerformClick()))
         Return CLng(Scalar("SELECT max(FID) FROM SalePlan WHERE PlanTitle='甘草片配创可贴送板蓝根'"))
     End Function

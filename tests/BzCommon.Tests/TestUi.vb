@@ -27,15 +27,6 @@ Public Module TestUi
         If enter Then Raise(g, "ProcessDialogKey", Keys.Enter) Else g.EndEdit()
     End Sub
 
-    ''' <summary>Opens n blank rows in a grid bound to a DataTable, as its new-row line would (Mono's new-row line
-    ''' adds stray rows when cells are set from code, so it is switched off).</summary>
-    Public Sub OpenRows(g As DataGridView, n As Integer)
-        g.AllowUserToAddRows = False
-        For i = 1 To n
-            CType(g.DataSource, DataTable).Rows.Add()
-        Next
-    End Sub
-
     ''' <summary>Clicks (or, with dbl, double-clicks) a cell with the mouse: makes it current and raises what the grid raises.</summary>
     Public Sub ClickCell(g As DataGridView, row As Integer, col As String, Optional dbl As Boolean = False)
         g.CurrentCell = g.Rows(row).Cells(col)
@@ -66,7 +57,13 @@ Public Module TestUi
     ''' <summary>TestDialogs.Answer whose dialog handler runs from the dialog's own message loop, so the
     ''' message boxes it causes are answered too.</summary>
     Public Function Dialog(act As Action, onDialog As Action(Of Form), Optional reply As DialogResult = DialogResult.OK) As List(Of String)
-        Return TestDialogs.Answer(act, reply, Sub(f) f.BeginInvoke(New MethodInvoker(Sub() onDialog(f))))
+        Return TestDialogs.Answer(act, reply, Sub(f) f.BeginInvoke(New MethodInvoker(Sub()
+                                                                                         Try
+                                                                                             onDialog(f)
+                                                                                         Catch
+                                                                                             f.Close()   ' so the test fails instead of hanging
+                                                                                         End Try
+                                                                                     End Sub)))
     End Function
 
     Public Function Scalar(sql As String) As Object

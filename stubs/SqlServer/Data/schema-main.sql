@@ -38,7 +38,7 @@ CREATE TABLE Products (PID INTEGER PRIMARY KEY AUTOINCREMENT, PCode nvarchar(20)
   MidUnitRate decimal(18,4) DEFAULT 1, PuRate decimal(18,4) DEFAULT 13,
   ParentID int DEFAULT 0, Status int NOT NULL DEFAULT 1);
 -- Level5Products: the product catalogue the sale plans use (same PIDs as Products); OldPCode5 '' or '√' (in an active plan).
-CREATE TABLE Level5Products (PID int PRIMARY KEY, PCode5 nvarchar(20) COLLATE NOCASE DEFAULT '',
+CREATE TABLE Level5Products (PID int PRIMARY KEY, PCode nvarchar(20) COLLATE NOCASE DEFAULT '', PCode5 nvarchar(20) COLLATE NOCASE DEFAULT '',
   PName nvarchar(100) COLLATE NOCASE DEFAULT '', PYName nvarchar(50) COLLATE NOCASE DEFAULT '',
   Model nvarchar(50) COLLATE NOCASE DEFAULT '', FromPlace nvarchar(100) COLLATE NOCASE DEFAULT '',
   BaseUnit nvarchar(10) COLLATE NOCASE DEFAULT '', UnitType nvarchar(20) COLLATE NOCASE DEFAULT '',

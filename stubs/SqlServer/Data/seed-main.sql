@@ -34,8 +34,8 @@ INSERT INTO Products (PID, PCode, PCode5, PName, PYName, Model, FromPlace, Short
  (5,'1005','100005','医用外科口罩','yywkkz','10只/包','稳健医疗用品股份有限公司','深圳','包','器械',50,13,3,1),
  (6,'1006','100006','维生素C片','wsscp','0.1g*100片','东北制药集团股份有限公司','沈阳','瓶','片剂',20,13,1,0);
 -- OldPCode5 '√' marks the products of the active plans below.
-INSERT INTO Level5Products (PID, PCode5, PName, PYName, Model, FromPlace, BaseUnit, UnitType, PuRate, Alias, RetailUnitRate, RetailUnit, NBYB_YBTypeID, OldPCode5, Status)
- SELECT PID, PCode5, PName, PYName, Model, FromPlace, BaseUnit, UnitType, PuRate, '国药准字H2026000' || PID, 1, BaseUnit, 1,
+INSERT INTO Level5Products (PID, PCode, PCode5, PName, PYName, Model, FromPlace, BaseUnit, UnitType, PuRate, Alias, RetailUnitRate, RetailUnit, NBYB_YBTypeID, OldPCode5, Status)
+ SELECT PID, PCode5, PCode5, PName, PYName, Model, FromPlace, BaseUnit, UnitType, PuRate, '国药准字H2026000' || PID, 1, BaseUnit, 1,
   CASE WHEN PID IN (2,4,5) THEN '√' ELSE '' END, Status FROM Products;
 INSERT INTO ProductPrices (pID, PriceTypeID, ProductPrice) VALUES (1,1,25.00),(2,1,32.50),(3,1,15.00),(4,1,12.80),(5,1,9.90),(6,1,8.00);
 INSERT INTO StoreProducts (StoreID, PID, LastPrice, LastInDate, LastPurClientID1) VALUES
@@ -97,8 +97,8 @@ INSERT INTO SalePlanDetail (FID, PID, SalePrice, SaleRebate, SaleOrder, Quantity
 INSERT INTO Products (PID, PCode, PCode5, PName, PYName, Model, FromPlace, ShortFromPlace, BaseUnit, UnitType, MidUnitRate, PuRate, ParentID, Status) VALUES
  (7,'1007','100007','复方甘草片','ffgcp','100片','北京双鹤药业股份有限公司','北京','瓶','片剂',10,13,1,1),
  (8,'1008','100008','创可贴','ckt','100片','云南白药集团股份有限公司','昆明','盒','器械',10,13,3,1);
-INSERT INTO Level5Products (PID, PCode5, PName, PYName, Model, FromPlace, BaseUnit, UnitType, PuRate, Alias, RetailUnitRate, RetailUnit, NBYB_YBTypeID, OldPCode5, Status)
- SELECT PID, PCode5, PName, PYName, Model, FromPlace, BaseUnit, UnitType, PuRate, '国药准字H2026000' || PID, 1, BaseUnit, 1, '', Status FROM Products WHERE PID IN (7,8);
+INSERT INTO Level5Products (PID, PCode, PCode5, PName, PYName, Model, FromPlace, BaseUnit, UnitType, PuRate, Alias, RetailUnitRate, RetailUnit, NBYB_YBTypeID, OldPCode5, Status)
+ SELECT PID, PCode5, PCode5, PName, PYName, Model, FromPlace, BaseUnit, UnitType, PuRate, '国药准字H2026000' || PID, 1, BaseUnit, 1, '', Status FROM Products WHERE PID IN (7,8);
 INSERT INTO SaleLimits (StoreID, PID, ClientID, TypeID, Note, UserID) VALUES (1,1,4,1,'商品限制销售',1),(1,3,5,2,'商品只限销售',1);
 -- Vending machines: track A02 holds 3 on sale against 4 shelved (count differs from Quantity).
 INSERT INTO VendingTrackStock (matname, tname, productName, name, serial, count, PID, PBID, Quantity) VALUES
