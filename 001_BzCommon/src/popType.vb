@@ -72,7 +72,7 @@ Public Class popType
 
         If dt.Rows.Count <> 0 Then
             ' The grid row index is used directly as the index into dt.Rows.
-            Ret = dt.Rows(If(Me.Dgv.CurrentRow, Me.Dgv.SelectedRows(0)).Index)
+            Ret = dt.Rows(Me.Dgv.CurrentRow.Index)
         End If
 
         Me.Close()
