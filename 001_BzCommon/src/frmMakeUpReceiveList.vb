@@ -279,8 +279,8 @@ Public Class frmMakeUpReceiveList
     ''' the confirm button; tlReverse2 does the writing.
     ''' </summary>
     Private Sub tlReverse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tlReverse.Click
-        tlReverse2.Visible = True
         BindDetail()
+        tlReverse2.Visible = True
         DgvDetail.Columns("Reverse").Visible = True
         DgvDetail.Columns("Reverse").ReadOnly = False
     End Sub

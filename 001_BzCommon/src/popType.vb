@@ -71,8 +71,7 @@ Public Class popType
     Public Sub RetrunVal()
 
         If dt.Rows.Count <> 0 Then
-            ' The grid row index is used directly as the index into dt.Rows.
-            Ret = dt.Rows(Me.Dgv.CurrentRow.Index)
+            Ret = CType(Me.Dgv.CurrentRow.DataBoundItem, DataRowView).Row
         End If
 
         Me.Close()

@@ -181,11 +181,14 @@ Public Class MakeUpTests
                       End Sub)
         Assert.Equal(l.C_FormNumber.Text & "|九州通医药集团|15.00|10.00|1004", viewed)
         l.tlReverse.PerformClick()
+        Assert.True(l.tlReverse2.Visible)
         l.DgvDetail.Rows(0).Cells("Reverse").Value = 1
         msgs = TestDialogs.Answer(Sub() l.tlReverse2.PerformClick(), DialogResult.Yes)
         Assert.StartsWith("冲票成功", msgs(1))
         Assert.Equal(0D, CDec(Scalar("select TaxPaidSum from MakeUp_Form where FID=" & fid)))
         Assert.Equal(-10D, CDec(Scalar("select TaxSum from MakeUp_Form where FormTypeID=111 and RelatedFID=" & l.DgvDetail.Tag)))
+        l.DgvDetail.Rows(0).Cells("Reverse").Value = 1
+        Assert.Equal("不能对同一笔数据进行重复冲票！", String.Join("|", TestDialogs.Answer(Sub() l.tlReverse2.PerformClick(), DialogResult.Yes)))
         l.Close()
     End Sub
 

@@ -60,8 +60,10 @@ Public Class TaskTests
         Dim entry = CType(main.MainMenuStrip.Items(0), ToolStripMenuItem).DropDownItems.Cast(Of ToolStripItem).First(Function(i) i.Text = "任务步骤")
         Dialog(Sub() entry.PerformClick(), Sub(d)
                                                Dim pop = DirectCast(d, popType)
-                                               pop.Ret = pop.dt.Select("TaskID=1")(0)
-                                               pop.Close()
+                                               ' Sorted by a header click, 确定 returns the row the grid shows.
+                                               pop.Dgv.Sort(pop.Dgv.Columns("TaskCode"), ComponentModel.ListSortDirection.Descending)
+                                               RowOf(pop.Dgv, "TaskCode", "T001")
+                                               pop.btnSubmit.PerformClick()
                                            End Sub)
         Dim s3 = DirectCast(Assert.Single(main.MdiChildren), frmTaskSet3)
         Assert.Equal(1L, s3.TaskID)
