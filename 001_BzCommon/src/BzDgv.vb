@@ -25,7 +25,7 @@ Public NotInheritable Class BzDgv
     End Function
 
     Public Shared Function NewButtonColumn(header As String, name As String, width As Integer, text As String) As DataGridViewButtonColumn
-        Return New DataGridViewButtonColumn With {.HeaderText = header, .Name = name, .Width = width, .Text = text,
+        Return New DataGridViewButtonColumn With {.CellTemplate = New PressCell, .HeaderText = header, .Name = name, .Width = width, .Text = text,
             .UseColumnTextForButtonValue = True}
     End Function
 
@@ -40,27 +40,44 @@ Public NotInheritable Class BzDgv
         ' columns it no longer has, so the scroll goes back to the first column when the columns are cleared.
         RemoveHandler dgv.Columns.CollectionChanged, AddressOf ColumnsChanged
         AddHandler dgv.Columns.CollectionChanged, AddressOf ColumnsChanged
+        Dim bar = CType(GetType(DataGridView).GetProperty("HorizontalScrollBar", Hidden).GetValue(dgv), ScrollBar)
+        RemoveHandler bar.Scroll, AddressOf Scrolled
+        AddHandler bar.Scroll, AddressOf Scrolled
+    End Sub
+
+    Private Const Hidden = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+
+    ''' <summary>Mono scrolls a grid by whole columns, starting at the column under the bar's offset, so at the end of
+    ''' the bar the last columns can stay out of view; there the grid scrolls on until they are all drawn.</summary>
+    Private Shared Sub Scrolled(sender As Object, e As ScrollEventArgs)
+        Dim bar = CType(sender, ScrollBar), dgv = CType(bar.Parent, DataGridView), first = GetType(DataGridView).GetField("first_col_index", Hidden)
+        If e.NewValue + bar.LargeChange <= bar.Maximum Then Return
+        Do While first.GetValue(dgv) + dgv.DisplayedColumnCount(False) < dgv.ColumnCount AndAlso first.GetValue(dgv) < dgv.ColumnCount - 1
+            first.SetValue(dgv, first.GetValue(dgv) + 1)
+        Loop
+        dgv.Invalidate()
     End Sub
 
     Private Shared Sub ColumnsChanged(sender As Object, e As ComponentModel.CollectionChangeEventArgs)
-        Const Hidden = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
         If CType(sender, DataGridViewColumnCollection).Count = 0 Then
-            GetType(DataGridView).GetField("first_col_index", Hidden)?.SetValue(
-                GetType(DataGridViewColumnCollection).GetProperty("DataGridView", Hidden).GetValue(sender), 0)
+            Dim dgv = GetType(DataGridViewColumnCollection).GetProperty("DataGridView", Hidden).GetValue(sender)
+            GetType(DataGridView).GetField("first_col_index", Hidden)?.SetValue(dgv, 0)
+            CType(GetType(DataGridView).GetProperty("HorizontalScrollBar", Hidden).GetValue(dgv), ScrollBar).Value = 0
         End If
     End Sub
 End Class
 
 ''' <summary>
-''' The check box cell of NewChekColumn. Mono ticks a cell only for a Boolean value and keeps a click in the cell's
-''' editor; this one is ticked when its value is TrueValue, and a click or a value set from code reaches the bound row
-''' at once.
+''' The check box cell of NewChekColumn. Mono ticks a cell only for a Boolean value, starts its edit unticked and tells
+''' no one of a click; this one is ticked when its value (or, in an edit that holds a click, the click) is TrueValue, and a
+''' click is an edit of the cell as on Windows: the grid's CurrentCellDirtyStateChanged is raised, so a screen that commits
+''' there gets CellValueChanged, and leaving the cell ends the edit with CellEndEdit. The value reaches the bound row at once.
 ''' </summary>
 Friend Class TickCell
     Inherits DataGridViewCheckBoxCell
 
     Private Function Ticked(rowIndex As Integer) As Boolean
-        Dim v = GetValue(rowIndex)
+        Dim v = If(IsInEditMode AndAlso EditingCellValueChanged, EditingCellFormattedValue, GetValue(rowIndex))
         Return If(TypeOf v Is Boolean, CBool(v), Convert.ToString(v) = Convert.ToString(TrueValue))
     End Function
 
@@ -73,14 +90,43 @@ Friend Class TickCell
                                       If(Ticked(rowIndex), VisualStyles.CheckBoxState.CheckedNormal, VisualStyles.CheckBoxState.UncheckedNormal))
     End Sub
 
-    Protected Overrides Sub OnContentClick(e As DataGridViewCellEventArgs)
-        If Not [ReadOnly] Then Value = If(Ticked(e.RowIndex), FalseValue, TrueValue)
+    Public Overrides Sub PrepareEditingCellForEdit(selectAll As Boolean)
+        EditingCellValueChanged = False
+        EditingCellFormattedValue = Ticked(RowIndex)
     End Sub
 
+    Protected Overrides Sub OnContentClick(e As DataGridViewCellEventArgs)
+        If [ReadOnly] OrElse e.RowIndex = DataGridView.NewRowIndex Then Return ' the new line has no row to tick
+        If Not IsInEditMode Then DataGridView.BeginEdit(False)
+        EditingCellFormattedValue = Not Ticked(e.RowIndex)
+        EditingCellValueChanged = True
+        DataGridView.InvalidateCell(Me)
+        Const Hidden = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        GetType(DataGridView).GetField("isCurrentCellDirty", Hidden).SetValue(DataGridView, True)
+        GetType(DataGridView).GetMethod("OnCurrentCellDirtyStateChanged", Hidden).Invoke(DataGridView, {EventArgs.Empty})
+        GetType(DataGridView).GetField("isCurrentCellDirty", Hidden).SetValue(DataGridView, False)
+    End Sub
+
+    Public Overrides Function ParseFormattedValue(formattedValue As Object, cellStyle As DataGridViewCellStyle,
+                                                  formattedValueTypeConverter As ComponentModel.TypeConverter, valueTypeConverter As ComponentModel.TypeConverter) As Object
+        Return If(CBool(formattedValue), TrueValue, FalseValue)
+    End Function
+
     Protected Overrides Function SetValue(rowIndex As Integer, value As Object) As Boolean
+        If DataGridView.ColumnCount = 0 Then Return False ' Mono ends an edit only after a rebind has cleared the columns
         SetValue = MyBase.SetValue(rowIndex, value)
         TryCast(DataGridView.Rows(rowIndex).DataBoundItem, DataRowView)?.EndEdit()
     End Function
+End Class
+
+''' <summary>The button cell of NewButtonColumn. Mono redraws a pressed button when it is left, also when the grid is
+''' rebound from its click and has no columns left to draw.</summary>
+Friend Class PressCell
+    Inherits DataGridViewButtonCell
+
+    Protected Overrides Sub OnLeave(rowIndex As Integer, throughMouseClick As Boolean)
+        If DataGridView.ColumnCount > 0 Then MyBase.OnLeave(rowIndex, throughMouseClick)
+    End Sub
 End Class
 
 ''' <summary>
@@ -102,6 +148,13 @@ Friend Class OptionCell
                                                    context As DataGridViewDataErrorContexts) As Object
         Return If(Look(value, ValueMember, DisplayMember), MyBase.GetFormattedValue(value, rowIndex, cellStyle, valueTypeConverter, formattedValueTypeConverter, context))
     End Function
+
+    ''' <summary>Mono's list keeps the option picked last in any row; it opens on this cell's own.</summary>
+    Public Overrides Sub InitializeEditingControl(rowIndex As Integer, initialFormattedValue As Object, dataGridViewCellStyle As DataGridViewCellStyle)
+        MyBase.InitializeEditingControl(rowIndex, initialFormattedValue, dataGridViewCellStyle)
+        Dim list = CType(DataGridView.EditingControl, ComboBox)
+        list.SelectedIndex = list.FindStringExact(Convert.ToString(initialFormattedValue))
+    End Sub
 
     Public Overrides Function ParseFormattedValue(formattedValue As Object, cellStyle As DataGridViewCellStyle,
                                                   formattedValueTypeConverter As ComponentModel.TypeConverter, valueTypeConverter As ComponentModel.TypeConverter) As Object
@@ -154,6 +207,14 @@ Public Class DataGridViewEX
             Return True
         End If
         Return MyBase.ProcessDialogKey(keyData)
+    End Function
+
+    ''' <summary>Mono moves the list's position to the new line, which the list takes as its last row, and the grid
+    ''' follows it there; the position is on the last row first, so the new line stays current.</summary>
+    Protected Overrides Function SetCurrentCellAddressCore(columnIndex As Integer, rowIndex As Integer, setAnchorCellAddress As Boolean,
+                                                           validateCurrentCell As Boolean, throughMouseClick As Boolean) As Boolean
+        If rowIndex > 0 AndAlso rowIndex = NewRowIndex AndAlso DataSource IsNot Nothing Then BindingContext(DataSource, DataMember).Position = rowIndex - 1
+        Return MyBase.SetCurrentCellAddressCore(columnIndex, rowIndex, setAnchorCellAddress, validateCurrentCell, throughMouseClick)
     End Function
 
     ''' <summary>Mono adds rows to the data source when the new line is entered (two at a click, and after a rebind

@@ -44,7 +44,7 @@ Public Class PopClients
         BzDgv.SetDgvHeadCenter(Dgv)
 
         If dt.Rows.Count > 0 Then
-            Dgv.Rows(0).Selected = True
+            Dgv.CurrentCell = Dgv.Rows(0).Cells("ClientCode") ' the first row is current, so the arrow keys move from it
         End If
         Dgv.Focus()
     End Sub

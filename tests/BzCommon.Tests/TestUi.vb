@@ -39,6 +39,17 @@ Public Module TestUi
         End If
     End Sub
 
+    ''' <summary>A real click on a cell: the grid's mouse down, up and click over the middle of the cell's content
+    ''' (scrolled into view first), then a repaint, as the user's mouse gives them.</summary>
+    Public Sub MouseCell(g As DataGridView, row As Integer, col As String)
+        Dim c = g.Columns(col).Index
+        If g.GetCellDisplayRectangle(c, row, False).IsEmpty Then g.FirstDisplayedScrollingColumnIndex = c
+        Dim r = g.GetCellDisplayRectangle(c, row, False), b = g(c, row).ContentBounds
+        Dim a As New MouseEventArgs(MouseButtons.Left, 1, r.X + If(b.IsEmpty, r.Width \ 2, b.X + b.Width \ 2), r.Y + If(b.IsEmpty, r.Height \ 2, b.Y + b.Height \ 2), 0)
+        Raise(g, "OnMouseDown", a) : Raise(g, "OnMouseUp", a) : Raise(g, "OnMouseClick", a)
+        g.Refresh()
+    End Sub
+
     Public Function Column(g As DataGridView, col As String) As List(Of String)
         Return (From r As DataGridViewRow In g.Rows Where Not r.IsNewRow Select CStr(r.Cells(col).FormattedValue)).ToList()
     End Function
