@@ -22,7 +22,11 @@ Public Class LossCheckTests
         Assert.Equal(4, CInt(r.Cells("RelatedID").Value))
         Assert.Equal(-36D, CDec(r.Cells("LossTotal").Value))
         Assert.Equal(36D - Paid(), CDec(r.Cells("TaxTotal").Value))
-        r.Cells("TaxTotal").Value = amount : r.Cells("flg").Value = 1
+        r.Cells("TaxTotal").Value = amount
+        ' Ticked, unticked and ticked again as the current cell; the total follows when the tick is left.
+        MouseCell(s.Dgv, 0, "flg") : MouseCell(s.Dgv, 0, "flg") : MouseCell(s.Dgv, 0, "flg")
+        MouseCell(s.Dgv, 0, "SubNote")
+        Assert.Equal(Format(amount, "0.00"), s.lblTaxSum.Text)
         Dim msgs = TestDialogs.Answer(Sub() s.btnSubmit.PerformClick())
         s.Close()
         Assert.StartsWith("报损勾兑成功，单据编号为：", msgs.Single())
@@ -71,9 +75,9 @@ Public Class LossCheckTests
         l.Search.PerformClick()
         ClickCell(l.Dgv, 0, "FormNumber", dbl:=True)
         l.tlReverse.PerformClick()
-        ' The user ticks the line: the tick column, past the first columns, stays current while both grids are rebound.
-        ClickCell(l.DgvDetail, 0, "Reverse")
-        Raise(l.DgvDetail, "OnCellContentClick", New DataGridViewCellEventArgs(l.DgvDetail.Columns("Reverse").Index, 0))
+        ' The user ticks the line, unticks and ticks it again: the tick, past the first columns, is still in edit
+        ' while both grids are rebound.
+        MouseCell(l.DgvDetail, 0, "Reverse") : MouseCell(l.DgvDetail, 0, "Reverse") : MouseCell(l.DgvDetail, 0, "Reverse")
         Dim msgs = TestDialogs.Answer(Sub() l.tlReverse2.PerformClick(), DialogResult.Yes)
         Assert.StartsWith("冲票成功", msgs(1))
         Assert.Equal(before - 6, Paid())

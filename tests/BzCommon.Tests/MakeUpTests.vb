@@ -155,7 +155,9 @@ Public Class MakeUpTests
         s.Bind()
         Dim r = Rows(s.Dgv).Single(Function(x) CInt(x.Cells("FID").Value) = fid)
         Assert.Equal(15D, CDec(r.Cells("TaxTotal").Value))
-        r.Cells("TaxTotal").Value = 10 : r.Cells("flg").Value = 1
+        r.Cells("TaxTotal").Value = 10
+        MouseCell(s.Dgv, r.Index, "flg") : MouseCell(s.Dgv, r.Index, "SubNote")
+        Assert.Equal("10.00", s.lblTaxSum.Text)   ' the tick's CellEndEdit counts it
         Dim msgs = TestDialogs.Answer(Sub() s.btnSubmit.PerformClick())
         s.Close()
         Assert.StartsWith("补差收款成功！单据编号", msgs.Single())

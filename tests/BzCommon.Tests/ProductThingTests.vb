@@ -63,7 +63,7 @@ Public Class ProductThingTests
         l.BTSearch.PerformClick()
         Dim count = l.Dgv.Rows.Count, opened As String = ""
         text &= "改"
-        TestDialogs.Answer(Sub() ClickCell(l.Dgv, RowOf(l.Dgv, "Things", text.TrimEnd("改"c)).Index, "btn"),
+        TestDialogs.Answer(Sub() MouseCell(l.Dgv, RowOf(l.Dgv, "Things", text.TrimEnd("改"c)).Index, "btn"),
             onDialog:=Sub(d)
                           Dim e = DirectCast(d, frmThingInsert)
                           opened = e.PCode.Text & "|" & e.ClientName.Text & "|" & e.WarnCycle.Text

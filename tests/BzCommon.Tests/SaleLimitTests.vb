@@ -19,6 +19,11 @@ Public Class SaleLimitTests
         Dim r As DataRow = Nothing, listed As List(Of String) = Nothing
         Dialog(Sub() r = BzPop.PopClients("200", BzPop.ClientTypes.Customer, True), Sub(f) Ctl(Of Button)(f, "btnSubmit").PerformClick())
         Assert.Equal("2001", r("ClientCode"))   ' 确定 at once returns the highlighted first row
+        Dialog(Sub() r = BzPop.PopClients("200", BzPop.ClientTypes.Customer, True), Sub(f)
+            Raise(Ctl(Of DataGridView)(f, "Dgv"), "ProcessDownKey", Keys.Down)   ' the arrow key moves from the first row
+            Ctl(Of Button)(f, "btnSubmit").PerformClick()
+        End Sub)
+        Assert.Equal("2002", r("ClientCode"))
         Dim msgs = Dialog(Sub() r = BzPop.PopClients("200", BzPop.ClientTypes.Customer, True), Sub(f)
             Dim g = Ctl(Of DataGridView)(f, "Dgv")
             listed = Column(g, "ClientCode")
@@ -65,6 +70,11 @@ Public Class SaleLimitTests
         Ctl(Of Button)(f, "AllSet").PerformClick()  ' 2001 (月结) is the first ticked row with a type
         Assert.Equal({"保存成功！"}, TestDialogs.Answer(Sub() Ctl(Of Button)(f, "Submit").PerformClick()))
         Assert.Equal({2L, 2L, 2L}, From id In {4, 5, 6} Select CLng(SaleInformation.GetSettlementType(id)))
+        ' 货到付款 picked in the first row's list; the last row's list still opens on its own 月结.
+        g.CurrentCell = g.Rows(0).Cells("SettlementType") : g.BeginEdit(True)
+        CType(g.EditingControl, ComboBox).SelectedIndex = 3 : g.EndEdit()
+        g.CurrentCell = g.Rows(2).Cells("SettlementType") : g.BeginEdit(True)
+        Assert.Equal("月结", CType(g.EditingControl, ComboBox).Text)
     End Sub
 
     Private Shared Function Limits(model As Integer) As frmSalesPCLimit
@@ -98,6 +108,8 @@ Public Class SaleLimitTests
         Assert.Equal({"2001"}, Column(c, "ClientCode"))
         ClickCell(c, 0, "ClientName")  ' the products linked to 2001: seed product 1001 and 1004
         Assert.Equal({"1001", "1004"}, Column(p, "PCode"))
+        EnterCell(p, p.NewRowIndex, "PCode", "1003")  ' a click on the new line after the first row, and a code typed there
+        Assert.Equal({"1001", "1004", "1003"}, Column(p, "PCode"))
     End Sub
 
     <Fact>

@@ -19,9 +19,9 @@ Public Module TestUi
         target.GetType().GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {arg.GetType()}, Nothing).Invoke(target, {arg})
     End Sub
 
-    ''' <summary>Types text into a cell of a DataGridViewEX and presses Enter there (or, without enter, just ends the edit).</summary>
+    ''' <summary>Clicks a cell of a DataGridViewEX, types text into it and presses Enter there (or, without enter, just ends the edit).</summary>
     Public Sub EnterCell(g As DataGridView, row As Integer, col As String, text As String, Optional enter As Boolean = True)
-        g.CurrentCell = g.Rows(row).Cells(col)
+        MouseCell(g, row, col)
         g.BeginEdit(True)
         g.EditingControl.Text = text
         If enter Then Raise(g, "ProcessDialogKey", Keys.Enter) Else g.EndEdit()
@@ -43,7 +43,7 @@ Public Module TestUi
     ''' (scrolled into view first), then a repaint, as the user's mouse gives them.</summary>
     Public Sub MouseCell(g As DataGridView, row As Integer, col As String)
         Dim c = g.Columns(col).Index
-        If g.GetCellDisplayRectangle(c, row, False).IsEmpty Then g.FirstDisplayedScrollingColumnIndex = c
+        If g.GetCellDisplayRectangle(c, row, False).IsEmpty Then g.CurrentCell = g(c, row) ' scrolled to by the user
         Dim r = g.GetCellDisplayRectangle(c, row, False), b = g(c, row).ContentBounds
         Dim a As New MouseEventArgs(MouseButtons.Left, 1, r.X + If(b.IsEmpty, r.Width \ 2, b.X + b.Width \ 2), r.Y + If(b.IsEmpty, r.Height \ 2, b.Y + b.Height \ 2), 0)
         Raise(g, "OnMouseDown", a) : Raise(g, "OnMouseUp", a) : Raise(g, "OnMouseClick", a)
