@@ -5,7 +5,7 @@
 Public NotInheritable Class BzDgv
     Public Shared Function NewTextColumn(header As String, name As String, width As Integer, isReadOnly As Boolean, format As String,
                                          visible As Boolean, sortable As Boolean, frozen As Boolean) As DataGridViewTextBoxColumn
-        Dim c As New DataGridViewTextBoxColumn With {.HeaderText = header, .Name = name, .DataPropertyName = name, .Width = width,
+        Dim c As New DataGridViewTextBoxColumn With {.CellTemplate = New TextCell, .HeaderText = header, .Name = name, .DataPropertyName = name, .Width = width,
             .ReadOnly = isReadOnly, .Visible = visible, .Frozen = frozen,
             .SortMode = If(sortable, DataGridViewColumnSortMode.Automatic, DataGridViewColumnSortMode.NotSortable)}
         c.DefaultCellStyle.Format = format
@@ -116,6 +116,16 @@ Friend Class TickCell
         If DataGridView.ColumnCount = 0 Then Return False ' Mono ends an edit only after a rebind has cleared the columns
         SetValue = MyBase.SetValue(rowIndex, value)
         TryCast(DataGridView.Rows(rowIndex).DataBoundItem, DataRowView)?.EndEdit()
+    End Function
+End Class
+
+''' <summary>The text cell of NewTextColumn. Mono ends an edit of it only after a rebind has cleared the grid's
+''' columns, when its value has nowhere to go.</summary>
+Friend Class TextCell
+    Inherits DataGridViewTextBoxCell
+
+    Protected Overrides Function SetValue(rowIndex As Integer, value As Object) As Boolean
+        Return DataGridView.ColumnCount > 0 AndAlso MyBase.SetValue(rowIndex, value)
     End Function
 End Class
 

@@ -71,7 +71,8 @@ Public Class MakeUpTests
         ClickCell(l.Dgv, 0, "FormNumber", dbl:=True)
         Assert.Equal("感冒灵颗粒|医用外科口罩", String.Join("|", Column(l.DgvDetail, "PName")))
         l.tlReverse.PerformClick()
-        l.DgvDetail.Rows(0).Cells("Reverse").Value = 1
+        ' The line is ticked and its 金额 is left in edit while the toolbar's 冲票确认 rebinds the grid.
+        MouseCell(l.DgvDetail, 0, "Reverse") : MouseCell(l.DgvDetail, 0, "TaxTotal") : MouseCell(l.DgvDetail, 0, "TaxTotal")
         Dim msgs = TestDialogs.Answer(Sub() l.tlReverse2.PerformClick(), DialogResult.Yes)
         Assert.Equal("确定要冲票？", msgs(0))
         Assert.StartsWith("冲票成功", msgs(1))
