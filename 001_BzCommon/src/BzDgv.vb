@@ -45,7 +45,7 @@ Public NotInheritable Class BzDgv
         AddHandler bar.Scroll, AddressOf Scrolled
     End Sub
 
-    Private Const Hidden = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+    Friend Const Hidden = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
 
     ''' <summary>Mono scrolls a grid by whole columns, starting at the column under the bar's offset, so at the end of
     ''' the bar the last columns can stay out of view; there the grid scrolls on until they are all drawn.</summary>
@@ -101,10 +101,9 @@ Friend Class TickCell
         EditingCellFormattedValue = Not Ticked(e.RowIndex)
         EditingCellValueChanged = True
         DataGridView.InvalidateCell(Me)
-        Const Hidden = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
-        GetType(DataGridView).GetField("isCurrentCellDirty", Hidden).SetValue(DataGridView, True)
-        GetType(DataGridView).GetMethod("OnCurrentCellDirtyStateChanged", Hidden).Invoke(DataGridView, {EventArgs.Empty})
-        GetType(DataGridView).GetField("isCurrentCellDirty", Hidden).SetValue(DataGridView, False)
+        GetType(DataGridView).GetField("isCurrentCellDirty", BzDgv.Hidden).SetValue(DataGridView, True)
+        GetType(DataGridView).GetMethod("OnCurrentCellDirtyStateChanged", BzDgv.Hidden).Invoke(DataGridView, {EventArgs.Empty})
+        GetType(DataGridView).GetField("isCurrentCellDirty", BzDgv.Hidden).SetValue(DataGridView, False)
     End Sub
 
     Public Overrides Function ParseFormattedValue(formattedValue As Object, cellStyle As DataGridViewCellStyle,
