@@ -169,8 +169,9 @@ Public Class SaleLimitTests
         Dim f As New popTypes With {.dt = dt, .OpName = "类型"}
         Dialog(Sub() f.ShowDialog(), Sub(d)
             Dim g = Ctl(Of DataGridView)(d, "Dgv")
-            g.Rows(0).Cells("flg").Value = 1
-            g.Rows(2).Cells("flg").Value = 1
+            MouseCell(g, 0, "flg")
+            MouseCell(g, 2, "flg") : MouseCell(g, 2, "flg") : MouseCell(g, 2, "flg")   ' three clicks on one box
+            Ctl(Of Button)(d, "btnSubmit").Focus()   ' the click on 确定 leaves the grid
             Ctl(Of Button)(d, "btnSubmit").PerformClick()
         End Sub)
         Assert.Equal("3,7", f.IDs)
