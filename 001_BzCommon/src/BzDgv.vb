@@ -40,20 +40,25 @@ Public NotInheritable Class BzDgv
         ' columns it no longer has, so the scroll goes back to the first column when the columns are cleared.
         RemoveHandler dgv.Columns.CollectionChanged, AddressOf ColumnsChanged
         AddHandler dgv.Columns.CollectionChanged, AddressOf ColumnsChanged
-        Dim bar = CType(GetType(DataGridView).GetProperty("HorizontalScrollBar", Hidden).GetValue(dgv), ScrollBar)
+        Dim bar = HorizontalBar(dgv)
         RemoveHandler bar.Scroll, AddressOf Scrolled
         AddHandler bar.Scroll, AddressOf Scrolled
     End Sub
 
     Friend Const Hidden = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+    Private Shared ReadOnly FirstColumn As Reflection.FieldInfo = GetType(DataGridView).GetField("first_col_index", Hidden)
+
+    Private Shared Function HorizontalBar(dgv As Object) As ScrollBar
+        Return CType(GetType(DataGridView).GetProperty("HorizontalScrollBar", Hidden).GetValue(dgv), ScrollBar)
+    End Function
 
     ''' <summary>Mono scrolls a grid by whole columns, starting at the column under the bar's offset, so at the end of
     ''' the bar the last columns can stay out of view; there the grid scrolls on until they are all drawn.</summary>
     Private Shared Sub Scrolled(sender As Object, e As ScrollEventArgs)
-        Dim bar = CType(sender, ScrollBar), dgv = CType(bar.Parent, DataGridView), first = GetType(DataGridView).GetField("first_col_index", Hidden)
+        Dim bar = CType(sender, ScrollBar), dgv = CType(bar.Parent, DataGridView)
         If e.NewValue + bar.LargeChange <= bar.Maximum Then Return
-        Do While first.GetValue(dgv) + dgv.DisplayedColumnCount(False) < dgv.ColumnCount AndAlso first.GetValue(dgv) < dgv.ColumnCount - 1
-            first.SetValue(dgv, first.GetValue(dgv) + 1)
+        Do While FirstColumn.GetValue(dgv) + dgv.DisplayedColumnCount(False) < dgv.ColumnCount AndAlso FirstColumn.GetValue(dgv) < dgv.ColumnCount - 1
+            FirstColumn.SetValue(dgv, FirstColumn.GetValue(dgv) + 1)
         Loop
         dgv.Invalidate()
     End Sub
@@ -61,8 +66,8 @@ Public NotInheritable Class BzDgv
     Private Shared Sub ColumnsChanged(sender As Object, e As ComponentModel.CollectionChangeEventArgs)
         If CType(sender, DataGridViewColumnCollection).Count = 0 Then
             Dim dgv = GetType(DataGridViewColumnCollection).GetProperty("DataGridView", Hidden).GetValue(sender)
-            GetType(DataGridView).GetField("first_col_index", Hidden)?.SetValue(dgv, 0)
-            CType(GetType(DataGridView).GetProperty("HorizontalScrollBar", Hidden).GetValue(dgv), ScrollBar).Value = 0
+            FirstColumn.SetValue(dgv, 0)
+            HorizontalBar(dgv).Value = 0
         End If
     End Sub
 End Class
@@ -101,9 +106,10 @@ Friend Class TickCell
         EditingCellFormattedValue = Not Ticked(e.RowIndex)
         EditingCellValueChanged = True
         DataGridView.InvalidateCell(Me)
-        GetType(DataGridView).GetField("isCurrentCellDirty", BzDgv.Hidden).SetValue(DataGridView, True)
+        Dim dirty = GetType(DataGridView).GetField("isCurrentCellDirty", BzDgv.Hidden)
+        dirty.SetValue(DataGridView, True)
         GetType(DataGridView).GetMethod("OnCurrentCellDirtyStateChanged", BzDgv.Hidden).Invoke(DataGridView, {EventArgs.Empty})
-        GetType(DataGridView).GetField("isCurrentCellDirty", BzDgv.Hidden).SetValue(DataGridView, False)
+        dirty.SetValue(DataGridView, False)
     End Sub
 
     Public Overrides Function ParseFormattedValue(formattedValue As Object, cellStyle As DataGridViewCellStyle,
