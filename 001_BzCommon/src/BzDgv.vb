@@ -232,6 +232,26 @@ Public Class DataGridViewEX
         Return MyBase.SetCurrentCellAddressCore(columnIndex, rowIndex, setAnchorCellAddress, validateCurrentCell, throughMouseClick)
     End Function
 
+    Protected Overrides Function CreateRowsInstance() As DataGridViewRowCollection
+        Return New ListRows(Me)
+    End Function
+
+    ''' <summary>Mono's RemoveAt takes a bound row from the grid alone, and the grid and its list then disagree; here the
+    ''' row goes from the list, which takes it from the grid, as on Windows.</summary>
+    Private Class ListRows
+        Inherits DataGridViewRowCollection
+
+        Public Sub New(dgv As DataGridView)
+            MyBase.New(dgv)
+        End Sub
+
+        Public Overrides Sub Remove(row As DataGridViewRow)
+            If DataGridView.DataSource Is Nothing OrElse row.IsNewRow Then MyBase.Remove(row) : Return
+            If DataGridView.CurrentCellAddress.Y = row.Index Then DataGridView.CancelEdit() ' an edit goes with its row
+            DataGridView.BindingContext(DataGridView.DataSource, DataGridView.DataMember).RemoveAt(row.Index)
+        End Sub
+    End Class
+
     ''' <summary>Mono adds rows to the data source when the new line is entered (two at a click, and after a rebind
     ''' the new line is gone); here the new line stays the grid's own until Enter.</summary>
     Protected Overrides Sub OnUserAddedRow(e As DataGridViewRowEventArgs)

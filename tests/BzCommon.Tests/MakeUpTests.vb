@@ -62,6 +62,26 @@ Public Class MakeUpTests
     End Sub
 
     <Fact>
+    Public Sub UnknownCodeTypedOnTheNewLineIsDroppedAndTheNextCodeBecomesLine2()
+        Dim f As New frmMakeupSet With {.MdiParent = Host}
+        f.Show()
+        f.ClientName.Text = "九州通医药集团" : f.ClientName.Tag = 3
+        EnterCell(f.Dgv, 0, "PCode", "1002") : EnterCell(f.Dgv, 0, "Quantity", "20") : EnterCell(f.Dgv, 0, "TaxPrice", "0.8")
+        Assert.Equal({"没有符合条件的商品。"}, TestDialogs.Answer(Sub() EnterCell(f.Dgv, 1, "PCode", "9999")))
+        Dim t As DataTable = CType(f.Dgv.DataSource, DataView).Table
+        Assert.Equal({"布洛芬缓释胶囊"}, Column(f.Dgv, "PName"))
+        Assert.Equal(1, t.Rows.Count)
+        Assert.Equal(f.Dgv.NewRowIndex, f.Dgv.CurrentCell.RowIndex)
+        EnterCell(f.Dgv, 1, "PCode", "1004")
+        EnterCell(f.Dgv, 1, "Quantity", "5") : EnterCell(f.Dgv, 1, "TaxPrice", "0.5")
+        Assert.Equal({"布洛芬缓释胶囊", "感冒灵颗粒"}, Column(f.Dgv, "PName"))
+        Assert.Equal(2, t.Rows.Count)
+        Dim msgs = TestDialogs.Answer(Sub() f.btnSubmit.PerformClick())
+        f.Close()
+        Assert.Equal("2,4", CStr(Scalar("select group_concat(PID) from (select PID from MakeUp_Detail where FID=(select FID from MakeUp_Form where FormNumber=" & msgs.Single().Substring(12) & ") order by DetailID)")))
+    End Sub
+
+    <Fact>
     Public Sub ReversalWritesTheNegativeDocumentAndMarksTheLines()
         Dim fid = NewDoc({4, 10, 1.5}, {5, 4, 0.5})
         Dim l As New frmMakeupList With {.MdiParent = Host}
