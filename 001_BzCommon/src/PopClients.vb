@@ -51,7 +51,7 @@ Public Class PopClients
 
     Public Sub RetrunVal()
         If dt.Rows.Count <> 0 Then
-            Ret = CType(If(Dgv.CurrentRow, Dgv.SelectedRows(0)).DataBoundItem, DataRowView).Row
+            Ret = CType(Dgv.CurrentRow.DataBoundItem, DataRowView).Row
             ' A stopped client (Status 0) is refused while ShowStop is set, and the form stays open.
             If ShowStop AndAlso Ret("Status") = 0 Then
                 ShowMsg("客户已停售。")

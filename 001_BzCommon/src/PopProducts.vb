@@ -183,7 +183,7 @@ Public Class PopProducts
             ' Looks the row up in dt by the current grid row's PID, so the returned DataRow does
             ' not depend on the view's filter. PID is joined into the expression unquoted, so it
             ' must be numeric; the first match is taken.
-            Ret = dt.Select("PID=" & If(Dgv.CurrentRow, Dgv.SelectedRows(0)).Cells("PID").Value)(0)
+            Ret = dt.Select("PID=" & Dgv.CurrentRow.Cells("PID").Value)(0)
             ' `And` evaluates both sides, so dt needs a Status column even when bStop is False. A
             ' Status of 0 blocks the return only while bStop is set.
             If Ret("Status") = 0 And bStop Then
@@ -191,7 +191,7 @@ Public Class PopProducts
                 ' Ret is cleared and the form stays open, so a caller never receives a disabled
                 ' product.
                 Ret = Nothing
-                If If(Dgv.CurrentRow, Dgv.SelectedRows(0)).Index <> 0 Then
+                If Dgv.CurrentRow.Index <> 0 Then
                     ' Moves the selection up one row. On the first row there is nothing above, so
                     ' the form just stays open.
                     SendKeys.Send("{UP}")
