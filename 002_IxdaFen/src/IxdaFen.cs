@@ -54,7 +54,7 @@ namespace IxdaFen
 			{
 				BzHardware.GetLocalIp();
 				httpobj = new HttpListener();
-				string text = $"http://+:{FrameConfig.ServicePort}/";
+				string text = $"http://127.0.0.1:{FrameConfig.ServicePort}/";
 				httpobj.Prefixes.Add(text);
 				httpobj.Start();
 				httpobj.BeginGetContext(Result, null);
@@ -70,7 +70,18 @@ namespace IxdaFen
 				HttpListenerContext httpListenerContext = httpobj.EndGetContext(ar);
 				HttpListenerRequest request = httpListenerContext.Request;
 				HttpListenerResponse response = httpListenerContext.Response;
-				httpListenerContext.Response.AppendHeader("Access-Control-Allow-Origin", "*");
+				// only this machine's pages may call the service and read its answer
+				string origin = request.Headers["Origin"];
+				if (origin != null && !(Uri.TryCreate(origin, UriKind.Absolute, out Uri from) && from.IsLoopback))
+				{
+					response.StatusCode = 403;
+					response.Close();
+					return;
+				}
+				if (origin != null)
+				{
+					httpListenerContext.Response.AppendHeader("Access-Control-Allow-Origin", origin);
+				}
 				httpListenerContext.Response.AppendHeader("Access-Control-Allow-Headers", "Origin, X-Requested-With, Content-Type, Accept");
 				httpListenerContext.Response.AppendHeader("Access-Control-Allow-Method", "GET, POST, PUT, DELETE, OPTIONS");
 				httpListenerContext.Response.ContentType = "text/plain;charset=UTF-8";
@@ -260,6 +271,7 @@ namespace IxdaFen.SystemConfig
 					Directory.SetCurrentDirectory(Application.StartupPath);
 					process.Start();
 					Application.Exit();
+					return;
 				}
 				if (versionVo.WebVersion.Id != 0)
 				{

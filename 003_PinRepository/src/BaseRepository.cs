@@ -639,9 +639,11 @@ namespace Pin.Repository
                 {
                     try
                     {
-                        // The flag is set before act so that repository calls made inside act see
-                        // the transaction already open.
+                        // The flag and the transaction's command are set before act so that
+                        // repository calls made inside act see the transaction already open.
                         DbContext.IsBeginTransaction = true;
+                        DbContext.command = DbContext.Database.Connection.CreateCommand();
+                        DbContext.command.Transaction = dc.UnderlyingTransaction;
                         act();
                         dc.Commit();
                         DbContext.IsBeginTransaction = false;
@@ -777,19 +779,25 @@ namespace Pin.Repository
                 {
                     connection.Open();
                 }
-                using (DbCommand command = connection.CreateCommand())
+                try
                 {
-                    command.CommandText = sql;
-                    command.CommandType = System.Data.CommandType.Text;
-                    if (parameters.Length > 0)
+                    using (DbCommand command = connection.CreateCommand())
                     {
-                        command.Parameters.AddRange(ChangeParameter(db, parameters).ToArray());
+                        command.CommandText = sql;
+                        command.CommandType = System.Data.CommandType.Text;
+                        if (parameters.Length > 0)
+                        {
+                            command.Parameters.AddRange(ChangeParameter(db, parameters).ToArray());
+                        }
+                        flag = command.ExecuteNonQuery();
                     }
-                    flag = command.ExecuteNonQuery();
                 }
-                // The connection is closed after each call outside a transaction, even when it was
-                // already open on entry.
-                connection.Close();
+                finally
+                {
+                    // The connection is closed after each call outside a transaction, even when it was
+                    // already open on entry.
+                    connection.Close();
+                }
                 return flag;
             }
         }
@@ -808,26 +816,32 @@ namespace Pin.Repository
             }
             else
             {
-                // The task is started inside the using block and awaited only after the command is
-                // disposed and the connection closed.
-                Task<int> answer;
+                // The query is awaited inside the using block, before the command is disposed and
+                // the connection closed.
+                int answer;
                 DbConnection connection = db.Database.Connection;
                 if (connection.State != System.Data.ConnectionState.Open)
                 {
                     connection.Open();
                 }
-                using (DbCommand command = connection.CreateCommand())
+                try
                 {
-                    command.CommandText = sql;
-                    command.CommandType = System.Data.CommandType.Text;
-                    if (parameters.Length > 0)
+                    using (DbCommand command = connection.CreateCommand())
                     {
-                        command.Parameters.AddRange(ChangeParameter(db, parameters).ToArray());
+                        command.CommandText = sql;
+                        command.CommandType = System.Data.CommandType.Text;
+                        if (parameters.Length > 0)
+                        {
+                            command.Parameters.AddRange(ChangeParameter(db, parameters).ToArray());
+                        }
+                        answer = await command.ExecuteNonQueryAsync();
                     }
-                    answer = command.ExecuteNonQueryAsync();
                 }
-                connection.Close();
-                return await answer;
+                finally
+                {
+                    connection.Close();
+                }
+                return answer;
             }
         }
         public static object ExecuteScalar(this BzDbContext db, string sql, params DBCoreParameter[] parameters)
@@ -851,17 +865,23 @@ namespace Pin.Repository
                 {
                     connection.Open();
                 }
-                using (DbCommand command = connection.CreateCommand())
+                try
                 {
-                    command.CommandText = sql;
-                    command.CommandType = System.Data.CommandType.Text;
-                    if (parameters.Length > 0)
+                    using (DbCommand command = connection.CreateCommand())
                     {
-                        command.Parameters.AddRange(ChangeParameter(db, parameters).ToArray());
+                        command.CommandText = sql;
+                        command.CommandType = System.Data.CommandType.Text;
+                        if (parameters.Length > 0)
+                        {
+                            command.Parameters.AddRange(ChangeParameter(db, parameters).ToArray());
+                        }
+                        flag = command.ExecuteScalar();
                     }
-                    flag = command.ExecuteScalar();
                 }
-                connection.Close();
+                finally
+                {
+                    connection.Close();
+                }
                 return flag;
             }
         }
@@ -894,20 +914,26 @@ namespace Pin.Repository
                 {
                     connection.Open();
                 }
-                using (DbCommand command = connection.CreateCommand())
+                try
                 {
-                    command.CommandText = sql;
-                    command.CommandType = System.Data.CommandType.Text;
-                    if (strParameter.Length > 0)
+                    using (DbCommand command = connection.CreateCommand())
                     {
-                        command.Parameters.AddRange(ChangeParameter(db, strParameter).ToArray());
+                        command.CommandText = sql;
+                        command.CommandType = System.Data.CommandType.Text;
+                        if (strParameter.Length > 0)
+                        {
+                            command.Parameters.AddRange(ChangeParameter(db, strParameter).ToArray());
+                        }
+                        DbDataAdapter adapter = factory.CreateDataAdapter();
+                        adapter.SelectCommand = command;
+                        adapter.Fill(dt);
+                        adapter.Dispose();
                     }
-                    DbDataAdapter adapter = factory.CreateDataAdapter();
-                    adapter.SelectCommand = command;
-                    adapter.Fill(dt);
-                    adapter.Dispose();
                 }
-                connection.Close();
+                finally
+                {
+                    connection.Close();
+                }
                 return dt;
             }
         }
@@ -941,21 +967,27 @@ namespace Pin.Repository
                 {
                     connection.Open();
                 }
-                using (DbCommand command = connection.CreateCommand())
+                try
                 {
-                    command.CommandText = sql;
-                    command.CommandType = System.Data.CommandType.Text;
-                    if (strParameter.Length > 0)
+                    using (DbCommand command = connection.CreateCommand())
                     {
-                        command.Parameters.AddRange(ChangeParameter(db, strParameter).ToArray());
-                    }
-                    DbDataAdapter adapter = factory.CreateDataAdapter();
-                    adapter.SelectCommand = command;
-                    adapter.Fill(dt);
-                    adapter.Dispose();
+                        command.CommandText = sql;
+                        command.CommandType = System.Data.CommandType.Text;
+                        if (strParameter.Length > 0)
+                        {
+                            command.Parameters.AddRange(ChangeParameter(db, strParameter).ToArray());
+                        }
+                        DbDataAdapter adapter = factory.CreateDataAdapter();
+                        adapter.SelectCommand = command;
+                        adapter.Fill(dt);
+                        adapter.Dispose();
 
+                    }
                 }
-                connection.Close();
+                finally
+                {
+                    connection.Close();
+                }
                 return dt;
             }
         }

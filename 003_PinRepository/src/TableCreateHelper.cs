@@ -132,7 +132,7 @@ namespace Pin.Repository
                         }
                         else if (DBType == DataBaseType.MySQL)
                         {
-                            sb.Append(" comment '" + field.Describe + "'");
+                            sb.Append(" comment '" + field.Describe.Replace("'", "''") + "'");
                         }
 
 
@@ -257,8 +257,8 @@ namespace Pin.Repository
             {
                 TableCol col = new TableCol();
                 col.ColName = dr["name"].ToString();                
-                string dbtype = dr["type"].ToString();//类型
-                // Types are matched case-sensitively by substring; any other type leaves
+                string dbtype = dr["type"].ToString().ToLower();//类型
+                // Types are matched by substring without regard to case; any other type leaves
                 // ParameterType and Length at their defaults.
                 if (dbtype.Contains("integer"))
                 {
@@ -268,10 +268,11 @@ namespace Pin.Repository
                 {
                     col.ParameterType = DBCoreDataType.NVarChar;
                     // Reads the length from a declared type such as "text(100)", giving 100. A
-                    // bare "text" with no parentheses makes Substring throw.
+                    // bare "text" with no parentheses keeps the default length.
                     var p1 = dbtype.IndexOf("(");//text的长度
                     var p2 = dbtype.IndexOf(")") - p1;
-                    col.Length = Convert.ToInt32(dbtype.Substring(p1 + 1, p2 - 1));
+                    if (p1 >= 0)
+                        col.Length = Convert.ToInt32(dbtype.Substring(p1 + 1, p2 - 1));
                 }
                 // A pk value of 1 marks the first primary key column. Identity is never read back
                 // and is always false.
@@ -332,7 +333,7 @@ namespace Pin.Repository
                         }
                         if (DBType == DataBaseType.MySQL)
                         {
-                            sb.Append(" comment '" + field.Describe + "'");
+                            sb.Append(" comment '" + field.Describe.Replace("'", "''") + "'");
                         }
                     }
                     else

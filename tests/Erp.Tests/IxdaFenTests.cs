@@ -43,10 +43,11 @@ public class BzHttpServiceTests : IDisposable
         FrameConfig.ServicePort = 0;
     }
 
-    JObject Send(string verb, string query, string body = null)
+    JObject Send(string verb, string query, string body = null, string origin = null)
     {
         var req = (HttpWebRequest)WebRequest.Create($"http://127.0.0.1:{port}/{query}");
         req.Method = verb;
+        if (origin != null) req.Headers["Origin"] = origin;
         if (body != null)
             using (var s = req.GetRequestStream()) { var b = Encoding.UTF8.GetBytes(body); s.Write(b, 0, b.Length); }
         using (var resp = req.GetResponse())
@@ -62,7 +63,15 @@ public class BzHttpServiceTests : IDisposable
         Assert.Equal("frmSalePlanList", (string)j["Data"]["Method"]);
         Assert.Equal("{\"a\":\"中文\"}", (string)j["Data"]["Body"]);
         Assert.Equal("", (string)j["ErrorMessage"]);
-        Assert.Contains(log, m => m.EndsWith($"http://+:{port}/"));
+        Assert.Contains(log, m => m.EndsWith($"http://127.0.0.1:{port}/"));
+    }
+
+    [Fact]
+    public void APageOfThisMachineIsAnsweredAndOneOfAnotherSiteIsRefused()
+    {
+        Assert.Equal(0, (int)Send("POST", "?method=x", "{}", "http://localhost:8080")["Status"]);
+        var ex = Assert.Throws<WebException>(() => Send("POST", "?method=x", "{}", "http://example.com"));
+        Assert.Equal(HttpStatusCode.Forbidden, ((HttpWebResponse)ex.Response).StatusCode);
     }
 
     [Fact]
@@ -144,10 +153,18 @@ public class AutoUpgradeTests : IDisposable
         Assert.Equal("1.0.0.0", typeof(AutoUpgrade).Assembly.GetName().Version.ToString());
         ServerVersion("1.0.0.0");
         CheckVersion();
-        ServerVersion("1.0.0.1");
+        // a web package offered with the newer version is left to the upgrader
+        string pkg = Path.Combine(tmp, "pkg");
+        Directory.CreateDirectory(pkg);
+        File.WriteAllText(Path.Combine(pkg, "remove.log"), "*");
+        new FastZip { Password = "<zip-password>" }.CreateZip(Path.Combine(tmp, "web5.zip"), pkg, true, null);
+        Upload("web5.zip", Path.Combine(tmp, "web5.zip"));
+        ServerVersion("1.0.0.1", 5);
         CheckVersion();
         for (int i = 0; i < 100 && !(File.Exists(P("HFUpgrade.log")) && File.ReadAllLines(P("HFUpgrade.log")).Length > 0); i++) Thread.Sleep(100);
         Assert.Equal(new[] { $"IxdaFen.exe IxdaFen_1.0.0.1.zip {Web}files/" }, File.ReadAllLines(P("HFUpgrade.log")));
+        Assert.True(File.Exists(P("page/index.html")));
+        Assert.Equal(0, (int)JObject.Parse(File.ReadAllText(P("WebConfig.json")))["AppWebId"]);
     }
 
     [Theory]

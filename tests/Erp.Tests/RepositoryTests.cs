@@ -154,9 +154,10 @@ namespace Erp.Tests
         public void SaveCommitsAndRollsBackWhenTheActionThrows()
         {
             string name = Guid.NewGuid().ToString("N");
-            Assert.True(repo.Save(() => { repo.Add(new RepoItem { Name = name }); repo.SaveChanges(); }));
-            Assert.Throws<HtmlException>(() => repo.Save(() => { repo.Add(new RepoItem { Name = name + "x" }); repo.SaveChanges(); throw new InvalidOperationException("stop"); }));
-            Assert.Equal(new[] { name }, repo.Query(x => x.Name.StartsWith(name)).Select(x => x.Name).ToArray());
+            string insert = "insert into RepoItems(Name) values(@n)";
+            Assert.True(repo.Save(() => { repo.Add(new RepoItem { Name = name }); repo.SaveChanges(); repo.ExecuteSql(insert, P("n", name + "s")); }));
+            Assert.Throws<HtmlException>(() => repo.Save(() => { repo.Add(new RepoItem { Name = name + "x" }); repo.SaveChanges(); repo.ExecuteSql(insert, P("n", name + "y")); throw new InvalidOperationException("stop"); }));
+            Assert.Equal(new[] { name, name + "s" }, repo.Query(x => x.Name.StartsWith(name)).Select(x => x.Name).OrderBy(x => x).ToArray());
         }
 
         [SkippableFact]

@@ -35,5 +35,15 @@ namespace Erp.Tests
             TableCreateHelper<Shelf>.Create(DataBaseType.SQLite, cs);
             Assert.Equal(new[] { "Id", "Name" }, Columns(cs));
         }
+
+        [Fact]
+        public void ExistingColumnsAreReadWithTheirTypeAndLengthInAnyCase()
+        {
+            string cs = NewDb();
+            BzSQLite.ExecuteSql("create table Shelf(Id integer, Name text(20), Note text)", cs);
+            TableCreateHelper<Shelf>.Create(DataBaseType.SQLite, cs);
+            var cols = TableCreateHelper<Shelf>.GetTableCols(DataBaseType.SQLite, cs);
+            Assert.Equal("Id Int 0|Name NVarChar 20|Note NVarChar 0", string.Join("|", cols.Select(c => c.ColName + " " + c.ParameterType + " " + c.Length)));
+        }
     }
 }

@@ -127,7 +127,7 @@ namespace Pin.WinForm.DB
                         else if (DBType == DataBaseType.SQLite)
                             sb.Append("");
                         else if (DBType == DataBaseType.MySQL)
-                            sb.Append(" comment '" + atr.Describe + "'");
+                            sb.Append(" comment '" + atr.Describe.Replace("'", "''") + "'");
                     }
                     // Every column and index clause ends in a comma; the last one is trimmed after
                     // the loop.
@@ -271,9 +271,9 @@ namespace Pin.WinForm.DB
             {
                 TableCol C = new TableCol();
                 C.ColName = dr["name"].ToString();//字段名称
-                string coltype = dr["type"].ToString();//字段类型
-                // Contains is case-sensitive, so an upper-case "INTEGER" or "TEXT" written by
-                // CreateTable matches neither branch and the type stays unset.
+                string coltype = dr["type"].ToString().ToLower();//字段类型
+                // Lowered first, so the upper-case "INTEGER" or "TEXT" written by CreateTable
+                // matches too.
                 if (coltype.Contains("integer"))//名字的类型包含integer就把它当作int
                 {
                     C.ParameterType = DBCoreDataType.Int;
@@ -282,12 +282,12 @@ namespace Pin.WinForm.DB
                 else if (coltype.Contains("text"))//名字的类型包含短文本
                 {
                     C.ParameterType = DBCoreDataType.NVarChar;
-                    // For a type such as "text(20)", s is 4 and n is 4, so Substring yields
-                    // "(20)", which Convert.ToInt32 cannot parse; a type without parentheses gives
-                    // s = -1.
+                    // For a type such as "text(20)", s is 4 and n is 3, so Substring(5, 2) yields
+                    // "20"; a type without parentheses (s = -1) keeps the default length.
                     int s = coltype.IndexOf("(");
                     int n = coltype.IndexOf(")") - s;
-                    C.Length = Convert.ToInt32(coltype.Substring(s, n));
+                    if (s >= 0)
+                        C.Length = Convert.ToInt32(coltype.Substring(s + 1, n - 1));
                 }
 
                 // pk is the 1-based position in the primary key, so only the first key column of a
@@ -346,7 +346,7 @@ namespace Pin.WinForm.DB
                         // empty; no key, identity or index clauses are added here.
                         if (DBType == DataBaseType.MySQL)
                         {
-                            sb.Append(" comment '" + atr.Describe + "'");
+                            sb.Append(" comment '" + atr.Describe.Replace("'", "''") + "'");
                         }
                     }
                     else
