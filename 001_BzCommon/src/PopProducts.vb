@@ -178,8 +178,9 @@ Public Class PopProducts
         Dgv.Focus()
     End Sub
     Public Sub RetrunVal()
-        ' With an empty table the form closes with Ret still Nothing.
-        If dt.Rows.Count <> 0 Then
+        ' With no current row (an empty table, or every row hidden by the non-zero filter) the
+        ' form closes with Ret still Nothing.
+        If Dgv.CurrentRow IsNot Nothing Then
             ' Looks the row up in dt by the current grid row's PID, so the returned DataRow does
             ' not depend on the view's filter. PID is joined into the expression unquoted, so it
             ' must be numeric; the first match is taken.

@@ -122,6 +122,7 @@ Public Class frmProductThing
             fm.ID = Dgv.CurrentRow.Cells.Item("ID").Value
             fm.StartPosition = FormStartPosition.CenterScreen
             fm.ShowDialog()
+            fm.Dispose()
             ' Reloads after the dialog closes so edits show in the grid.
             Call Bind()
         End If
@@ -132,6 +133,7 @@ Public Class frmProductThing
         fm.ID = 0
         fm.StartPosition = FormStartPosition.CenterScreen
         fm.ShowDialog()
+        fm.Dispose()
         Call Bind()
     End Sub
 
@@ -154,6 +156,7 @@ Public Class frmProductThing
         fm.ID = Dgv.CurrentRow.Cells.Item("ID").Value
         fm.StartPosition = FormStartPosition.CenterScreen
         fm.ShowDialog()
+        fm.Dispose()
     End Sub
 
     Private Sub Dgv_CellMouseClick(sender As Object, e As DataGridViewCellMouseEventArgs) Handles Dgv.CellMouseClick
@@ -164,6 +167,7 @@ Public Class frmProductThing
             fm.ID = Dgv.CurrentRow.Cells.Item("ID").Value
             fm.StartPosition = FormStartPosition.CenterScreen
             fm.ShowDialog()
+            fm.Dispose()
         End If
     End Sub
 End Class

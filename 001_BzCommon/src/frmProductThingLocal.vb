@@ -34,6 +34,16 @@ Public Class frmProductThingLocal
         dt.Columns.Add("Model")
         dt.Columns.Add("FromPlace")
         dt.Columns.Add("LastExecutName")
+        ' The local rows hold product ids only, so the product box is matched in the main database
+        ' (code, name or initials, as the main list matches it) and the list keeps those products.
+        If Me.PName.Text.Trim <> "" Then
+            Dim Found = BzSQL.GetDataTableByProcedure("Product_Get2", {New SqlClient.SqlParameter("@PCode", Me.PName.Text.Trim), New SqlClient.SqlParameter("@FromPlace", "")})
+            Dim FoundPIDs As String = "0"
+            For Each r As DataRow In Found.Rows
+                FoundPIDs = FoundPIDs & "," & r("PID")
+            Next
+            dt.DefaultView.RowFilter = "PID IN (" & FoundPIDs & ")"
+        End If
 
         '取出商品信息
         If dt.Rows.Count Then

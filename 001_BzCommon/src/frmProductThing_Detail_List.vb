@@ -79,6 +79,7 @@ Public Class frmProductThing_Detail_List
             frm.ID = CLng(Dgv.CurrentRow.Cells("FID").Value)
             frm.StartPosition = FormStartPosition.CenterScreen
             frm.ShowDialog()
+            frm.Dispose()
         End If
     End Sub
 End Class

@@ -37,15 +37,16 @@ Public Class frmProductThing_Detail_ListLocal
             Dim dv = ds.Tables(0).DefaultView
             For i As Integer = 0 To dt.Rows.Count - 1
                 ' Each row replaces the filter, and the first matching lookup row supplies the
-                ' name.
+                ' name; a creator missing from the lookup leaves the name empty.
                 dv.RowFilter = "UserID=" & dt.Rows(i).Item("CreatorID")
-                dt.Rows(i).Item("UserName") = dv.Item(0).Item("UserName")
+                If dv.Count <> 0 Then dt.Rows(i).Item("UserName") = dv.Item(0).Item("UserName")
             Next
 
             dv = ds.Tables(1).DefaultView
             For i As Integer = 0 To dt.Rows.Count - 1
                 dv.RowFilter = "OpValue=" & dt.Rows(i).Item("ExecutType")
-                dt.Rows(i).Item("ExecutTypeName") = dv.Item(0).Item("OpName")
+                ' A type without option text leaves the type name empty.
+                If dv.Count <> 0 Then dt.Rows(i).Item("ExecutTypeName") = dv.Item(0).Item("OpName")
             Next
         End If
 
@@ -114,6 +115,7 @@ Public Class frmProductThing_Detail_ListLocal
                     .StartPosition = FormStartPosition.CenterScreen
                 }
                 f.ShowDialog()
+                f.Dispose()
             End If
         End If
     End Sub

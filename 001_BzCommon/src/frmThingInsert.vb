@@ -52,7 +52,8 @@ Public Class frmThingInsert
     End Sub
 
     Private Sub PName_KeyDown(sender As Object, e As KeyEventArgs) Handles PName.KeyDown
-        If e.KeyCode = Keys.Enter Then
+        ' A read-only box (an opened note) keeps its product.
+        If e.KeyCode = Keys.Enter AndAlso Not PName.ReadOnly Then
             If PName.Text.Trim <> "" Then
                 Dim row As DataRow = BzPop.PopProducts(PName.Text, -1, False, False, False, False)
                 If row Is Nothing Then
@@ -119,7 +120,8 @@ Public Class frmThingInsert
                 .Parameters.Add("@ClientID", SqlDbType.Int).Value = ClientName.Tag
                 .Parameters.Add("@UserID", SqlDbType.Int).Value = UserID
                 .Parameters.Add("@ExpiryDate", SqlDbType.DateTime).Value = ExpiryDate.Value
-                .Parameters.Add("@WarnCycle", SqlDbType.TinyInt).Value = WarnCycle.SelectedIndex
+                ' No cycle chosen (-1) is stored as 0, the list's blank entry.
+                .Parameters.Add("@WarnCycle", SqlDbType.TinyInt).Value = Math.Max(WarnCycle.SelectedIndex, 0)
 
                 .ExecuteNonQuery()
             End With

@@ -31,4 +31,24 @@ Public Class BzCommonTests
         Assert.Null(r)
         Assert.Empty(shown)
     End Sub
+
+    <Fact>
+    Public Sub PopProducts_SubmitWithEveryRowHiddenByTheNonZeroFilter_ReturnsNothing()
+        ' Warehouse 2 holds no stock, so the non-zero filter leaves the picker's grid empty.
+        Dim r As DataRow = Nothing, rows As Integer = -1, err As Exception = Nothing
+        TestDialogs.Answer(Sub() r = BzPop.PopProducts("100", 2, True),
+            onDialog:=Sub(d)
+                          Dim p = DirectCast(d, PopProducts)
+                          rows = p.Dgv.Rows.Count
+                          Try
+                              p.btnSubmit.PerformClick()
+                          Catch ex As Exception
+                              err = ex
+                              p.Close()
+                          End Try
+                      End Sub)
+        Assert.Equal(0, rows)
+        Assert.Null(err)
+        Assert.Null(r)
+    End Sub
 End Class

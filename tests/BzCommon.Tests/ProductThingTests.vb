@@ -113,16 +113,15 @@ Public Class ProductThingTests
         Assert.Equal("管理员", r.Cells("LastExecutName").Value)
         Assert.Equal(Today, r.Cells("LastExecutDate").Value)
 
-        Dim listed As DataGridViewRow = Nothing, detailID As Long
+        Dim listed As String() = Nothing, detailID As Long   ' read while the list is open: it is disposed when closed
         TestDialogs.Answer(Sub() ClickCell(l.Dgv, r.Index, "LastTaxTotal"),
             onDialog:=Sub(d)
-                          listed = RowOf(DirectCast(d, frmProductThing_Detail_List).Dgv, "Note", note)
+                          Dim row = RowOf(DirectCast(d, frmProductThing_Detail_List).Dgv, "Note", note)
+                          listed = {CStr(row.Cells("ExecutType").Value), CStr(row.Cells("TaxNumber").Value), CStr(row.Cells("UserName").Value)}
+                          detailID = CLng(row.Cells("DetailID").Value)
                           d.Close()
                       End Sub)
-        Assert.Equal("收款", listed.Cells("ExecutType").Value)
-        Assert.Equal("FP88", listed.Cells("TaxNumber").Value)
-        Assert.Equal("管理员", listed.Cells("UserName").Value)
-        detailID = CLng(listed.Cells("DetailID").Value)
+        Assert.Equal({"收款", "FP88", "管理员"}, listed)
 
         ' Editing the record changes it in place and the note follows it.
         Dim count = BzSQL.GetDataScalar("Select count(*) from Product_Thing_Detail where FID=2")
@@ -200,5 +199,33 @@ Public Class ProductThingTests
         Assert.Equal({"删除成功！"}, TestDialogs.Answer(Sub() l.设置失效ToolStripMenuItem.PerformClick()))
         Assert.Null(RowOf(l.Dgv, "Things", text2))
         Assert.Equal(Today, BzLocal.GetDataTable("Select UpdateDate from Product_Thing where ID=" & id2).Rows(0)(0))
+    End Sub
+
+    <Fact>
+    Public Sub LocalList_ShowsOnlyTheNotesOfTheProductsTheProductBoxMatches()
+        Dim l As New frmProductThingLocal
+        l.Show()
+        For Each t In {"1002", "布洛芬", "blf"}   ' code, name and initials of seed local note 1's product
+            l.PName.Text = t
+            l.BTSearch.PerformClick()
+            Assert.NotNull(RowOf(l.Dgv, "ID", "1"))
+        Next
+        l.PName.Text = "1001"
+        l.BTSearch.PerformClick()
+        Assert.Null(RowOf(l.Dgv, "ID", "1"))
+        Assert.All(Column(l.Dgv, "PCode"), Sub(c) Assert.Equal("1001", c))
+        l.Close()
+    End Sub
+
+    <Fact>
+    Public Sub NoteSavedWithoutAReminderCycle_IsStoredWithTheBlankCycle()
+        Dim text = Unique("无周期")
+        Dim f As New frmThingInsert
+        f.Show()
+        f.PName.Text = "1002"
+        Raise(f.PName, "OnKeyDown", New KeyEventArgs(Keys.Enter))
+        f.Things.Text = text
+        Assert.Equal({"保存成功！"}, TestDialogs.Answer(Sub() f.SubMit.PerformClick()))
+        Assert.Equal(0, CInt(Scalar("Select WarnCycle from Product_Thing where Things='" & text & "'")))
     End Sub
 End Class
