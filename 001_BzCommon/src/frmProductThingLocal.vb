@@ -78,10 +78,13 @@ Public Class frmProductThingLocal
             Dim dv As DataView = SubDs.Tables(0).DefaultView
             For i = 0 To dt.Rows.Count - 1
                 dv.RowFilter = "PID=" & dt.Rows(i)("PID")
-                dt.Rows(i)("PCode") = dv(0)("PCode")
-                dt.Rows(i)("PName") = dv(0)("PName")
-                dt.Rows(i)("Model") = dv(0)("Model")
-                dt.Rows(i)("FromPlace") = dv(0)("FromPlace")
+                ' A product missing from the lookup leaves its columns empty.
+                If dv.Count <> 0 Then
+                    dt.Rows(i)("PCode") = dv(0)("PCode")
+                    dt.Rows(i)("PName") = dv(0)("PName")
+                    dt.Rows(i)("Model") = dv(0)("Model")
+                    dt.Rows(i)("FromPlace") = dv(0)("FromPlace")
+                End If
             Next
             If LastExecutIDs.Length Then
                 dv.RowFilter = ""
@@ -89,7 +92,7 @@ Public Class frmProductThingLocal
                 For i = 0 To dt.Rows.Count - 1
                     If Not IsDBNull(dt.Rows(i)("LastExecutID")) Then
                         dv.RowFilter = "UserID=" & dt.Rows(i)("LastExecutID")
-                        dt.Rows(i)("LastExecutName") = dv(0)("UserName")
+                        If dv.Count <> 0 Then dt.Rows(i)("LastExecutName") = dv(0)("UserName")
                     End If
                 Next
             End If
@@ -174,6 +177,7 @@ Public Class frmProductThingLocal
             fm.ID = Dgv.CurrentRow.Cells("ID").Value
             fm.StartPosition = FormStartPosition.CenterScreen
             fm.ShowDialog()
+            fm.Dispose()
             Bind()
         End If
     End Sub
@@ -183,6 +187,7 @@ Public Class frmProductThingLocal
         fm.ID = 0
         fm.StartPosition = FormStartPosition.CenterScreen
         fm.ShowDialog()
+        fm.Dispose()
         Bind()
     End Sub
 
@@ -209,6 +214,7 @@ Public Class frmProductThingLocal
         fm.ID = Dgv.CurrentRow.Cells("ID").Value
         fm.StartPosition = FormStartPosition.CenterScreen
         fm.ShowDialog()
+        fm.Dispose()
     End Sub
 
     Private Sub Dgv_CellMouseClick(sender As Object, e As DataGridViewCellMouseEventArgs) Handles Dgv.CellMouseClick
@@ -218,6 +224,7 @@ Public Class frmProductThingLocal
             fm.ID = Dgv.CurrentRow.Cells("ID").Value
             fm.StartPosition = FormStartPosition.CenterScreen
             fm.ShowDialog()
+            fm.Dispose()
         End If
     End Sub
 End Class

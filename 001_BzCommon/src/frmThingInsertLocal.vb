@@ -98,7 +98,8 @@ Public Class frmThingInsertLocal
     End Sub
 
     Private Sub PName_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles PName.KeyDown
-        If e.KeyCode = Keys.Enter Then
+        ' A read-only box (an opened note) keeps its product.
+        If e.KeyCode = Keys.Enter AndAlso Not PName.ReadOnly Then
             If PName.Text.Trim() <> "" Then
                 Dim dr = BzPop.PopProducts(PName.Text, -1, False, False, False, False)
                 If dr Is Nothing Then
@@ -169,7 +170,8 @@ Public Class frmThingInsertLocal
                 .Parameters.Add("@UserID", SqlDbType.Int).Value = Module1.UserID
                 '本地
                 .Parameters.Add("@ExpiryDate", SqlDbType.DateTime).Value = ExpiryDate.Value
-                .Parameters.Add("@WarnCycle", SqlDbType.TinyInt).Value = WarnCycle.SelectedIndex
+                ' No cycle chosen (-1) is stored as 0, the list's blank entry.
+                .Parameters.Add("@WarnCycle", SqlDbType.TinyInt).Value = Math.Max(WarnCycle.SelectedIndex, 0)
                 .ExecuteNonQuery()
             End With
             transFlag.Commit()

@@ -227,5 +227,12 @@ Public Class ProductThingTests
         f.Things.Text = text
         Assert.Equal({"保存成功！"}, TestDialogs.Answer(Sub() f.SubMit.PerformClick()))
         Assert.Equal(0, CInt(Scalar("Select WarnCycle from Product_Thing where Things='" & text & "'")))
+        Dim n As New frmThingInsertLocal   ' and its local twin
+        n.Show()
+        n.PName.Text = "1002"
+        Raise(n.PName, "OnKeyDown", New KeyEventArgs(Keys.Enter))
+        n.Things.Text = text
+        Assert.Equal({"保存成功！"}, TestDialogs.Answer(Sub() n.SubMit.PerformClick()))
+        Assert.Equal(0, CInt(BzLocal.GetDataTable("Select WarnCycle from Product_Thing where Things='" & text & "'").Rows(0)(0)))
     End Sub
 End Class
