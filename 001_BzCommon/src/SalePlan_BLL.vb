@@ -65,10 +65,11 @@ Public Class SalePlan_BLL
                             fPlanDt.ShowDialog()
                             If fPlanDt.IsConfirm Then  '如果选择了执行计划，标记UsePlan标识，同时生成一个saleDT的副本供外部所用
                                 UsePlan = True
-                                OldSaledt = Saledt
+                                OldSaledt = Saledt.Copy()
                             Else
-                                Saledt = OldSaledt  '如果用户选择了不执行方案，则恢复到原始的数据表
+                                Saledt = OldSaledt.Copy()  '如果用户选择了不执行方案，则恢复到原始的数据表
                             End If
+                            fPlanDt.Dispose()
 
                         End If
                     Next
@@ -120,6 +121,7 @@ Public Class SalePlan_BLL
     '优惠药品的ID
     Private Sub ContrastPlan_2(ByVal dv As DataView, ByVal FID As Long, ByVal PID As Long)
         Dim MeetAll As Boolean = False
+        Dim MetPIDs As String = ""  '满足条件的商品，全部满足时才标记为已检查
         ' Here SalePrice works as a flag: 1 marks purchase conditions and 0 marks gift rows.
         dv.RowFilter = "SalePrice=1 and FID=" & FID
         '需要市区满足赠送药品数量的所有数量
@@ -135,7 +137,7 @@ Public Class SalePlan_BLL
                 End If
             End If
             If PQuantity >= dv(k)("Quantity") Then
-                PIDs &= dv(k)("PID") & "," '标记已经检查过的商品
+                MetPIDs &= dv(k)("PID") & ","
                 MeetAll = True
             Else
                 ' One unmet condition leaves MeetAll False, so no gift is added. With no condition
@@ -145,6 +147,7 @@ Public Class SalePlan_BLL
         Next
         '需要满足赠送药品的购买数量
         If MeetAll Then '全部满足赠送条件
+            PIDs &= MetPIDs '标记已经检查过的商品
             dv.RowFilter = "SalePrice=0 and FID=" & FID   '目的：撑出需要增加赠品的数量，就是dv.Count值
             For J As Integer = 0 To dv.Count - 1
                 AddSale(dv(J)("PID"), dv(J)("Quantity"), FID)

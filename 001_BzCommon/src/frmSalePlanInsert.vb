@@ -248,7 +248,7 @@ Public Class frmSalePlanInsert
         Catch ex As Exception
             ' A failure discards the header, the flag and all detail rows together. The form stays
             ' open with the entered data so the user can try again.
-            trans.Rollback()
+            If trans IsNot Nothing Then trans.Rollback()
             ShowErr(ex.Message)
             Exit Sub
         Finally
@@ -256,7 +256,7 @@ Public Class frmSalePlanInsert
             ' connection is closed after each attempt.
             conn.Close()
             myCmd.Dispose()
-            trans.Dispose()
+            If trans IsNot Nothing Then trans.Dispose()
         End Try
         ShowMsg("保存成功！")
         Me.Close()
@@ -446,6 +446,10 @@ Public Class frmSalePlanInsert
         If dtgive.Rows.Count = 0 Then
             Msg = Msg & "赠送品种不能为空"
         End If
+        ' A code the lookup did not find stays on its line without a PID.
+        If dtmain.Select("PID is null").Length + dtgive.Select("PID is null").Length > 0 Then
+            Msg = Msg & "存在无效的商品编码"
+        End If
         Return Msg
     End Function
     Public Sub Insert2()
@@ -520,13 +524,13 @@ Public Class frmSalePlanInsert
             End With
             trans.Commit()
         Catch ex As Exception
-            trans.Rollback()
+            If trans IsNot Nothing Then trans.Rollback()
             ShowErr(ex.Message)
             Exit Sub
         Finally
             conn.Close()
             myCmd.Dispose()
-            trans.Dispose()
+            If trans IsNot Nothing Then trans.Dispose()
         End Try
         ShowMsg("保存成功！")
         Me.Close()

@@ -199,6 +199,7 @@ FROM    dbo.SalePlanDetail sd
     End Sub
 
     Private Sub DeletePlan_Click(sender As Object, e As EventArgs) Handles DeletePlan.Click
+        If CLng(DgvDetail.Tag) = 0 Then Exit Sub  ' no plan opened, or it was just deleted
         If ShowAsk("是否确认删除方案" & PlanName & "？") Then
             ' The plan is marked Status 99 rather than removed, and Bind lists only Status 0, so
             ' it drops out of the list.
@@ -221,6 +222,7 @@ FROM    dbo.SalePlanDetail sd
         frm.FID = DgvDetail.Tag
         ' ShowDialog blocks, so Bind reloads the list only after the dialog closes.
         frm.ShowDialog()
+        frm.Dispose()
         Bind()
 
     End Sub

@@ -126,6 +126,33 @@ Public Class SalePlanTests
         Assert.Equal("1x3@25.00/0;2x1@32.50/0", Rows(bll.Saledt))
     End Sub
 
+    <Fact>
+    Public Sub CheckPlan_UndoesADeclinedPlan_AfterAnEarlierPlanWasConfirmedOrDeclined()
+        Dim fid = Plan1()
+        ' product 1 meets Plan1 and 3 units of product 2 the seed plan 1 (2nd unit at 5/10): confirm the first, decline the second
+        Dim buttons As New Queue(Of String)({"Confirm", "Cancel"})
+        Dim bll As New SalePlan_BLL With {.PriceTypeID = 1, .WarehouseID = 1, .Saledt = Sale({1, 3, 25.0}, {2, 3, 32.5})}
+        Dialog(Sub() bll.CheckPlan(), Sub(f) Ctl(Of Button)(f, buttons.Dequeue()).PerformClick())
+        Assert.Empty(buttons)
+        Assert.Equal($"1x1@25.00/0;2x3@32.50/0;1x1@20.00/{fid};1x1@8.00/{fid}", Rows(bll.Saledt))
+        ' both declined
+        Assert.Equal("1x3@25.00/0;2x3@32.50/0", Rows(Check(Sale({1, 3, 25.0}, {2, 3, 32.5}), "Cancel").Saledt))
+    End Sub
+
+    ''' <summary>A new plan's combination page with its title and lines typed in, each line {code, quantity}.</summary>
+    Private Shared Function Combination(title As String, main As String(,), give As String(,)) As frmSalePlanInsert
+        Dim f = NewPlan()
+        Ctl(Of TabControl)(f, "TabSalePlan").SelectedIndex = 1
+        Ctl(Of TextBox)(f, "PlanTitle").Text = title
+        For Each g In {"DgvMain", "DgvGive"}
+            Dim lines = If(g = "DgvMain", main, give)
+            For i = 0 To lines.GetLength(0) - 1
+                EnterCell(Ctl(Of DataGridView)(f, g), i, "PCode", lines(i, 0)) : EnterCell(Ctl(Of DataGridView)(f, g), i, "Quantity", lines(i, 1), enter:=False)
+            Next
+        Next
+        Return f
+    End Function
+
     ''' <summary>Saves through frmSalePlanInsert a type 2 plan: buy 2 of product 7 and 1 of product 8, get 1 of product 3.</summary>
     Private Shared Function Plan2() As Long
         Dim fid = CLng(CNull2(Scalar("SELECT max(FID) FROM SalePlan WHERE PlanTitle='甘草片配创可贴送板蓝根' AND Status=0"), 0))
@@ -175,6 +202,53 @@ Public Class SalePlanTests
         bll2.Saledt = Sale({7, 2, 6.5})
         Assert.Empty(TestDialogs.Answer(Sub() bll2.CheckPlan()))
         Assert.Equal("7x2@6.50/0", Rows(bll2.Saledt))
+    End Sub
+
+    <Fact>
+    Public Sub CombinationPlan_NotMet_LeavesItsMetProductsToTheirOtherPlans()
+        ' needs 2 of product 4, then 2 of product 8; product 4 also has the seed plan 2 (buy 2, get 1 of product 5)
+        If CLng(Scalar("SELECT count(*) FROM SalePlan WHERE PlanTitle='感冒灵配创可贴送口罩' AND Status=0")) = 0 Then
+            Dim f = Combination("感冒灵配创可贴送口罩", {{"100004", "2"}, {"100008", "2"}}, {{"100005", "1"}})
+            Assert.Equal({"保存成功！"}, TestDialogs.Answer(Sub() Ctl(Of Button)(f, "SubmitCom").PerformClick()))
+        End If
+        Dim bll As New SalePlan_BLL With {.PriceTypeID = 1, .WarehouseID = 1}
+        AddHandler bll.popbatch, Sub(pid As Long, ByRef dr As DataRow, title As String)
+                                     Dim b As New DataTable
+                                     For Each c In {"PName", "Model", "FromPlace", "Batch", "InPrice", "TaxInPrice", "ExpiryDate", "Quantity"}
+                                         b.Columns.Add(c)
+                                     Next
+                                     dr = b.Rows.Add("医用外科口罩", "10只/包", "深圳", "M2609", 5, 5.65, "2029-08-31", 500)
+                                 End Sub
+        ' 1 of product 8 (short of 2) first, then 2 of product 4
+        Check(Sale({8, 1, 3.0}, {4, 2, 12.8}), "Confirm", bll)
+        Assert.Equal("8x1@3.00/0;4x2@12.80/0;5x1@0.01/2", Rows(bll.Saledt))
+    End Sub
+
+    <Fact>
+    Public Sub CombinationPlan_WithACodeNotFound_IsNotSaved()
+        Dim f As frmSalePlanInsert = Nothing
+        Assert.Equal({"没有符合条件的商品。"}, TestDialogs.Answer(Sub() f = Combination("无效编码组合", {{"100007", "2"}, {"999999", "1"}}, {{"100003", "1"}})))
+        Assert.Equal({"存在无效的商品编码"}, TestDialogs.Answer(Sub() Ctl(Of Button)(f, "SubmitCom").PerformClick()))
+        Assert.Equal(0L, CLng(Scalar("SELECT count(*) FROM SalePlan WHERE PlanTitle='无效编码组合'")))
+    End Sub
+
+    <Fact>
+    Public Sub Saving_ShowsWhyTheConnectionFailed_WhenItCannotOpen()
+        Dim f = Combination("连接失败方案", {{"100007", "2"}}, {{"100003", "1"}})
+        Ctl(Of TabControl)(f, "TabSalePlan").SelectedIndex = 0
+        Dim pcode = Ctl(Of TextBox)(f, "PCode")
+        pcode.Text = "100003"
+        Raise(pcode, "OnKeyDown", New KeyEventArgs(Keys.Enter))
+        Ctl(Of CheckBox)(f, "OriginalPrice").Checked = True
+        Ctl(Of Button)(f, "AddPrice").PerformClick()
+        ' the shared connection already open: each save's Open fails before a transaction is begun
+        For page = 0 To 1
+            Ctl(Of TabControl)(f, "TabSalePlan").SelectedIndex = page
+            conn.Open()
+            Dim err = Assert.Throws(Of InvalidOperationException)(Sub() conn.Open()).Message
+            Assert.Equal({err}, TestDialogs.Answer(Sub() Ctl(Of Button)(f, {"SubmitSingle", "SubmitCom"}(page)).PerformClick()))
+        Next
+        Assert.Equal(0L, CLng(Scalar("SELECT count(*) FROM SalePlan WHERE PlanTitle='连接失败方案'")))
     End Sub
 
     <Fact>
