@@ -64,8 +64,9 @@ Public Class frmLossCheckList
         Dim MyTable = BzSQL.GetDataTableByProcedure("LossCheckList_Get ", myParas)
         Dim SumRow As DataRow = MyTable.NewRow
         SumRow("ClientName") = "合计"
+        SumRow("TaxSum") = 0
         For iRow As Integer = 0 To MyTable.Rows.Count - 1
-            SumRow("TaxSum") = MyTable.Rows(iRow)("TaxSum")
+            SumRow("TaxSum") += MyTable.Rows(iRow)("TaxSum")
         Next
 
         With Dgv
@@ -195,6 +196,8 @@ Public Class frmLossCheckList
     End Sub
 
     Private Sub tlReverse_Click(sender As Object, e As EventArgs) Handles tlReverse.Click
+        ' Before a record is double-clicked the detail grid has no columns, so there is nothing to reverse.
+        If Not DgvDetail.Columns.Contains("Reverse") Then Exit Sub
         tlReverse2.Visible = True
         DgvDetail.Columns("Reverse").Visible = True
         DgvDetail.Columns("Reverse").ReadOnly = False

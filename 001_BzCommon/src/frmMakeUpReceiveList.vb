@@ -393,14 +393,14 @@ Public Class frmMakeUpReceiveList
             Next
             Tran.Commit() '全部命令执行完毕后提交事务
         Catch ex As Exception
-            Tran.Rollback() '发生意外时回滚
+            If Tran IsNot Nothing Then Tran.Rollback() '发生意外时回滚
             Module1.ShowErr(ex.Message)
             Exit Sub '不再继续
         Finally
             ' Runs on success and on failure alike, so the shared connection is closed either way.
             conn.Close()
             Mycmd.Dispose()
-            Tran.Dispose() '释放事务
+            If Tran IsNot Nothing Then Tran.Dispose() '释放事务
         End Try
         ' Only reached after Commit, because the Catch block exits the Sub.
         Module1.ShowMsg("冲票成功，单据编号为：" & F_Number)

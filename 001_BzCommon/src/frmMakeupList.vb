@@ -237,6 +237,8 @@ Public Class frmMakeupList
     ''' Enters reverse mode: the checkboxes become editable and the confirm button appears.
     ''' </summary>
     Private Sub tlReverse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tlReverse.Click
+        ' Before a document is double-clicked the detail grid has no columns, so there is nothing to reverse.
+        If Not DgvDetail.Columns.Contains("Reverse") Then Exit Sub
         tlReverse2.Visible = True
         DgvDetail.Columns("Reverse").Visible = True
         DgvDetail.Columns("Reverse").ReadOnly = False
@@ -362,13 +364,13 @@ Public Class frmMakeupList
         Catch ex As Exception
             ' Exit Sub skips the success message and the refresh. The Finally block still closes
             ' the connection.
-            Tran.Rollback()
+            If Tran IsNot Nothing Then Tran.Rollback()
             ShowErr(ex.Message)
             Exit Sub
         Finally
             conn.Close()
             Cmd.Dispose()
-            Tran.Dispose()
+            If Tran IsNot Nothing Then Tran.Dispose()
 
         End Try
         ShowMsg("冲票成功，单据编号为：" & NewFormNumber)

@@ -178,20 +178,19 @@ Public Class frmMakeupSet
                 Count()
             End If
         ElseIf Dgv.Columns(e.ColumnIndex).Name = "TaxTotal" Then '金额
-            If Not IsDBNull(Dgv.CurrentRow.Cells("Quantity").Value) Then
+            If CNull2(Dgv.CurrentRow.Cells("Quantity").Value, 0) <> 0 Then
                 ' Price is total over quantity rounded to 3 places, e.g. 10 / 3 = 3.333.
                 Dgv.CurrentRow.Cells("TaxPrice").Value = Math.Round(Dgv.CurrentRow.Cells("TaxTotal").Value / Dgv.CurrentRow.Cells("Quantity").Value, 3)
                 Count()
             End If
         ElseIf Dgv.Columns(e.ColumnIndex).Name = "Quantity" Then '数量
-            ' Both branches can run when quantity changes. The total is recomputed from the price,
-            ' then the price from the new total. For example, price 1.2345 with quantity 3 gives
-            ' total 3.70, and the price then becomes 3.70 / 3 = 1.233.
-            If Not IsDBNull(Dgv.CurrentRow.Cells("TaxPrice").Value) Then '当数量有值的时候 并单价有值时 以单价计算下金额
+            ' With a price, the total is recomputed from it and the price stays as entered. For
+            ' example, price 1.2345 with quantity 3 gives total 3.70. Without a price, the price is
+            ' computed from the total, but not over a zero quantity.
+            If Not IsDBNull(Dgv.CurrentRow.Cells("TaxPrice").Value) AndAlso Not IsDBNull(Dgv.CurrentRow.Cells("Quantity").Value) Then '当数量有值的时候 并单价有值时 以单价计算下金额
                 Dgv.CurrentRow.Cells("TaxTotal").Value = Math.Round(Dgv.CurrentRow.Cells("TaxPrice").Value * Dgv.CurrentRow.Cells("Quantity").Value, 2)
                 Count()
-            End If
-            If Not IsDBNull(Dgv.CurrentRow.Cells("TaxTotal").Value) Then '当数量有值的时候 金额有值 以金额计算下单价
+            ElseIf Not IsDBNull(Dgv.CurrentRow.Cells("TaxTotal").Value) AndAlso CNull2(Dgv.CurrentRow.Cells("Quantity").Value, 0) <> 0 Then '当数量有值的时候 金额有值 以金额计算下单价
                 Dgv.CurrentRow.Cells("TaxPrice").Value = Math.Round(Dgv.CurrentRow.Cells("TaxTotal").Value / Dgv.CurrentRow.Cells("Quantity").Value, 3)
                 Count()
             End If

@@ -73,6 +73,9 @@ Public Class LossCheckTests
         l.Show()
         l.FormNumber.Text = Scalar("select FormNumber from LossCheck_Form where FID=" & fid).ToString
         l.Search.PerformClick()
+        ' 冲票 before any record is opened does nothing.
+        l.tlReverse.PerformClick()
+        Assert.False(l.tlReverse2.Visible)
         ClickCell(l.Dgv, 0, "FormNumber", dbl:=True)
         l.tlReverse.PerformClick()
         ' The user ticks the line, unticks and ticks it again: the tick, past the first columns, is still in edit
@@ -84,6 +87,10 @@ Public Class LossCheckTests
         Assert.Equal(1, CInt(Scalar("select bReverse from LossCheck_Detail where FID=" & fid)))
         Assert.Equal(-6D, CDec(Scalar("select TaxSum from LossCheck_Form where RelatedFID=" & fid)))
         Assert.Equal(Drawing.Color.DarkGray, l.DgvDetail.Rows(0).DefaultCellStyle.BackColor)
+        ' The reversed line (bReverse 1) ticked again is refused.
+        l.DgvDetail.Rows(0).Cells("Reverse").Value = 1
+        Assert.Equal("不能对同一笔数据进行重复冲票！", String.Join("|", TestDialogs.Answer(Sub() l.tlReverse2.PerformClick(), DialogResult.Yes)))
+        Assert.Equal(1, CInt(Scalar("select count(*) from LossCheck_Form where RelatedFID=" & fid)))
         ' Print type 57 hands the document's lines to the report engine.
         TestDialogs.Answer(Sub() l.tlPrint.PerformClick())
         Assert.Contains("感冒灵颗粒", PrintOut(3))

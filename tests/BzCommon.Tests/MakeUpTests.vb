@@ -88,9 +88,19 @@ Public Class MakeUpTests
         l.Show()
         l.FormNumber.Text = Scalar("select FormNumber from MakeUp_Form where FID=" & fid).ToString
         l.Search.PerformClick()
+        ' 冲票 before any document is opened does nothing.
+        l.tlReverse.PerformClick()
+        Assert.False(l.tlReverse2.Visible)
         ClickCell(l.Dgv, 0, "FormNumber", dbl:=True)
         Assert.Equal("感冒灵颗粒|医用外科口罩", String.Join("|", Column(l.DgvDetail, "PName")))
         l.tlReverse.PerformClick()
+        ' A connection that cannot be opened (here: already open) shows its error and writes nothing.
+        l.DgvDetail.Rows(1).Cells("Reverse").Value = 1
+        Module1.conn.Open()
+        Assert.Equal(2, TestDialogs.Answer(Sub() l.tlReverse2.PerformClick(), DialogResult.Yes).Count)
+        Assert.Equal(ConnectionState.Closed, Module1.conn.State)
+        Assert.Equal(0, CInt(Scalar("select count(*) from MakeUp_Form where RelatedFID=" & fid)))
+        l.DgvDetail.Rows(1).Cells("Reverse").Value = 0
         ' The line is ticked and its 金额 is left in edit while the toolbar's 冲票确认 rebinds the grid.
         MouseCell(l.DgvDetail, 0, "Reverse") : MouseCell(l.DgvDetail, 0, "TaxTotal") : MouseCell(l.DgvDetail, 0, "TaxTotal")
         Dim msgs = TestDialogs.Answer(Sub() l.tlReverse2.PerformClick(), DialogResult.Yes)
@@ -112,6 +122,28 @@ Public Class MakeUpTests
         Assert.Equal("不能对同一笔数据进行重复冲票！", String.Join("|", msgs))
         Assert.Equal(1, CInt(Scalar("select count(*) from MakeUp_Form where RelatedFID=" & fid)))
         l.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ZeroOrClearedQuantityLeavesTheLineUsable()
+        Dim f As New frmMakeupSet With {.MdiParent = Host}
+        f.Show()
+        f.ClientName.Text = "九州通医药集团" : f.ClientName.Tag = 3
+        ' An amount entered over a zero quantity gives no price; a quantity entered later does.
+        EnterCell(f.Dgv, 0, "PCode", "1002") : EnterCell(f.Dgv, 0, "Quantity", "0") : EnterCell(f.Dgv, 0, "TaxTotal", "6")
+        Assert.True(IsDBNull(f.Dgv.Rows(0).Cells("TaxPrice").Value))
+        EnterCell(f.Dgv, 0, "Quantity", "3")
+        Assert.Equal(2D, CDec(f.Dgv.Rows(0).Cells("TaxPrice").Value))
+        ' A second line with an amount and no price: its quantity set to zero.
+        EnterCell(f.Dgv, 1, "PCode", "1004") : EnterCell(f.Dgv, 1, "TaxTotal", "5") : EnterCell(f.Dgv, 1, "Quantity", "0")
+        Assert.True(IsDBNull(f.Dgv.Rows(1).Cells("TaxPrice").Value))
+        ' The first line's quantity cleared (as on Windows, where the cleared cell holds DBNull when its edit ends; Mono's
+        ' grid refuses the empty text): its price and amount stay.
+        f.Dgv.CurrentCell = f.Dgv.Rows(0).Cells("Quantity")
+        f.Dgv.CurrentCell.Value = DBNull.Value
+        Raise(f.Dgv, "OnCellEndEdit", New DataGridViewCellEventArgs(f.Dgv.CurrentCell.ColumnIndex, 0))
+        Assert.Equal("2|6", CDec(f.Dgv.Rows(0).Cells("TaxPrice").Value).ToString("0.##") & "|" & CDec(f.Dgv.Rows(0).Cells("TaxTotal").Value).ToString("0.##"))
+        f.Close()
     End Sub
 
     ''' <summary>Runs MakeUp.Add and returns the product codes of the frmMakeupSet it opened, or Nothing.</summary>
@@ -206,6 +238,11 @@ Public Class MakeUpTests
         l.tlReverse.PerformClick()
         Assert.True(l.tlReverse2.Visible)
         l.DgvDetail.Rows(0).Cells("Reverse").Value = 1
+        ' A connection that cannot be opened (here: already open) shows its error and writes nothing.
+        Module1.conn.Open()
+        Assert.Equal(2, TestDialogs.Answer(Sub() l.tlReverse2.PerformClick(), DialogResult.Yes).Count)
+        Assert.Equal(ConnectionState.Closed, Module1.conn.State)
+        Assert.Equal(10D, CDec(Scalar("select TaxPaidSum from MakeUp_Form where FID=" & fid)))
         msgs = TestDialogs.Answer(Sub() l.tlReverse2.PerformClick(), DialogResult.Yes)
         Assert.StartsWith("冲票成功", msgs(1))
         Assert.Equal(0D, CDec(Scalar("select TaxPaidSum from MakeUp_Form where FID=" & fid)))
