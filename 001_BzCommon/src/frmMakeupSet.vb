@@ -171,14 +171,14 @@ Public Class frmMakeupSet
 
     Private Sub Dgv_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles Dgv.CellEndEdit
         If Dgv.Columns(e.ColumnIndex).Name = "TaxPrice" Then '补差价
-            If Not IsDBNull(Dgv.CurrentRow.Cells("Quantity").Value) Then
+            If Not IsDBNull(Dgv.CurrentRow.Cells("Quantity").Value) AndAlso Not IsDBNull(Dgv.CurrentRow.Cells("TaxPrice").Value) Then
                 ' Total is price times quantity rounded to 2 places, e.g. 1.2345 × 3 = 3.7035,
                 ' which becomes 3.70.
                 Dgv.CurrentRow.Cells("TaxTotal").Value = Math.Round(Dgv.CurrentRow.Cells("TaxPrice").Value * Dgv.CurrentRow.Cells("Quantity").Value, 2)
                 Count()
             End If
         ElseIf Dgv.Columns(e.ColumnIndex).Name = "TaxTotal" Then '金额
-            If CNull2(Dgv.CurrentRow.Cells("Quantity").Value, 0) <> 0 Then
+            If CNull2(Dgv.CurrentRow.Cells("Quantity").Value, 0) <> 0 AndAlso Not IsDBNull(Dgv.CurrentRow.Cells("TaxTotal").Value) Then
                 ' Price is total over quantity rounded to 3 places, e.g. 10 / 3 = 3.333.
                 Dgv.CurrentRow.Cells("TaxPrice").Value = Math.Round(Dgv.CurrentRow.Cells("TaxTotal").Value / Dgv.CurrentRow.Cells("Quantity").Value, 3)
                 Count()

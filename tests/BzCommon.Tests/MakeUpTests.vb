@@ -143,6 +143,14 @@ Public Class MakeUpTests
         f.Dgv.CurrentCell.Value = DBNull.Value
         Raise(f.Dgv, "OnCellEndEdit", New DataGridViewCellEventArgs(f.Dgv.CurrentCell.ColumnIndex, 0))
         Assert.Equal("2|6", CDec(f.Dgv.Rows(0).Cells("TaxPrice").Value).ToString("0.##") & "|" & CDec(f.Dgv.Rows(0).Cells("TaxTotal").Value).ToString("0.##"))
+        ' The second line's price, then its amount, cleared the same way over a quantity: nothing is worked out from them.
+        EnterCell(f.Dgv, 1, "Quantity", "5")
+        For Each c In {"TaxPrice", "TaxTotal"}
+            f.Dgv.CurrentCell = f.Dgv.Rows(1).Cells(c)
+            f.Dgv.CurrentCell.Value = DBNull.Value
+            Raise(f.Dgv, "OnCellEndEdit", New DataGridViewCellEventArgs(f.Dgv.CurrentCell.ColumnIndex, 1))
+        Next
+        Assert.True(IsDBNull(f.Dgv.Rows(1).Cells("TaxPrice").Value) And IsDBNull(f.Dgv.Rows(1).Cells("TaxTotal").Value))
         f.Close()
     End Sub
 
