@@ -176,8 +176,8 @@ Public Class frmSaleInformation
     End Sub
 
     Private Sub Dgv_CellEndEdit(sender As Object, e As DataGridViewCellEventArgs) Handles Dgv.CellEndEdit
-        ' Editing any cell marks its row for saving.
-        Dgv.CurrentRow.Cells("flg").Value = 1
+        ' Editing any other cell marks its row for saving; the confirm box itself keeps what the user set.
+        If Dgv.Columns(e.ColumnIndex).Name <> "flg" Then Dgv.CurrentRow.Cells("flg").Value = 1
     End Sub
 
 End Class

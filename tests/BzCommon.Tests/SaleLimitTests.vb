@@ -77,6 +77,22 @@ Public Class SaleLimitTests
         Assert.Equal("月结", CType(g.EditingControl, ComboBox).Text)
     End Sub
 
+    <Fact>
+    Public Sub SaleInformation_AConfirmUntickedAndLeft_StaysUnticked_AndItsRowIsNotSaved()
+        Dim f = SaleInfo("1001")
+        Dim g = Ctl(Of DataGridView)(f, "Dgv")
+        g.CurrentCell = g.Rows(0).Cells("SettlementType")   ' 货到付款 picked: the row is ticked for saving
+        g.BeginEdit(True)
+        CType(g.EditingControl, ComboBox).Text = "货到付款"
+        g.EndEdit()
+        Assert.Equal(1, CInt(g.Rows(0).Cells("flg").Value))
+        MouseCell(g, 0, "flg")   ' the user unticks it and leaves the cell
+        MouseCell(g, 0, "ClientName")
+        Assert.Equal(0, CInt(g.Rows(0).Cells("flg").Value))
+        Assert.Equal({"保存成功！"}, TestDialogs.Answer(Sub() Ctl(Of Button)(f, "Submit").PerformClick()))
+        Assert.Equal(0L, CLng(SaleInformation.GetSettlementType(1)))
+    End Sub
+
     Private Shared Function Limits(model As Integer) As frmSalesPCLimit
         Dim f As New frmSalesPCLimit With {.LimitModel = model, .MdiParent = Host}
         f.Show()
