@@ -185,12 +185,13 @@ Public Class frmTaskAssessSet2
     End Sub
 
     Private Sub Dgv_CellEndEdit(sender As Object, e As DataGridViewCellEventArgs) Handles Dgv.CellEndEdit
+        ' The move waits for the grid's own cell change to finish: setting CurrentCell in here is a reentrant call.
         If Dgv.Columns.Item(e.ColumnIndex).Name = "Integral" Then
-            Dgv.CurrentCell = Dgv.Rows(e.RowIndex).Cells("Note")
+            Dgv.BeginInvoke(New MethodInvoker(Sub() Dgv.CurrentCell = Dgv.Rows(e.RowIndex).Cells("Note")))
         ElseIf Dgv.Columns.Item(e.ColumnIndex).Name = "Note" Then
             ' On the last row the cursor stays put, so there is no next row to index.
             If e.RowIndex <> Dgv.Rows.Count - 1 Then
-                Dgv.CurrentCell = Dgv.Rows(e.RowIndex + 1).Cells("Integral")
+                Dgv.BeginInvoke(New MethodInvoker(Sub() Dgv.CurrentCell = Dgv.Rows(e.RowIndex + 1).Cells("Integral")))
             End If
         End If
     End Sub

@@ -10,7 +10,7 @@ Public Class frmTaskProgressDetailSet
         If Me.Note.Text = "" Then
             strErr = strErr & "请输入进度内容！"
         End If
-        If Me.Progress.Value = 0 Then
+        If Me.Progress.Value = 0 AndAlso Not CompleteTask.Checked Then
             strErr = strErr & "完成进度为1-100之间的数字！"
         End If
         Return strErr
@@ -22,8 +22,8 @@ Public Class frmTaskProgressDetailSet
             Exit Sub
         End If
         ' Upload runs before the transaction because it rewrites LinkLabel1.Text to the download
-        ' address, which is what @FileName sends below.
-        UpdateFile()
+        ' address, which is what @FileName sends below; a failed upload stops the save.
+        If Not UpdateFile() Then Exit Sub
         Dim _com As New SqlCommand
         Dim _trans As SqlTransaction = Nothing
         Try
@@ -94,8 +94,8 @@ Public Class frmTaskProgressDetailSet
             End If
             Dim dblProgress As Double = CNull2(BzSQL.GetDataScalar(strSql), 0)
             ' If the other details sum to 70, Progress becomes 30. The designer leaves the range
-            ' at 0–100, so a sum above 100 makes this setter throw.
-            Me.Progress.Value = 100 - dblProgress
+            ' at 0–100, so a sum of 100 or more leaves 0, which a completing entry may submit.
+            Me.Progress.Value = Math.Max(0, 100 - dblProgress)
             Me.Progress.ReadOnly = True
         Else
             Me.Progress.ReadOnly = False
@@ -128,7 +128,7 @@ Public Class frmTaskProgressDetailSet
         System.Diagnostics.Process.Start(e.Link.LinkData.ToString())
     End Sub
     '上传附件
-    Public Sub UpdateFile()
+    Public Function UpdateFile() As Boolean
         Dim up As New BzUpLoadFile
         Try
             Dim filePath As String
@@ -150,8 +150,10 @@ Public Class frmTaskProgressDetailSet
             End If
         Catch exp As Exception
             ShowErr(exp.Message)
+            Return False
         End Try
-    End Sub
+        Return True
+    End Function
 
 
 End Class

@@ -156,7 +156,7 @@ Public Class frmTaskSet2
         Catch ex As Exception
             ' A failure on any row undoes the rows already written in this save, so the database
             ' gets all rows or none.
-            com.Rollback()
+            If com IsNot Nothing Then com.Rollback()
             ShowErr(ex.Message)
             Exit Sub
         Finally
@@ -164,7 +164,7 @@ Public Class frmTaskSet2
             ' failure too.
             conn.Close()
             cmd.Dispose()
-            com.Dispose()
+            If com IsNot Nothing Then com.Dispose()
         End Try
         ShowMsg("保存成功！")
         Bind()

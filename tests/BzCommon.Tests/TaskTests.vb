@@ -186,4 +186,82 @@ Public Class TaskTests
         Assert.Equal({"该任务已经完结无法修改！"}, TestDialogs.Answer(Sub() p.DeleteTask.PerformClick()))
         IO.File.Delete(file)
     End Sub
+
+    <Fact>
+    Public Sub TaskAssessSet2_AScoreLeftByAClickElsewhere_IsKeptAndItsNoteIsNext()
+        Dim a As New frmTaskAssessSet2 With {.TaskID = 1, .MdiParent = Host}
+        a.Show()
+        MouseCell(a.Dgv, 0, "Integral")
+        a.Dgv.BeginEdit(True)
+        a.Dgv.EditingControl.Text = "12"
+        MouseCell(a.Dgv, 0, "UserName")   ' the click ends the edit: the note is next, once the click is done
+        Application.DoEvents()
+        Assert.Equal(12, CInt(a.Dgv.Rows(0).Cells("Integral").Value))
+        Assert.Equal("Note", a.Dgv.CurrentCell.OwningColumn.Name)
+        a.Close()
+    End Sub
+
+    <Fact>
+    Public Sub TaskSet2_SavingWhileTheDatabaseCannotBeReached_ShowsItsError()
+        Dim s2 As New frmTaskSet2 With {.TaskID = 3}
+        s2.Show()
+        WeltaTro.BzSQL.connectionString = "Data Source=127.0.0.1,1;Initial Catalog=BzMain;User ID=sa;Password=sa;Connect Timeout=3"
+        Dim shown As List(Of String)
+        Try
+            shown = TestDialogs.Answer(Sub() s2.Submit.PerformClick())
+        Finally
+            TestDb.Init()
+        End Try
+        Assert.NotEqual("保存成功！", Assert.Single(shown))   ' the connection's own error
+        s2.Close()
+    End Sub
+
+    ''' <summary>新增 on p's list: the note, then the progress or, for 0, 完成 ticked; submitted when asked, else closed.
+    ''' Returns the messages; the progress the form showed is added to shownProgress.</summary>
+    Private Shared Function NewProgress(p As frmTaskProgressDetail, note As String, progress As Integer, submit As Boolean,
+                                        shownProgress As List(Of Decimal), Optional file As String = "") As List(Of String)
+        Return Dialog(Sub() p.NewTask.PerformClick(), Sub(d)
+                                                          Dim s = DirectCast(d, frmTaskProgressDetailSet)
+                                                          s.Note.Text = note
+                                                          s.LinkLabel1.Text = file
+                                                          If progress > 0 Then s.Progress.Value = progress Else s.CompleteTask.Checked = True
+                                                          shownProgress.Add(s.Progress.Value)
+                                                          If submit Then s.Submit.PerformClick()
+                                                          If s.Visible Then s.Close()
+                                                      End Sub)
+    End Function
+
+    <Fact>
+    Public Sub CompletingWhenTheOthersMake100OrMore_IsSavedWithNoProgressOfItsOwn()
+        Dim p As New frmTaskProgressDetail With {.TaskID = 3}
+        p.Show()
+        Dim shown As New List(Of Decimal), valid As String = Nothing
+        NewProgress(p, "货架一", 60, True, shown) : NewProgress(p, "货架二", 40, True, shown)
+        Dialog(Sub() p.NewTask.PerformClick(), Sub(d)   ' the others make 100
+                                                   Dim s = DirectCast(d, frmTaskProgressDetailSet)
+                                                   s.Note.Text = "完成"
+                                                   s.CompleteTask.Checked = True
+                                                   shown.Add(s.Progress.Value)
+                                                   valid = s.SubmitValidate()
+                                                   s.Close()
+                                               End Sub)
+        Assert.Equal("", valid)
+        NewProgress(p, "补盘", 10, True, shown)
+        Assert.Equal({"保存成功！"}, NewProgress(p, "完成", 0, True, shown))   ' the others make 110
+        Assert.Equal({60D, 40D, 0D, 10D, 0D}, shown)
+        Assert.Equal(9, CInt(BzSQL.GetDataScalar("Select Status from Task_Form where TaskID=3")))
+    End Sub
+
+    <Fact>
+    Public Sub ProgressWhoseAttachmentCannotBeUploaded_IsNotSaved()
+        Dim file = IO.Path.GetTempFileName()
+        Dim p As New frmTaskProgressDetail With {.TaskID = 1}
+        p.Show()
+        Module1.UpWebServerURL = "http://127.0.0.1:1/upload"   ' the file server cannot be reached
+        Dim shown = NewProgress(p, "附件未传", 20, True, New List(Of Decimal), file)
+        TestDb.Init()
+        Assert.NotEqual("保存成功！", Assert.Single(shown))   ' the upload's error only
+        Assert.Null(RowOf(p.Dgv, "Note", "附件未传"))
+        IO.File.Delete(file)
+    End Sub
 End Class
