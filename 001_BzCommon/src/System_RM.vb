@@ -154,6 +154,7 @@ Public Class RMPrint
             ' changes which data a template's bands see.
             For i = 0 To Gridds.Tables.Count - 1 Step 1
                 SS = RM_DtToRs(Gridds.Tables(i))
+                If SS Is Nothing Then Err.Raise(1, , "数据加载失败")
                 RM.MAddData(SS, "T" & i)
             Next
         Catch ex As Exception
@@ -199,10 +200,10 @@ Public Class RMPrint
             End With
             tran.Commit()
         Catch ex As Exception
-            ' The rollback undoes the stored procedure call when it fails; the error is shown but
-            ' not rethrown.
+            ' The rollback undoes the stored procedure call when it fails; the error goes to the
+            ' caller, which shows it and keeps the edited file.
             If tran IsNot Nothing Then tran.Rollback()
-            MsgBox(ex.Message)
+            Throw
         Finally
             conn.Close()
             com.Dispose()
@@ -239,6 +240,7 @@ Public Class RMPrint
                 End If
             End If
         Catch ex As Exception
+            Throw
         End Try
 
         ' This is reached when neither the template row nor SystemTemplate yields data.
@@ -355,14 +357,14 @@ Public Class BzUpLoadFile
         Try
             Dim FileName As String
             ' An empty NewName keeps the original file name, e.g. "C:\a\b.pdf" uploads as "b.pdf".
-            ' The name is appended to the query string unencoded.
+            ' The name is escaped into the query string.
             If NewName = "" Then
                 FileName = My.Computer.FileSystem.GetName(FilePath)
             Else
                 FileName = NewName
             End If
             If System.IO.File.Exists(FilePath) Then
-                MyWebClient.UploadFile(Module1.UpWebServerURL & "?filename=" & FileName, "POST", FilePath)
+                MyWebClient.UploadFile(Module1.UpWebServerURL & "?filename=" & Uri.EscapeDataString(FileName), "POST", FilePath)
             Else
                 Throw New Exception("文件不存在")
             End If
@@ -393,7 +395,7 @@ Public Class BzUpLoadFile
                 ' A negative Asc code is shifted into the unsigned range, e.g. -12345 becomes
                 ' 53191.
                 If CDecimal < 0 Then CDecimal = 65536 + CDecimal
-                CChar1 = "&HFF"
+                CChar1 = CDecimal \ 256
                 CChar2 = CDecimal And 255
                 strReturn = strReturn & Hex(CChar1) & Hex(CChar2)
             Else

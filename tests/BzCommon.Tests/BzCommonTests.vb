@@ -31,4 +31,24 @@ Public Class BzCommonTests
         Assert.Null(r)
         Assert.Empty(shown)
     End Sub
+
+    <Fact>
+    Public Sub URLEncoding_WritesEachWideCharacterAsTheHexOfItsTwoBytes()
+        Assert.Equal("aD6D0CEC4b", New BzUpLoadFile().URLEncoding("a中文b"))   ' 中 D6D0, 文 CEC4
+    End Sub
+
+    <Fact>
+    Public Sub DesignedTemplateWhoseSaveFails_ShowsTheError_AndKeepsTheEditedFile()
+        Dim file = IO.Path.Combine(Application.StartupPath, "Template", "RPT2.rfm")
+        Assert.Empty(TestDialogs.Answer(Sub() BzSQL.ExecSQL("CREATE TRIGGER NoTemplateSave BEFORE UPDATE ON RPT_PrintTemplate BEGIN SELECT RAISE(ABORT, 'template is read-only'); END")))
+        Try
+            Dim shown = TestDialogs.Answer(Sub() Call New RMPrint(2, New DataSet).PrintDesign())
+            Assert.Contains("template is read-only", Assert.Single(shown))
+            Assert.True(IO.File.Exists(file))
+        Finally
+            TestDialogs.Answer(Sub() BzSQL.ExecSQL("DROP TRIGGER NoTemplateSave"))
+            IO.File.Delete(file)
+            PrintOut(2)
+        End Try
+    End Sub
 End Class
