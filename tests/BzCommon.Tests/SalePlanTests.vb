@@ -246,7 +246,8 @@ Public Class SalePlanTests
             Ctl(Of TabControl)(f, "TabSalePlan").SelectedIndex = page
             conn.Open()
             Dim err = Assert.Throws(Of InvalidOperationException)(Sub() conn.Open()).Message
-            Assert.Equal({err}, TestDialogs.Answer(Sub() Ctl(Of Button)(f, {"SubmitSingle", "SubmitCom"}(page)).PerformClick()))
+            Dim submit = Ctl(Of Button)(f, {"SubmitSingle", "SubmitCom"}(page))
+            Assert.Equal({err}, TestDialogs.Answer(Sub() submit.PerformClick()))
         Next
         Assert.Equal(0L, CLng(Scalar("SELECT count(*) FROM SalePlan WHERE PlanTitle='连接失败方案'")))
     End Sub
