@@ -153,6 +153,15 @@ Public Class SalePlanTests
         Return f
     End Function
 
+    ''' <summary>The batch row a popbatch handler hands back: name, model, place, batch, prices, expiry date and stock.</summary>
+    Private Shared Function Batch(ParamArray values As Object()) As DataRow
+        Dim b As New DataTable
+        For Each c In {"PName", "Model", "FromPlace", "Batch", "InPrice", "TaxInPrice", "ExpiryDate", "Quantity"}
+            b.Columns.Add(c)
+        Next
+        Return b.Rows.Add(values)
+    End Function
+
     ''' <summary>Saves through frmSalePlanInsert a type 2 plan: buy 2 of product 7 and 1 of product 8, get 1 of product 3.</summary>
     Private Shared Function Plan2() As Long
         Dim fid = CLng(CNull2(Scalar("SELECT max(FID) FROM SalePlan WHERE PlanTitle='甘草片配创可贴送板蓝根' AND Status=0"), 0))
@@ -184,11 +193,7 @@ Public Class SalePlanTests
         Dim bll As New SalePlan_BLL With {.PriceTypeID = 1, .WarehouseID = 1}
         AddHandler bll.popbatch, Sub(pid As Long, ByRef dr As DataRow, title As String)
                                      asked.Add(pid)
-                                     Dim b As New DataTable
-                                     For Each c In {"PName", "Model", "FromPlace", "Batch", "InPrice", "TaxInPrice", "ExpiryDate", "Quantity"}
-                                         b.Columns.Add(c)
-                                     Next
-                                     dr = b.Rows.Add("板蓝根颗粒", "10g*20袋", "广州", "K2604", 10, 11.3, "2027-09-30", 200)
+                                     dr = Batch("板蓝根颗粒", "10g*20袋", "广州", "K2604", 10, 11.3, "2027-09-30", 200)
                                  End Sub
         Check(Sale({7, 2, 6.5}, {8, 1, 3.0}), "Confirm", bll)
         Assert.Equal({3L}, asked)
@@ -212,13 +217,7 @@ Public Class SalePlanTests
             Assert.Equal({"保存成功！"}, TestDialogs.Answer(Sub() Ctl(Of Button)(f, "SubmitCom").PerformClick()))
         End If
         Dim bll As New SalePlan_BLL With {.PriceTypeID = 1, .WarehouseID = 1}
-        AddHandler bll.popbatch, Sub(pid As Long, ByRef dr As DataRow, title As String)
-                                     Dim b As New DataTable
-                                     For Each c In {"PName", "Model", "FromPlace", "Batch", "InPrice", "TaxInPrice", "ExpiryDate", "Quantity"}
-                                         b.Columns.Add(c)
-                                     Next
-                                     dr = b.Rows.Add("医用外科口罩", "10只/包", "深圳", "M2609", 5, 5.65, "2029-08-31", 500)
-                                 End Sub
+        AddHandler bll.popbatch, Sub(pid As Long, ByRef dr As DataRow, title As String) dr = Batch("医用外科口罩", "10只/包", "深圳", "M2609", 5, 5.65, "2029-08-31", 500)
         ' 1 of product 8 (short of 2) first, then 2 of product 4
         Check(Sale({8, 1, 3.0}, {4, 2, 12.8}), "Confirm", bll)
         Assert.Equal("8x1@3.00/0;4x2@12.80/0;5x1@0.01/2", Rows(bll.Saledt))
