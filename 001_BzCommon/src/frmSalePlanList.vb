@@ -216,6 +216,7 @@ FROM    dbo.SalePlanDetail sd
     End Sub
 
     Private Sub ChangeTime_Click(sender As Object, e As EventArgs) Handles ChangeTime.Click
+        If CLng(DgvDetail.Tag) = 0 Then Exit Sub  ' no plan opened, or it was just deleted
         Dim frm As New frmSalePlanUpdate()
         frm.StartPosition = FormStartPosition.CenterScreen
 
