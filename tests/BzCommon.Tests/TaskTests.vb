@@ -250,6 +250,7 @@ Public Class TaskTests
         Assert.Equal({"保存成功！"}, NewProgress(p, "完成", 0, True, shown))   ' the others make 110
         Assert.Equal({60D, 40D, 0D, 10D, 0D}, shown)
         Assert.Equal(9, CInt(BzSQL.GetDataScalar("Select Status from Task_Form where TaskID=3")))
+        p.Close()
     End Sub
 
     <Fact>
@@ -263,5 +264,6 @@ Public Class TaskTests
         Assert.NotEqual("保存成功！", Assert.Single(shown))   ' the upload's error only
         Assert.Null(RowOf(p.Dgv, "Note", "附件未传"))
         IO.File.Delete(file)
+        p.Close()
     End Sub
 End Class
