@@ -43,7 +43,7 @@ Public Class PopAreas
         End If
     End Sub
 
-    Public Sub RetrunVal()
+    Public Sub ReturnVal()
         Domain = ""
         For i As Integer = 0 To Dgv.Rows.Count - 1
             If CNull3(Dgv.Rows(i).Cells("flg").Value, 0) = 1 Then
@@ -56,7 +56,7 @@ Public Class PopAreas
         Me.Close()
     End Sub
     Private Sub btnSubmit_Click(sender As Object, e As EventArgs) Handles btnSubmit.Click
-        RetrunVal()
+        ReturnVal()
     End Sub
 
     Private Sub btnCancel_Click(sender As Object, e As EventArgs) Handles btnCancel.Click

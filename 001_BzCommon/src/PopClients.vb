@@ -49,7 +49,7 @@ Public Class PopClients
         Dgv.Focus()
     End Sub
 
-    Public Sub RetrunVal()
+    Public Sub ReturnVal()
         If dt.Rows.Count <> 0 Then
             Ret = CType(Dgv.CurrentRow.DataBoundItem, DataRowView).Row
             ' A stopped client (Status 0) is refused while ShowStop is set, and the form stays open.
@@ -65,7 +65,7 @@ Public Class PopClients
         Me.Close()
     End Sub
     Private Sub btnSubmit_Click(sender As Object, e As EventArgs) Handles btnSubmit.Click
-        RetrunVal()
+        ReturnVal()
     End Sub
 
     Private Sub btnCancel_Click(sender As Object, e As EventArgs) Handles btnCancel.Click
@@ -74,13 +74,13 @@ Public Class PopClients
 
     Private Sub frmPopClients_KeyDown(sender As Object, e As KeyEventArgs) Handles MyBase.KeyDown
         If e.KeyCode = Keys.Enter Then
-            RetrunVal()
+            ReturnVal()
         ElseIf e.KeyCode = Keys.Escape Then
             RetCancel()
         End If
     End Sub
 
     Private Sub Dgv_CellDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles Dgv.CellDoubleClick
-        RetrunVal()
+        ReturnVal()
     End Sub
 End Class

@@ -177,7 +177,7 @@ Public Class PopProducts
         End If
         Dgv.Focus()
     End Sub
-    Public Sub RetrunVal()
+    Public Sub ReturnVal()
         ' With no current row (an empty table, or every row hidden by the non-zero filter) the
         ' form closes with Ret still Nothing.
         If Dgv.CurrentRow IsNot Nothing Then
@@ -209,7 +209,7 @@ Public Class PopProducts
     End Sub
 
     Private Sub btnSubmit_Click(sender As Object, e As EventArgs) Handles btnSubmit.Click
-        Me.RetrunVal()
+        Me.ReturnVal()
     End Sub
 
     Private Sub btnCancel_Click(sender As Object, e As EventArgs) Handles btnCancel.Click
@@ -223,7 +223,7 @@ Public Class PopProducts
     Private Sub frmPopProducts_KeyDown(sender As Object, e As KeyEventArgs) Handles MyBase.KeyDown
         Try
             If e.KeyCode = Keys.Enter Then
-                Me.RetrunVal()
+                Me.ReturnVal()
             ElseIf e.KeyCode = Keys.Escape Then
                 Me.RetCancel()
             ElseIf e.KeyCode = Keys.F2 Then

@@ -68,7 +68,7 @@ Public Class popType
         Dgv.Focus()
     End Sub
 
-    Public Sub RetrunVal()
+    Public Sub ReturnVal()
 
         If dt.Rows.Count <> 0 Then
             Ret = CType(Me.Dgv.CurrentRow.DataBoundItem, DataRowView).Row
@@ -80,7 +80,7 @@ Public Class popType
         Me.Close()
     End Sub
     Private Sub btnSubmit_Click(sender As Object, e As EventArgs) Handles btnSubmit.Click
-        RetrunVal()
+        ReturnVal()
     End Sub
 
     Private Sub btnCancel_Click(sender As Object, e As EventArgs) Handles btnCancel.Click
@@ -92,14 +92,14 @@ Public Class popType
     ''' </summary>
     Private Sub frmPopClients_KeyDown(sender As Object, e As KeyEventArgs) Handles MyBase.KeyDown
         If e.KeyCode = Keys.Enter Then
-            RetrunVal()
+            ReturnVal()
         ElseIf e.KeyCode = Keys.Escape Then
             RetCancel()
         End If
     End Sub
 
     Private Sub Dgv_CellDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles Dgv.CellDoubleClick
-        RetrunVal()
+        ReturnVal()
     End Sub
 
 End Class

@@ -77,7 +77,7 @@ Public Class popTypes
                         .Columns.Add(col)
                 End Select
             Next
-            ' Added after the loop so it is always present and always last. RetrunVal reads the
+            ' Added after the loop so it is always present and always last. ReturnVal reads the
             ' ticks from it by the name "flg".
             .Columns.Add(BzDgv.NewChekColumn("选择", "flg", 40, False))
         End With
@@ -102,7 +102,7 @@ Public Class popTypes
         End If
     End Sub
 
-    Public Sub RetrunVal()
+    Public Sub ReturnVal()
         If dt.Rows.Count <> 0 Then
             '勾选了的
             For i As Integer = 0 To Dgv.Rows.Count - 1
@@ -128,7 +128,7 @@ Public Class popTypes
         Me.Close()
     End Sub
     Private Sub btnSubmit_Click(sender As Object, e As EventArgs) Handles btnSubmit.Click
-        RetrunVal()
+        ReturnVal()
     End Sub
 
     Private Sub btnCancel_Click(sender As Object, e As EventArgs) Handles btnCancel.Click
