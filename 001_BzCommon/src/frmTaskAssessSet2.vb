@@ -71,7 +71,7 @@ Public Class frmTaskAssessSet2
             Dim cx As popType = New popType()
             With cx
                 .frmText = "人员选择"
-                .frmWith = 450
+                .frmWidth = 450
                 .dt = odt
                 .StartPosition = FormStartPosition.CenterScreen
                 .ShowDialog()

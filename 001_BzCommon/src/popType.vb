@@ -6,12 +6,12 @@ Public Class popType
     Public dt As DataTable
     Public Ret As DataRow = Nothing
 
-    Public frmWith As Integer = 600
+    Public frmWidth As Integer = 600
     Public frmHeight As Integer = 500
     Public frmText As String = ""
 
-    Private Sub frmPopClients_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        Me.Width = frmWith
+    Private Sub popType_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        Me.Width = frmWidth
         Me.Height = frmHeight
         ' An empty frmText keeps the designer caption.
         If frmText <> "" Then
@@ -90,7 +90,7 @@ Public Class popType
     ''' <summary>
     ''' KeyPreview is on, so Enter and Escape reach the form even while the grid has focus.
     ''' </summary>
-    Private Sub frmPopClients_KeyDown(sender As Object, e As KeyEventArgs) Handles MyBase.KeyDown
+    Private Sub popType_KeyDown(sender As Object, e As KeyEventArgs) Handles MyBase.KeyDown
         If e.KeyCode = Keys.Enter Then
             ReturnVal()
         ElseIf e.KeyCode = Keys.Escape Then

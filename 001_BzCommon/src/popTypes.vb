@@ -7,7 +7,7 @@ Public Class popTypes
     Public dt As DataTable
     Public Ret As DataRow = Nothing
 
-    Public frmWith As Integer = 600
+    Public frmWidth As Integer = 600
     Public frmHeight As Integer = 500
     Public frmText As String = ""
     ''' <summary>
@@ -17,8 +17,8 @@ Public Class popTypes
     Public IDs As String=""
     Public OPNames As String = ""
 
-    Private Sub frmPopClients_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        Me.Width = frmWith
+    Private Sub popTypes_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        Me.Width = frmWidth
         Me.Height = frmHeight
         If frmText <> "" Then
             Me.Text = frmText
