@@ -40,7 +40,7 @@ Public Class popTypes
             .DataSource = dt.DefaultView
             .ColumnHeadersDefaultCellStyle.WrapMode = DataGridViewTriState.False
 
-            Dim col As New DataGridViewTextBoxColumn
+            Dim col As DataGridViewTextBoxColumn
             For i As Integer = 0 To dt.Columns.Count - 1
                 Select Case dt.Columns(i).ColumnName
                     Case "ID"
