@@ -13,7 +13,7 @@ Public NotInheritable Class BzDgv
     End Function
 
     ''' <summary>A check box column whose ticked value is 1 and unticked 0.</summary>
-    Public Shared Function NewChekColumn(header As String, name As String, width As Integer, isReadOnly As Boolean) As DataGridViewCheckBoxColumn
+    Public Shared Function NewCheckColumn(header As String, name As String, width As Integer, isReadOnly As Boolean) As DataGridViewCheckBoxColumn
         Return New DataGridViewCheckBoxColumn With {.CellTemplate = New TickCell, .HeaderText = header, .Name = name, .DataPropertyName = name, .Width = width,
             .ReadOnly = isReadOnly, .TrueValue = 1, .FalseValue = 0}
     End Function
@@ -73,7 +73,7 @@ Public NotInheritable Class BzDgv
 End Class
 
 ''' <summary>
-''' The check box cell of NewChekColumn. Mono ticks a cell only for a Boolean value, starts its edit unticked and tells
+''' The check box cell of NewCheckColumn. Mono ticks a cell only for a Boolean value, starts its edit unticked and tells
 ''' no one of a click; this one is ticked when its value (or, in an edit that holds a click, the click) is TrueValue, and a
 ''' click is an edit of the cell as on Windows: the grid's CurrentCellDirtyStateChanged is raised, so a screen that commits
 ''' there gets CellValueChanged, and leaving the cell ends the edit with CellEndEdit. The value reaches the bound row at once.

@@ -32,7 +32,7 @@ Public Class PopAreas
             .SelectionMode = DataGridViewSelectionMode.FullRowSelect
             .DataSource = dt.DefaultView
             .Columns.Add(BzDgv.NewTextColumn("区域", "Area", 220, True, "", True, True, False))
-            .Columns.Add(BzDgv.NewChekColumn("选择", "flg", 40, False))
+            .Columns.Add(BzDgv.NewCheckColumn("选择", "flg", 40, False))
         End With
         BzDgv.SetDgvHeadCenter(Dgv)
     End Sub

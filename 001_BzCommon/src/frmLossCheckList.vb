@@ -169,7 +169,7 @@ Public Class frmLossCheckList
                     Case "SubNote"
                         .Columns.Add(BzDgv.NewTextColumn("备注", "SubNote", 200, True, "", True, True, False))
                     Case "Reverse"
-                        .Columns.Add(BzDgv.NewChekColumn("冲票", "Reverse", 40, False))
+                        .Columns.Add(BzDgv.NewCheckColumn("冲票", "Reverse", 40, False))
                     Case Else
                         acolumn = New DataGridViewTextBoxColumn()
                         acolumn.DataPropertyName = myTable.Columns(i).ColumnName

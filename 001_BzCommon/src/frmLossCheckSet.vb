@@ -70,7 +70,7 @@ Public Class frmLossCheckSet
                     Case "PaidTaxTotal" : .Columns.Add(BzDgv.NewTextColumn("已收金额", "PaidTaxTotal", 100, True, "0.00##", True, True, False))
                     Case "TaxTotal" : .Columns.Add(BzDgv.NewTextColumn("收款金额", "TaxTotal", 100, False, "0.00##", True, True, False))
                     Case "SubNote" : .Columns.Add(BzDgv.NewTextColumn("备注", "SubNote", 200, False, "", True, True, False))
-                    Case "flg" : .Columns.Add(BzDgv.NewChekColumn("确认", "flg", 40, False))
+                    Case "flg" : .Columns.Add(BzDgv.NewCheckColumn("确认", "flg", 40, False))
                     Case Else
                         acolumn = New DataGridViewTextBoxColumn()
                         acolumn.DataPropertyName = dt.Columns(i).ColumnName

@@ -234,7 +234,7 @@ Public Class frmMakeUpReceiveList
                     Case "SubNote"
                         .Columns.Add(NewTextColumn("备注", "SubNote", 200, True, "", True, True, False))
                     Case "Reverse"
-                        .Columns.Add(NewChekColumn("冲票", "Reverse", 40, False))
+                        .Columns.Add(NewCheckColumn("冲票", "Reverse", 40, False))
                     Case Else
                         c = New DataGridViewTextBoxColumn
                         c.DataPropertyName = dt.Columns(i).ColumnName

@@ -65,7 +65,7 @@ Public Class frmMakeUpReceiveSet
                     Case "TaxPaidSum" : .Columns.Add(NewTextColumn("已收金额", "TaxPaidSum", 100, True, "0.00##", True, True, False))
                     Case "TaxTotal" : .Columns.Add(NewTextColumn("收款金额", "TaxTotal", 100, False, "0.00##", True, True, False))
                     Case "SubNote" : .Columns.Add(NewTextColumn("备注", "SubNote", 200, False, "", True, True, False))
-                    Case "flg" : .Columns.Add(NewChekColumn("确认", "flg", 40, False))
+                    Case "flg" : .Columns.Add(NewCheckColumn("确认", "flg", 40, False))
                     Case Else
                         c = New DataGridViewTextBoxColumn
                         c.DataPropertyName = dt.Columns(i).ColumnName

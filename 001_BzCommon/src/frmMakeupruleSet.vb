@@ -69,7 +69,7 @@ Public Class frmMakeupruleSet
                         op_table = BzWin.GetOptionData("0,12") '获取补差规则类型的可选项
                         .Columns.Add(BzDgv.NewComboBoxColumn("方式", "RuleType", 100, op_table, "OpName", "OpValue"))
                     Case "flg"
-                        .Columns.Add(BzDgv.NewChekColumn("确认", "flg", 40, False))
+                        .Columns.Add(BzDgv.NewCheckColumn("确认", "flg", 40, False))
                     ' Columns not listed stay in the grid but hidden. Insert reads keys such as
                     ' FID, ClientID and PID from them.
                     Case Else

@@ -67,7 +67,7 @@ Public Class frmPopPutOnList
                         ' 3.0000 as 3.
                         .Columns.Add(NewTextColumn("上架数量", "Quantity", 80, True, "0.####", True, True, False))
                     Case "flg"
-                        .Columns.Add(NewChekColumn("选择", "flg", 40, False))
+                        .Columns.Add(NewCheckColumn("选择", "flg", 40, False))
                     Case Else
                         typeColumn = New DataGridViewTextBoxColumn()
                         typeColumn.DataPropertyName = dt.Columns(i).ColumnName

@@ -68,11 +68,11 @@ Public Class frmProductThing
                     Case "ExpiryDate"
                         .Columns.Add(BzDgv.NewTextColumn("有效期", "ExpiryDate", 80, True, "yyyy-MM-dd", True, True, False))
                     Case "IsWarn"
-                        .Columns.Add(BzDgv.NewChekColumn("提醒", "IsWarn", 40, True))
+                        .Columns.Add(BzDgv.NewCheckColumn("提醒", "IsWarn", 40, True))
                     Case "WarnCycle"
                         .Columns.Add(BzDgv.NewComboBoxColumn("提醒周期", "WarnCycle", 100, ds.Tables.Item(1), "OpName", "OpValue"))
                     Case "IsOver"
-                        .Columns.Add(BzDgv.NewChekColumn("完成", "IsOver", 40, True))
+                        .Columns.Add(BzDgv.NewCheckColumn("完成", "IsOver", 40, True))
                     Case "ExecutorName"
                         .Columns.Add(BzDgv.NewTextColumn("负责人", "ExecutorName", 80, True, "", True, True, False))
                     Case "LastExecutDate"

@@ -39,7 +39,7 @@ Public Class frmSaleInformation
                         Dim optionData As DataTable = BzWin.GetOptionData("0,11")
                         .Columns.Add(BzDgv.NewComboBoxColumn("方式", "SettlementType", 100, optionData, "OpName", "OpValue"))
                     Case "flg"
-                        .Columns.Add(BzDgv.NewChekColumn("确认", "flg", 40, False))
+                        .Columns.Add(BzDgv.NewCheckColumn("确认", "flg", 40, False))
                     Case Else
                         col = New DataGridViewTextBoxColumn
                         col.DataPropertyName = dt.Columns(i).ColumnName

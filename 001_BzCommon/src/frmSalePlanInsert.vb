@@ -146,7 +146,7 @@ Public Class frmSalePlanInsert
                     Case "Quantity"
                         .Columns.Add(BzDgv.NewTextColumn("数量", "Quantity", 80, True, "0.####", True, True, False))
                     Case "OriginalPrice"
-                        .Columns.Add(BzDgv.NewChekColumn("原价", "OriginalPrice", 40, True))
+                        .Columns.Add(BzDgv.NewCheckColumn("原价", "OriginalPrice", 40, True))
                     Case "SalePrice"
                         .Columns.Add(BzDgv.NewTextColumn("销售单价", "SalePrice", 80, True, "0.00##", True, True, False))
                     Case "SaleRebate"

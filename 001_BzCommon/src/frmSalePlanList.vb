@@ -176,7 +176,7 @@ FROM    dbo.SalePlanDetail sd
                     Case "SaleOrder"
                         .Columns.Add(BzDgv.NewTextColumn("销售顺序", "SaleOrder", 80, True, "", True, True, False))
                     Case "OriginalPrice"
-                        .Columns.Add(BzDgv.NewChekColumn("原价", "OriginalPrice", 80, True))
+                        .Columns.Add(BzDgv.NewCheckColumn("原价", "OriginalPrice", 80, True))
                     Case "Quantity"
                         .Columns.Add(BzDgv.NewTextColumn("数量", "Quantity", 80, True, "0.####", True, True, False))
                     Case "SalePrice"

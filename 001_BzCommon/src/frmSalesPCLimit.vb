@@ -143,7 +143,7 @@ Public Class frmSalesPCLimit
                     Case "FromPlace"
                         .Columns.Add(BzDgv.NewTextColumn("生产厂商", "FromPlace", 160, True, "", True, True, False))
                     Case "flg"
-                        .Columns.Add(BzDgv.NewChekColumn("确认", "flg", 40, False))
+                        .Columns.Add(BzDgv.NewCheckColumn("确认", "flg", 40, False))
                     Case Else
                         ' Each hidden field needs its own column instance, because one column
                         ' cannot be added to the grid twice.
@@ -235,7 +235,7 @@ Public Class frmSalesPCLimit
                     Case "ClientName"
                         .Columns.Add(BzDgv.NewTextColumn("客户名称", "ClientName", 260, True, "", True, True, False))
                     Case "flg"
-                        .Columns.Add(BzDgv.NewChekColumn("确认", "flg", 40, False))
+                        .Columns.Add(BzDgv.NewCheckColumn("确认", "flg", 40, False))
                     Case Else
                         dgvTextColumn = New DataGridViewTextBoxColumn
                         dgvTextColumn.DataPropertyName = dt.Columns(i).ColumnName

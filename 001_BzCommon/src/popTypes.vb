@@ -56,9 +56,9 @@ Public Class popTypes
                     Case "ExpiryDate"
                         .Columns.Add(BzDgv.NewTextColumn("有效期", "ExpiryDate", 80, True, "yyyy-MM-dd", True, True, False))
                     Case "IsWarn"
-                        .Columns.Add(BzDgv.NewChekColumn("提醒", "IsWarn", 40, True))
+                        .Columns.Add(BzDgv.NewCheckColumn("提醒", "IsWarn", 40, True))
                     Case "IsOver"
-                        .Columns.Add(BzDgv.NewChekColumn("完成", "IsOver", 40, True))
+                        .Columns.Add(BzDgv.NewCheckColumn("完成", "IsOver", 40, True))
                     Case "ExecutorName"
                         .Columns.Add(BzDgv.NewTextColumn("负责人", "ExecutorName", 80, True, "", True, True, False))
                     Case "LastExecutDate"
@@ -79,7 +79,7 @@ Public Class popTypes
             Next
             ' Added after the loop so it is always present and always last. ReturnVal reads the
             ' ticks from it by the name "flg".
-            .Columns.Add(BzDgv.NewChekColumn("选择", "flg", 40, False))
+            .Columns.Add(BzDgv.NewCheckColumn("选择", "flg", 40, False))
         End With
 
         BzDgv.SetDgvHeadCenter(Dgv)
