@@ -59,25 +59,25 @@ Public NotInheritable Class BzSQL
     End Function
 
     ''' <summary>
-    ''' An " and ..." filter on the clients of alias a for the text the caller sends as @ClientCode, by
+    ''' An " and ..." filter on the clients of alias tableAlias for the text the caller sends as @ClientCode, by
     ''' BzPop.PopClients' rule: digits match the code's start, Chinese text the name, other text the
     ''' phonetic initials. Empty text gives "".
     ''' </summary>
-    Public Shared Function ClientCode_Seach(text As String, a As String) As String
+    Public Shared Function ClientCode_Search(text As String, tableAlias As String) As String
         If text = "" Then Return ""
-        If IsNumeric(text) Then Return " and " & a & ".ClientCode like @ClientCode + '%'"
-        If Asc(text) < 0 Then Return " and " & a & ".ClientName like '%' + @ClientCode + '%'"
-        Return " and " & a & ".PYName like '%' + @ClientCode + '%'"
+        If IsNumeric(text) Then Return " and " & tableAlias & ".ClientCode like @ClientCode + '%'"
+        If Asc(text) < 0 Then Return " and " & tableAlias & ".ClientName like '%' + @ClientCode + '%'"
+        Return " and " & tableAlias & ".PYName like '%' + @ClientCode + '%'"
     End Function
 
     ''' <summary>
-    ''' An " and ..." filter on the users of alias a for the text the caller sends as @UserCode: Chinese
+    ''' An " and ..." filter on the users of alias tableAlias for the text the caller sends as @UserCode: Chinese
     ''' text matches the name, other text the start of the login.
     ''' </summary>
-    Public Shared Function UserCode_Seach(text As String, a As String) As String
+    Public Shared Function UserCode_Search(text As String, tableAlias As String) As String
         If text = "" Then Return ""
-        If Asc(text) < 0 Then Return " and " & a & ".UserName like '%' + @UserCode + '%'"
-        Return " and " & a & ".LoginID like @UserCode + '%'"
+        If Asc(text) < 0 Then Return " and " & tableAlias & ".UserName like '%' + @UserCode + '%'"
+        Return " and " & tableAlias & ".LoginID like @UserCode + '%'"
     End Function
 
     ''' <summary>The selling unit of Level5Products l, as column BaseUnit.</summary>

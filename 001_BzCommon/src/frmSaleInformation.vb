@@ -10,7 +10,7 @@ Public Class frmSaleInformation
         ' still appear, with SettlementType 0. Every row starts with flg 0, so each search clears
         ' all confirmations.
         Dim sql As String = "Select c.ClientCode,c.ClientName,IsNull(cp.SettlementType,0 ) as SettlementType,0 as flg,c.clientID from Clients c 
-        left join ClientPriceTypes cp on c.ClientID=cp.ClientID and cp.StoreID=@StoreID where c.ClientCode>0 " & BzSQL.ClientCode_Seach(ClientName.Text.Trim, "c")
+        left join ClientPriceTypes cp on c.ClientID=cp.ClientID and cp.StoreID=@StoreID where c.ClientCode>0 " & BzSQL.ClientCode_Search(ClientName.Text.Trim, "c")
         Dim params As List(Of SqlParameter) = New List(Of SqlParameter)
         params.Add(BzSQL.GetSqlParameter("@ClientCode", SqlDbType.NVarChar, 50, ClientName.Text.Trim))
         params.Add(BzSQL.GetSqlParameter("@StoreID", SqlDbType.Int, StoreID))

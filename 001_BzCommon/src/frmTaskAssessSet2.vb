@@ -63,7 +63,7 @@ Public Class frmTaskAssessSet2
             ' This matches the Users alias in the query below.
             Dim CurCol As String = "u"
             Dim SQLString As String = "Select u.LoginID,u.UserName,s.StoreName,UserID  from 
-                Users u Join Stores s on u.StoreID=s.StoreID where Status=1" & BzSQL.UserCode_Seach(UserName.Text.Trim, CurCol)
+                Users u Join Stores s on u.StoreID=s.StoreID where Status=1" & BzSQL.UserCode_Search(UserName.Text.Trim, CurCol)
 
             Dim p As New List(Of System.Data.SqlClient.SqlParameter)
             p.Add(BzSQL.GetSqlParameter("@UserCode", SqlDbType.NVarChar, 50, UserName.Text.Trim))
