@@ -37,8 +37,8 @@ Public Class RMPrint
         dr("Sly") = "dd"
         dt.Rows.Add(dr)
         Try
-            Dim SS As ADODB.Recordset = RM_DtToRs(dt)
-            RM.MAddData(SS, "Head")
+            Dim rs As ADODB.Recordset = RM_DtToRs(dt)
+            RM.MAddData(rs, "Head")
         Catch ex As Exception
             Err.Raise(1, , "数据加载失败")
         End Try
@@ -148,14 +148,14 @@ Public Class RMPrint
             ' tables are bound.
             RM.MClearData()
             RM.MClearV()
-            Dim SS As ADODB.Recordset
+            Dim rs As ADODB.Recordset
             Dim i As Integer
             ' Tables are registered by position as T0, T1 and so on. Reordering the DataSet tables
             ' changes which data a template's bands see.
             For i = 0 To Gridds.Tables.Count - 1 Step 1
-                SS = RM_DtToRs(Gridds.Tables(i))
-                If SS Is Nothing Then Err.Raise(1, , "数据加载失败")
-                RM.MAddData(SS, "T" & i)
+                rs = RM_DtToRs(Gridds.Tables(i))
+                If rs Is Nothing Then Err.Raise(1, , "数据加载失败")
+                RM.MAddData(rs, "T" & i)
             Next
         Catch ex As Exception
             ' Any failure is replaced by this generic message, and the original exception text is
@@ -179,11 +179,10 @@ Public Class RMPrint
         Dim com As New SqlCommand
         Dim tran As SqlTransaction = Nothing
         Try
-            Dim url As String = Application.StartupPath & "\Template" & "\" & RMFFileName
-            Dim bytes As Integer
-            Dim fs As New IO.FileStream(url, IO.FileMode.Open, IO.FileAccess.Read)
-            Dim a(CInt(fs.Length) - 1) As Byte
-            bytes = fs.Read(a, 0, fs.Length)
+            Dim FileName As String = Application.StartupPath & "\Template" & "\" & RMFFileName
+            Dim fs As New IO.FileStream(FileName, IO.FileMode.Open, IO.FileAccess.Read)
+            Dim TemplateData(CInt(fs.Length) - 1) As Byte
+            fs.Read(TemplateData, 0, fs.Length)
             fs.Dispose()
             ' conn is opened here and always closed in Finally, even when the save fails.
             conn.Open()
@@ -195,7 +194,7 @@ Public Class RMPrint
             With com
                 .Parameters.Clear()
                 .Parameters.Add("@TID", SqlDbType.Int).Value = TID
-                .Parameters.Add("@Template", SqlDbType.Image).Value = a
+                .Parameters.Add("@Template", SqlDbType.Image).Value = TemplateData
                 .ExecuteNonQuery()
             End With
             tran.Commit()
@@ -228,15 +227,15 @@ Public Class RMPrint
         End If
         ' If this template has no row or a null value, the newest SystemTemplate row (highest TID)
         ' is used instead.
-        Dim Obj = BzSQL.GetDataScalar("Select Template from RPT_PrintTemplate where TID=" & TID)
+        Dim TemplateData = BzSQL.GetDataScalar("Select Template from RPT_PrintTemplate where TID=" & TID)
         Try
-            If IsDBNull(Obj) Then
+            If IsDBNull(TemplateData) Then
                 '动态业务对象不存在，查找是否存在系统模板
-                Obj = BzSQL.GetDataScalar("Select top 1 Template from SystemTemplate order by TID desc")
+                TemplateData = BzSQL.GetDataScalar("Select top 1 Template from SystemTemplate order by TID desc")
             Else
-                If Obj Is Nothing Then
+                If TemplateData Is Nothing Then
                     '动态业务对象不存在，查找是否存在系统模板
-                    Obj = BzSQL.GetDataScalar("Select top 1 Template from SystemTemplate order by TID desc")
+                    TemplateData = BzSQL.GetDataScalar("Select top 1 Template from SystemTemplate order by TID desc")
                 End If
             End If
         Catch ex As Exception
@@ -244,8 +243,8 @@ Public Class RMPrint
         End Try
 
         ' This is reached when neither the template row nor SystemTemplate yields data.
-        If IsDBNull(Obj) Or IsNothing(Obj) Then Err.Raise(1, , "系统模版加载失败,对象SystemTemplate")
-        Dim bs() As Byte = CType(Obj, Byte())
+        If IsDBNull(TemplateData) Or IsNothing(TemplateData) Then Err.Raise(1, , "系统模版加载失败,对象SystemTemplate")
+        Dim bs() As Byte = CType(TemplateData, Byte())
         If bs.Length > 0 Then
             Dim fs As IO.FileStream = IO.File.Create(FileName)
             fs.Write(bs, 0, bs.Length)
@@ -311,7 +310,7 @@ Public Class RMPrint
                 End Select
                 ' Any column type not listed above, such as TimeSpan, stops the conversion. The
                 ' Catch below then shows the message and returns Nothing.
-                If DataTypeTemp = 0 Then Err.Raise(1, , "没有对应的数据类型")
+                If DataTypeTemp = DataTypeEnum.adEmpty Then Err.Raise(1, , "没有对应的数据类型")
                 ' Fields are nullable so that DBNull cells can be assigned below.
                 RsTemp.Fields.Append(Col.ColumnName, DataTypeTemp, -1, FieldAttributeEnum.adFldIsNullable)
             Next
@@ -376,8 +375,7 @@ Public Class BzUpLoadFile
     End Function
     Public Function GetDownAddress(ByVal FileName As String) As String
         ' Only the file name part is used, e.g. "C:\a\b.pdf" gives DlWebServerURL & "b.pdf".
-        Dim DlServerPath As String = Module1.DlWebServerURL & My.Computer.FileSystem.GetName(FileName)
-        Return DlServerPath
+        Return Module1.DlWebServerURL & My.Computer.FileSystem.GetName(FileName)
     End Function
     ''' <summary>
     ''' Characters whose Asc code is not negative are copied unchanged.
@@ -385,21 +383,21 @@ Public Class BzUpLoadFile
     Public Function URLEncoding(ByVal vstrIn As String)
         Dim strReturn As String = ""
         Dim i As Integer
-        Dim strSpecialChars As String
-        Dim CDecimal As Integer, CChar1 As Integer, CChar2 As Integer
+        Dim ch As String
+        Dim charCode As Integer, highByte As Integer, lowByte As Integer
 
         For i = 1 To vstrIn.Length
-            strSpecialChars = Mid(vstrIn, i, 1)
-            If Asc(strSpecialChars) < 0 Then
-                CDecimal = Asc(strSpecialChars)
+            ch = Mid(vstrIn, i, 1)
+            If Asc(ch) < 0 Then
+                charCode = Asc(ch)
                 ' A negative Asc code is shifted into the unsigned range, e.g. -12345 becomes
                 ' 53191.
-                If CDecimal < 0 Then CDecimal = 65536 + CDecimal
-                CChar1 = CDecimal \ 256
-                CChar2 = CDecimal And 255
-                strReturn = strReturn & Hex(CChar1) & Hex(CChar2)
+                If charCode < 0 Then charCode = 65536 + charCode
+                highByte = charCode \ 256
+                lowByte = charCode And 255
+                strReturn = strReturn & Hex(highByte) & Hex(lowByte)
             Else
-                strReturn = strReturn & strSpecialChars
+                strReturn = strReturn & ch
             End If
         Next
 
