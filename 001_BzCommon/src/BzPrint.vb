@@ -8,11 +8,11 @@ Public Class BzPrint
     Public Shared Sub MsPrint(ByVal TypeID As Integer, ByVal TID As Long, Optional ByVal PrintModel As String = "显示打印机选择")
         ' TypeID is the printID, and the template's TID is what the procedure and RMPrint take. A
         ' NULL TID becomes 0, meaning not set.
-        Dim TypeID2 As Integer = BzSQL.GetDataScalar("select Isnull(TID,0) from dbo.RPT_PrintTemplate where  printID=" & TypeID)
-        If TypeID2 = 0 Then ShowMsg("打印模板未设置") : Exit Sub
-        Dim ds As DataSet = BzSQL.GetDataSet("Exec sp_GetPrintDetail @PTypeID=" & TypeID2 & ",@TID=" & TID & ",@UserName='" & Replace(UserName, "'", "''") & "'", "gg")
+        Dim TemplateID As Integer = BzSQL.GetDataScalar("select Isnull(TID,0) from dbo.RPT_PrintTemplate where  printID=" & TypeID)
+        If TemplateID = 0 Then ShowMsg("打印模板未设置") : Exit Sub
+        Dim ds As DataSet = BzSQL.GetDataSet("Exec sp_GetPrintDetail @PTypeID=" & TemplateID & ",@TID=" & TID & ",@UserName='" & Replace(UserName, "'", "''") & "'", "gg")
 
-        Dim MyPrint As New RMPrint(TypeID2, ds)
+        Dim MyPrint As New RMPrint(TemplateID, ds)
 
         ' User 1 always gets the designer, whatever PrintModel says.
         If UserID = 1 Then MyPrint.PrintDesign() : Exit Sub
