@@ -17,8 +17,8 @@ Public Class BzProductThing
                 .CommandText = "Select Count(*) from Product_Thing where ID=@ID"
                 .Parameters.Clear()
                 .Parameters.Add("@ID", SqlDbType.Int).Value = ThingID
-                Dim b As Integer = .ExecuteScalar()
-                If b = 0 Then
+                Dim count As Integer = .ExecuteScalar()
+                If count = 0 Then
                     .CommandText = "Insert into Product_Thing (ID,Things) Values (@ID,@Things)"
                 Else
                     .CommandText = "Update Product_Thing set Things=@Things where ID=@ID"
