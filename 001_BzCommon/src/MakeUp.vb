@@ -9,17 +9,17 @@ Public Class MakeUp
                                             AND mr.RuleType = 1 WHERE c.ContractID=@ContractID"
         Dim paramsCount As List(Of SqlParameter) = New List(Of SqlParameter)
         paramsCount.Add(BzSQL.GetSqlParameter("ContractID", SqlDbType.Int, ContractID))
-        Dim flg As Integer = CInt(BzSQL.GetDataScalarBySQL(sqlcount, paramsCount))
+        Dim ruleCount As Integer = CInt(BzSQL.GetDataScalarBySQL(sqlcount, paramsCount))
         ' Or does not short-circuit, so the count query runs even when AlwaysShow is set. Any
         ' matching joined row opens the dialog.
-        If flg > 0 Or AlwaysShow Then
-            Dim radioSet As New frmMakeupSet
-            radioSet.AlwaysShow = AlwaysShow
+        If ruleCount > 0 Or AlwaysShow Then
+            Dim makeupSet As New frmMakeupSet
+            makeupSet.AlwaysShow = AlwaysShow
 
-            radioSet.StartPosition = FormStartPosition.CenterScreen
-            radioSet.ContractID = ContractID
+            makeupSet.StartPosition = FormStartPosition.CenterScreen
+            makeupSet.ContractID = ContractID
             ' This is modal and returns only after the dialog closes.
-            radioSet.ShowDialog()
+            makeupSet.ShowDialog()
         End If
     End Sub
 
