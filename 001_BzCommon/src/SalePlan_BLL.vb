@@ -58,18 +58,18 @@ Public Class SalePlan_BLL
 
                         End If
                         If PlayPlan Then  '销售表是否需要显示出来，要求用户确认确认。
-                            Dim fPlanDt As New frmPlanConfirm
-                            fPlanDt.Text = PlanTitle & "-销售方案确认"
-                            fPlanDt.dt = Saledt
-                            fPlanDt.StartPosition = FormStartPosition.CenterScreen
-                            fPlanDt.ShowDialog()
-                            If fPlanDt.IsConfirm Then  '如果选择了执行计划，标记UsePlan标识，同时生成一个saleDT的副本供外部所用
+                            Dim planConfirm As New frmPlanConfirm
+                            planConfirm.Text = PlanTitle & "-销售方案确认"
+                            planConfirm.dt = Saledt
+                            planConfirm.StartPosition = FormStartPosition.CenterScreen
+                            planConfirm.ShowDialog()
+                            If planConfirm.IsConfirm Then  '如果选择了执行计划，标记UsePlan标识，同时生成一个saleDT的副本供外部所用
                                 UsePlan = True
                                 OldSaledt = Saledt.Copy()
                             Else
                                 Saledt = OldSaledt.Copy()  '如果用户选择了不执行方案，则恢复到原始的数据表
                             End If
-                            fPlanDt.Dispose()
+                            planConfirm.Dispose()
 
                         End If
                     Next
