@@ -9,7 +9,7 @@ Public Class frmLossCheckList
     Public Delegate Sub TransfDelegate(ByVal NewF As Form, ByVal FName As String)
     Public Event OpenNew As TransfDelegate
 
-    Private Sub frmMakeUpReceiveList_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub frmLossCheckList_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ' Until a record is double-clicked, the FID is 0, so printing or reversing works against
         ' FID 0.
         DgvDetail.Tag = 0
@@ -23,7 +23,7 @@ Public Class frmLossCheckList
 
     Private Sub ClientName_KeyDown(sender As Object, e As KeyEventArgs) Handles ClientName.KeyDown
         If e.KeyCode = Keys.Enter Then
-            If CStr(ClientName.Text.Trim) <> String.Empty Then
+            If ClientName.Text.Trim <> String.Empty Then
                 ' ClientName.Tag keeps the chosen ClientID, but Bind filters on the typed text,
                 ' not on the Tag.
                 Dim OneRow As DataRow = BzPop.PopClients(ClientName.Text.Trim, BzPop.ClientTypes.Supplier, False)
@@ -40,7 +40,7 @@ Public Class frmLossCheckList
     End Sub
     Private Sub ClientName_LostFocus(sender As Object, e As EventArgs) Handles ClientName.LostFocus
         ' Clearing the text also resets the ClientID, so a stale supplier ID is not left behind.
-        If CStr(ClientName.Text.Trim) = String.Empty Then ClientName.Tag = 0
+        If ClientName.Text.Trim = String.Empty Then ClientName.Tag = 0
     End Sub
 
     Private Sub AddNew_Click(sender As Object, e As EventArgs) Handles AddNew.Click
@@ -223,18 +223,18 @@ Public Class frmLossCheckList
         Return NoTaxSum
     End Function
     Private Sub tlReverse2_Click(sender As Object, e As EventArgs) Handles tlReverse2.Click
-        Dim reverseTag As Integer
+        Dim anyTicked As Integer
         ' The whole grid is checked before any database work. It records whether anything is
         ' ticked, and it stops if a ticked line was already reversed.
         For gi As Integer = 0 To DgvDetail.RowCount - 1
-            If Module1.CNull2(DgvDetail.Rows(gi).Cells("Reverse").Value, 0) = 1 Then reverseTag = 1
+            If Module1.CNull2(DgvDetail.Rows(gi).Cells("Reverse").Value, 0) = 1 Then anyTicked = 1
             If CBool(DgvDetail.Rows(gi).Cells("bReverse").Value) = True _
                 And Module1.CNull2(DgvDetail.Rows(gi).Cells("Reverse").Value, 0) = 1 Then
                 Module1.ShowMsg("不能对同一笔数据进行重复冲票！")
                 Exit Sub
             End If
         Next
-        If reverseTag = 0 Then BzMsg.ShowMsg("请选择要冲票的记录。") : Exit Sub
+        If anyTicked = 0 Then BzMsg.ShowMsg("请选择要冲票的记录。") : Exit Sub
         If Module1.ShowAsk("确定要冲票？") = False Then Exit Sub
         Dim tbParas As New List(Of SqlParameter)
         tbParas.Add(BzSQL.GetSqlParameter("@FID", SqlDbType.Int, DgvDetail.Tag))
