@@ -265,12 +265,12 @@ Public Class frmMakeUpReceiveList
             Exit Sub
         End If
         If DgvDetail.Columns(e.ColumnIndex).Name = "FormNumber" Then
-            Dim ff As frmMakeUpDetail = New frmMakeUpDetail
+            Dim detailForm As New frmMakeUpDetail
             ' FID in this grid is the related price-difference form, not the receipt in
             ' DgvDetail.Tag.
-            ff.FID = DgvDetail.CurrentRow.Cells("FID").Value
-            ff.StartPosition = FormStartPosition.CenterScreen
-            ff.ShowDialog()
+            detailForm.FID = DgvDetail.CurrentRow.Cells("FID").Value
+            detailForm.StartPosition = FormStartPosition.CenterScreen
+            detailForm.ShowDialog()
         End If
 
     End Sub
@@ -288,13 +288,13 @@ Public Class frmMakeUpReceiveList
     ''' Sums TaxTotal of the ticked lines as a positive number; the caller negates it.
     ''' </summary>
     Function GetSum()
-        Dim Q As Double = 0.0
+        Dim taxSum As Double = 0.0
         For i = 0 To DgvDetail.RowCount - 1
             If DgvDetail.Rows(i).Cells("Reverse").Value = 1 Then
-                Q = Q + DgvDetail.Rows(i).Cells("TaxTotal").Value
+                taxSum = taxSum + DgvDetail.Rows(i).Cells("TaxTotal").Value
             End If
         Next
-        Return Q
+        Return taxSum
     End Function
     ''' <summary>
     ''' Second step of reversal. Every ticked line becomes a negative line under one new
@@ -302,10 +302,10 @@ Public Class frmMakeUpReceiveList
     ''' lines.
     ''' </summary>
     Private Sub tlReverse2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tlReverse2.Click
-        Dim b As Integer '冲票是否有选中
+        Dim anyTicked As Integer '冲票是否有选中
         For i = 0 To DgvDetail.RowCount - 1
             If CNull2(DgvDetail.Rows(i).Cells("Reverse").Value, 0) = 1 Then
-                b = 1
+                anyTicked = 1
             End If
             ' One ticked line that was already reversed stops the whole run before anything is
             ' written.
@@ -314,7 +314,7 @@ Public Class frmMakeUpReceiveList
                 Exit Sub
             End If
         Next
-        If b = 0 Then
+        If anyTicked = 0 Then
             BzMsg.ShowMsg("请选择要冲票的记录。")
             Exit Sub
         End If
@@ -327,7 +327,7 @@ Public Class frmMakeUpReceiveList
         dt = GetDataTableBySQL("Select * from MakeUp_Form where FID=@FID", fp)
         Dim Mycmd As New SqlClient.SqlCommand
         Dim Tran As SqlClient.SqlTransaction = Nothing
-        Dim Maxid As Integer
+        Dim newFID As Integer
         Dim F_Number As Long
         Try
             '**************************  打开连接与启动事务
@@ -356,7 +356,7 @@ Public Class frmMakeUpReceiveList
             Mycmd.ExecuteNonQuery()
             ' The new header FID comes back as an output parameter. Each reversal line below is
             ' attached to it.
-            Maxid = Mycmd.Parameters("@FID").Value
+            newFID = Mycmd.Parameters("@FID").Value
             F_Number = Mycmd.Parameters("@FormNumber").Value
 
             '************************** 插入表单明细
@@ -368,7 +368,7 @@ Public Class frmMakeUpReceiveList
                     ' command. Otherwise the previous command's parameters would be sent too.
                     Mycmd.Parameters.Clear()
                     Mycmd.Parameters.Add("@DetailID", SqlDbType.Int).Direction = ParameterDirection.Output
-                    Mycmd.Parameters.Add("@FID", SqlDbType.Int).Value = Maxid
+                    Mycmd.Parameters.Add("@FID", SqlDbType.Int).Value = newFID
                     ' Carries the same related form FID as the original line, so the negative line
                     ' points at the same price-difference form.
                     Mycmd.Parameters.Add("@RelatedID", SqlDbType.Int).Value = DgvDetail.Rows(i).Cells("FID").Value
