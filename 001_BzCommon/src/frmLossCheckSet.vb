@@ -86,11 +86,11 @@ Public Class frmLossCheckSet
 
     '勾选行的收款金额合计
     Public Sub Count()
-        Dim m As Double
+        Dim taxSum As Double
         For i As Integer = 0 To Dgv.Rows.Count - 1
-            If Module1.CNull2(Dgv.Rows(i).Cells("flg").Value, 0) = 1 Then m += Module1.CNull2(Dgv.Rows(i).Cells("TaxTotal").Value, 0)
+            If Module1.CNull2(Dgv.Rows(i).Cells("flg").Value, 0) = 1 Then taxSum += Module1.CNull2(Dgv.Rows(i).Cells("TaxTotal").Value, 0)
         Next
-        Me.lblTaxSum.Text = Format(m, "0.00")
+        Me.lblTaxSum.Text = Format(taxSum, "0.00")
     End Sub
 
     Private Sub Dgv_CellEndEdit(sender As Object, e As DataGridViewCellEventArgs) Handles Dgv.CellEndEdit

@@ -81,11 +81,11 @@ Public Class frmMakeUpReceiveSet
 
     '勾选行的收款金额合计
     Public Sub Count()
-        Dim m As Double
+        Dim taxSum As Double
         For i As Integer = 0 To Dgv.Rows.Count - 1
-            If CNull2(Dgv.Rows(i).Cells("flg").Value, 0) = 1 Then m += Math.Round(CDbl(CNull2(Dgv.Rows(i).Cells("TaxTotal").Value, 0)), 2)
+            If CNull2(Dgv.Rows(i).Cells("flg").Value, 0) = 1 Then taxSum += Math.Round(CDbl(CNull2(Dgv.Rows(i).Cells("TaxTotal").Value, 0)), 2)
         Next
-        Me.lblTaxSum.Text = Format(m, "0.00")
+        Me.lblTaxSum.Text = Format(taxSum, "0.00")
     End Sub
 
     Private Sub Dgv_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles Dgv.CellEndEdit
@@ -103,10 +103,10 @@ Public Class frmMakeUpReceiveSet
     Private Sub Dgv_CellMouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles Dgv.CellMouseDoubleClick
         If e.RowIndex = -1 Or e.ColumnIndex = -1 Then Exit Sub
         If Dgv.Columns(e.ColumnIndex).Name = "FormNumber" Then
-            Dim ff As New frmMakeUpDetail
-            ff.FID = Dgv.Rows(e.RowIndex).Cells("FID").Value
-            ff.StartPosition = FormStartPosition.CenterScreen
-            ff.ShowDialog()
+            Dim detailForm As New frmMakeUpDetail
+            detailForm.FID = Dgv.Rows(e.RowIndex).Cells("FID").Value
+            detailForm.StartPosition = FormStartPosition.CenterScreen
+            detailForm.ShowDialog()
         End If
     End Sub
 
