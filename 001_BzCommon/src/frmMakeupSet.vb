@@ -199,14 +199,14 @@ Public Class frmMakeupSet
 
     '金额
     Public Sub Count()
-        Dim m As Double
+        Dim taxSum As Double
         For i As Integer = 0 To Dgv.Rows.Count - 1
             ' Only rows with a product count toward the displayed total.
             If CNull2(Dgv.Rows(i).Cells("PID").Value, 0) <> 0 Then
-                m += CNull2(Dgv.Rows(i).Cells("TaxTotal").Value, 0)
+                taxSum += CNull2(Dgv.Rows(i).Cells("TaxTotal").Value, 0)
             End If
         Next
-        Me.lblTaxSum.Text = Format(m, "0.00")
+        Me.lblTaxSum.Text = Format(taxSum, "0.00")
     End Sub
 
     Private Sub btnSubmit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSubmit.Click
@@ -218,10 +218,10 @@ Public Class frmMakeupSet
         Dim s As String = ""
         If Me.ClientName.Tag = 0 Then s = s & "请输入供应商信息。" & vbNewLine
 
-        Dim ProductRowIDX As Integer = 0
+        Dim anyProduct As Integer = 0
         For i As Integer = 0 To Me.Dgv.RowCount - 1
             If CNull2(Dgv.Rows(i).Cells("PID").Value, 0) <> 0 Then
-                ProductRowIDX = 1
+                anyProduct = 1
                 ' A zero is reported the same as a missing value.
                 If CNull2(Dgv.Rows(i).Cells("Quantity").Value, 0) = 0 Then
                     s = s & "商品：" & Me.Dgv.Rows(i).Cells("PName").Value & "-数量未输入。" & vbNewLine
@@ -236,7 +236,7 @@ Public Class frmMakeupSet
         Next
 
         ' At least one row with a product is required.
-        If ProductRowIDX = 0 Then s = s & "请输入商品内容。" & vbNewLine
+        If anyProduct = 0 Then s = s & "请输入商品内容。" & vbNewLine
         Return s
     End Function
 
