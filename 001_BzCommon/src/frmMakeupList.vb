@@ -114,8 +114,7 @@ Public Class frmMakeupList
 
             Dim TextColumn As New DataGridViewTextBoxColumn
             For i As Integer = 0 To dt.Columns.Count - 1
-                Dim ColName As String = dt.Columns(i).ColumnName
-                Select Case ColName
+                Select Case dt.Columns(i).ColumnName
                     Case "ClientCode"
                         .Columns.Add(BzDgv.NewTextColumn("供应商编码", "ClientCode", 80, True, "", True, True, False))
                     Case "ClientName"
@@ -180,8 +179,7 @@ Public Class frmMakeupList
 
             Dim TextColumn As New DataGridViewTextBoxColumn
             For i As Integer = 0 To dt.Columns.Count - 1
-                Dim ColName As String = dt.Columns(i).ColumnName
-                Select Case ColName
+                Select Case dt.Columns(i).ColumnName
                     Case "PCode"
                         .Columns.Add(BzDgv.NewTextColumn("商品编码", "PCode", 80, True, "", True, True, False))
                     Case "PName"
@@ -265,19 +263,19 @@ Public Class frmMakeupList
     ''' original. If any step fails, nothing is kept.
     ''' </summary>
     Private Sub tlReverse2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tlReverse2.Click
-        Dim Reverse As Integer
+        Dim anyTicked As Integer
         ' All checks finish before anything is written. One ticked line that is already reversed
         ' cancels the whole action, even when other ticked lines are valid.
         For i As Integer = 0 To DgvDetail.RowCount - 1
             If CNull2(DgvDetail.Rows(i).Cells("Reverse").Value, 0) = 1 Then
-                Reverse = 1
+                anyTicked = 1
             End If
             If CBool(DgvDetail.Rows(i).Cells("bReverse").Value) = True And CNull2(DgvDetail.Rows(i).Cells("Reverse").Value, 0) = 1 Then
                 ShowMsg("不能对同一笔数据进行重复冲票！")
                 Exit Sub
             End If
         Next
-        If Reverse = 0 Then
+        If anyTicked = 0 Then
             BzMsg.ShowMsg("请选择要冲票的记录。")
             Exit Sub
         End If
