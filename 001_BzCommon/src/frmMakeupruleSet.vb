@@ -25,7 +25,6 @@ Public Class frmMakeupruleSet
 
         With Me.Dgv
             Dim i As Integer
-            Dim op As String
 
             ' Old columns are cleared, and auto-generation is off, so only the columns added below
             ' appear, in the order the procedure returns them.
@@ -42,8 +41,7 @@ Public Class frmMakeupruleSet
             .ColumnHeadersDefaultCellStyle.WrapMode = DataGridViewTriState.False
             Dim dc As New System.Windows.Forms.DataGridViewTextBoxColumn
             For i = 0 To dt.Columns.Count - 1
-                op = CStr(dt.Columns(i).ColumnName)
-                Select Case op
+                Select Case dt.Columns(i).ColumnName
                     Case "ClientCode"
                         .Columns.Add(BzDgv.NewTextColumn("往来户编码", "ClientCode", 80, True, "", True, True, False))
                     Case "ClientName"
@@ -176,8 +174,7 @@ Public Class frmMakeupruleSet
     End Sub
 
     Private Sub PName_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles PName.KeyDown
-        ' Key code 13 is Enter.
-        If e.KeyCode = 13 Then
+        If e.KeyCode = Keys.Enter Then
             If Me.PName.Text.Trim = "" Then Exit Sub
             Dim row As DataRow = BzPop.PopProducts(Me.PName.Text.Trim, -1, False, False, False, False)
             If row Is Nothing Then
@@ -198,7 +195,7 @@ Public Class frmMakeupruleSet
     End Sub
 
     Private Sub ClientName_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles ClientName.KeyDown
-        If e.KeyCode = 13 Then
+        If e.KeyCode = Keys.Enter Then
             If Me.ClientName.Text.Trim = "" Then Exit Sub
             Dim row As DataRow = BzPop.PopClients(Me.ClientName.Text.Trim, BzPop.ClientTypes.Supplier, False)
             If row Is Nothing Then
