@@ -33,7 +33,7 @@ Public Class frmPopPutOnList
             ' The grid shows dt's default view, the same view confirm filters.
             .DataSource = dt.DefaultView
             .ColumnHeadersDefaultCellStyle.WrapMode = DataGridViewTriState.False
-            Dim typeColumn As DataGridViewTextBoxColumn = New DataGridViewTextBoxColumn()
+            Dim hiddenColumn As DataGridViewTextBoxColumn = New DataGridViewTextBoxColumn()
             ' Columns follow whatever the procedure returns. Unknown columns stay bound but
             ' hidden. The result must include flg for select-all and confirm to work.
             For i As Integer = 0 To dt.Columns.Count - 1
@@ -69,11 +69,11 @@ Public Class frmPopPutOnList
                     Case "flg"
                         .Columns.Add(NewChekColumn("选择", "flg", 40, False))
                     Case Else
-                        typeColumn = New DataGridViewTextBoxColumn()
-                        typeColumn.DataPropertyName = dt.Columns(i).ColumnName
-                        typeColumn.Name = dt.Columns(i).ColumnName
-                        typeColumn.Visible = False
-                        .Columns.Add(typeColumn)
+                        hiddenColumn = New DataGridViewTextBoxColumn()
+                        hiddenColumn.DataPropertyName = dt.Columns(i).ColumnName
+                        hiddenColumn.Name = dt.Columns(i).ColumnName
+                        hiddenColumn.Visible = False
+                        .Columns.Add(hiddenColumn)
                 End Select
             Next i
         End With
