@@ -1,6 +1,6 @@
 Public Class frmProductThing
     Dim dt As DataTable
-    Private Sub frmProductInventory_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub frmProductThing_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Call Bind()
     End Sub
 
@@ -104,7 +104,7 @@ Public Class frmProductThing
         ' it as clickable for Dgv_CellMouseClick.
         Dgv.Columns.Item("LastTaxTotal").DefaultCellStyle.Font = New Font("宋体", 10, FontStyle.Underline)
         Dgv.Columns.Item("LastTaxTotal").DefaultCellStyle.ForeColor = Color.Blue
-        Dgv.Columns.Item("LastTaxTotal").ToolTipText = String.Format("点击查看相关明细")
+        Dgv.Columns.Item("LastTaxTotal").ToolTipText = "点击查看相关明细"
 
     End Sub
 

@@ -3,7 +3,7 @@ Imports System.Windows.Forms
 Public Class frmProductThingLocal
     Dim dt As DataTable
 
-    Private Sub frmProductInventory_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub frmProductThingLocal_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Bind()
     End Sub
 
@@ -158,7 +158,7 @@ Public Class frmProductThingLocal
 
         Dgv.Columns("LastTaxTotal").DefaultCellStyle.Font = New Font("宋体", 10, FontStyle.Underline)
         Dgv.Columns("LastTaxTotal").DefaultCellStyle.ForeColor = Color.Blue
-        Dgv.Columns("LastTaxTotal").ToolTipText = $"点击查看相关明细"
+        Dgv.Columns("LastTaxTotal").ToolTipText = "点击查看相关明细"
     End Sub
 
     Private Sub PName_LostFocus(sender As Object, e As EventArgs) Handles PName.LostFocus
