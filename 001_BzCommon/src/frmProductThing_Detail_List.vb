@@ -75,8 +75,8 @@ Public Class frmProductThing_Detail_List
         If e.ColumnIndex = -1 Or e.RowIndex = -1 Then Exit Sub
         If Dgv.Columns(e.ColumnIndex).Name = "btn" Then
             Dim frm As New frmProductThing_Detail_Add
-            frm.DetailID = CLng(Dgv.CurrentRow.Cells("DetailID").Value)
-            frm.ID = CLng(Dgv.CurrentRow.Cells("FID").Value)
+            frm.DetailID = Dgv.CurrentRow.Cells("DetailID").Value
+            frm.ID = Dgv.CurrentRow.Cells("FID").Value
             frm.StartPosition = FormStartPosition.CenterScreen
             frm.ShowDialog()
             frm.Dispose()
