@@ -15,12 +15,12 @@ Public Class frmProductThing_Detail_Add
                  FROM  dbo.Product_Thing_Detail pd
              where pd.DetailID=@DetailID"
 
-        Dim SqlText2 As New List(Of SqlClient.SqlParameter)
-        SqlText2.Add(BzSQL.GetSqlParameter("DetailID", SqlDbType.Int, DetailID))
+        Dim params As New List(Of SqlClient.SqlParameter)
+        params.Add(BzSQL.GetSqlParameter("DetailID", SqlDbType.Int, DetailID))
 
         ' Rows(0) expects exactly one row for DetailID; with none it throws before any field is
         ' filled.
-        Dim Dr As DataRow = BzSQL.GetDataTableBySQL(sqltext, SqlText2).Rows(0)
+        Dim Dr As DataRow = BzSQL.GetDataTableBySQL(sqltext, params).Rows(0)
         ' Setting SelectedValue only works because BindCombox has already bound the list in Load.
         ExecutType.SelectedValue = CInt(Dr("ExecutType"))
         ExecutDate.Value = Dr("ExecutDate")
@@ -32,8 +32,7 @@ Public Class frmProductThing_Detail_Add
 
     Sub BindCombox()
         Dim sqltext = "Select OpValue,OpName from Option_Text where OpTypeID in (1,6)"
-        Dim DT = BzSQL.GetDataTable(sqltext)
-        ExecutType.DataSource = DT
+        ExecutType.DataSource = BzSQL.GetDataTable(sqltext)
         ExecutType.DisplayMember = "OpName"
         ExecutType.ValueMember = "OpValue"
     End Sub
