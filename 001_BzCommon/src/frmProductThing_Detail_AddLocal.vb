@@ -1,7 +1,7 @@
 Public Class frmProductThing_Detail_AddLocal
     Public ID As Int64
     Public DetailID As Int64 = 0
-    Private Sub frmProductThing_Detail_Add_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub frmProductThing_Detail_AddLocal_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ' A new entry defaults to today; Bind overwrites this for an existing entry.
         ExecutDate.Value = Now.Date
         ' BindCombox must run before Bind, because setting ExecutType.SelectedValue only selects
@@ -27,8 +27,7 @@ Public Class frmProductThing_Detail_AddLocal
         Note.Text = dr("Note")
     End Sub
     Sub BindCombox()
-        Dim dt As DataTable = BzSQL.GetDataTable("Select OpValue,OpName from Option_Text where OpTypeID in (1,6)")
-        ExecutType.DataSource = dt
+        ExecutType.DataSource = BzSQL.GetDataTable("Select OpValue,OpName from Option_Text where OpTypeID in (1,6)")
         ExecutType.DisplayMember = "OpName"
         ExecutType.ValueMember = "OpValue"
     End Sub

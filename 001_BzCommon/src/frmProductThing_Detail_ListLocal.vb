@@ -1,6 +1,6 @@
 Public Class frmProductThing_Detail_ListLocal
     Public ID As Long
-    Private Sub frmProductThing_Detail_List_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmProductThing_Detail_ListLocal_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Bind()
     End Sub
 
