@@ -13,13 +13,13 @@ Public Class MakeUp
         ' Or does not short-circuit, so the count query runs even when AlwaysShow is set. Any
         ' matching joined row opens the dialog.
         If flg > 0 Or AlwaysShow Then
-            Dim radioSet As New frmMakeupSet
-            radioSet.AlwaysShow = AlwaysShow
+            Dim makeupForm As New frmMakeupSet
+            makeupForm.AlwaysShow = AlwaysShow
 
-            radioSet.StartPosition = FormStartPosition.CenterScreen
-            radioSet.ContractID = ContractID
+            makeupForm.StartPosition = FormStartPosition.CenterScreen
+            makeupForm.ContractID = ContractID
             ' This is modal and returns only after the dialog closes.
-            radioSet.ShowDialog()
+            makeupForm.ShowDialog()
         End If
     End Sub
 
