@@ -11,15 +11,15 @@ Public Class frmMakeUpDetail
     Public Sub Bind()
         Dim p As New List(Of SqlParameter)
         p.Add(GetSqlParameter("@FID", SqlDbType.Int, FID))
-        Dim h As DataTable = GetDataTableBySQL("Select f.FormNumber,c.ClientName,f.SystemDate,f.PurDate,f.TaxSum,IsNull(f.TaxPaidSum,0) as TaxPaidSum,f.Note from MakeUp_Form f join Clients c on f.ClientID=c.ClientID where f.FID=@FID", p)
-        If h.Rows.Count > 0 Then
-            FormNumber.Text = h.Rows(0)("FormNumber").ToString
-            ClientName.Text = CNull(h.Rows(0)("ClientName"), "")
-            SystemDate.Text = Format(h.Rows(0)("SystemDate"), "yyyy-MM-dd")
-            PurDate.Text = If(IsDBNull(h.Rows(0)("PurDate")), "", Format(h.Rows(0)("PurDate"), "yyyy-MM-dd"))
-            TaxSum.Text = Format(CNull2(h.Rows(0)("TaxSum"), 0), "0.00")
-            TaxPaidSum.Text = Format(CNull2(h.Rows(0)("TaxPaidSum"), 0), "0.00")
-            Note.Text = CNull(h.Rows(0)("Note"), "")
+        Dim header As DataTable = GetDataTableBySQL("Select f.FormNumber,c.ClientName,f.SystemDate,f.PurDate,f.TaxSum,IsNull(f.TaxPaidSum,0) as TaxPaidSum,f.Note from MakeUp_Form f join Clients c on f.ClientID=c.ClientID where f.FID=@FID", p)
+        If header.Rows.Count > 0 Then
+            FormNumber.Text = header.Rows(0)("FormNumber").ToString
+            ClientName.Text = CNull(header.Rows(0)("ClientName"), "")
+            SystemDate.Text = Format(header.Rows(0)("SystemDate"), "yyyy-MM-dd")
+            PurDate.Text = If(IsDBNull(header.Rows(0)("PurDate")), "", Format(header.Rows(0)("PurDate"), "yyyy-MM-dd"))
+            TaxSum.Text = Format(CNull2(header.Rows(0)("TaxSum"), 0), "0.00")
+            TaxPaidSum.Text = Format(CNull2(header.Rows(0)("TaxPaidSum"), 0), "0.00")
+            Note.Text = CNull(header.Rows(0)("Note"), "")
         End If
 
         Dim pd As New List(Of SqlParameter)
