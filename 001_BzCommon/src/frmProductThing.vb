@@ -52,7 +52,7 @@ Public Class frmProductThing
 
             .ColumnHeadersDefaultCellStyle.WrapMode = DataGridViewTriState.False
 
-            Dim col0 As New DataGridViewTextBoxColumn
+            Dim col As New DataGridViewTextBoxColumn
             For i As Integer = 0 To dt.Columns.Count - 1
                 Select Case dt.Columns.Item(i).ColumnName
                     Case "PCode"
@@ -87,11 +87,11 @@ Public Class frmProductThing
                     ' Cells("ID") can find them. The procedure must return an ID column, or the
                     ' clicks below fail.
                     Case Else
-                        col0 = New DataGridViewTextBoxColumn
-                        col0.DataPropertyName = dt.Columns.Item(i).ColumnName
-                        col0.Name = dt.Columns.Item(i).ColumnName
-                        col0.Visible = False
-                        .Columns.Add(col0)
+                        col = New DataGridViewTextBoxColumn
+                        col.DataPropertyName = dt.Columns.Item(i).ColumnName
+                        col.Name = dt.Columns.Item(i).ColumnName
+                        col.Visible = False
+                        .Columns.Add(col)
                 End Select
             Next
             ' The name "btn" is what Dgv_CellClick matches to open the edit form.

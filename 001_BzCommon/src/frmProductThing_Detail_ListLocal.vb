@@ -64,7 +64,7 @@ Public Class frmProductThing_Detail_ListLocal
 
             .ColumnHeadersDefaultCellStyle.WrapMode = DataGridViewTriState.False
 
-            Dim col2 = New DataGridViewTextBoxColumn
+            Dim col = New DataGridViewTextBoxColumn
             .Columns.Add(BzDgv.NewTextColumn("操作类型", "ExecutTypeName", 80, True, "", True, True, False))
             ' Columns appear in query order, with the recorder name placed right after the payment
             ' method. Unlisted fields become hidden columns so DetailID and FID can still be read
@@ -91,11 +91,11 @@ Public Class frmProductThing_Detail_ListLocal
                         .Columns.Add(BzDgv.NewTextColumn("备注", "Note", 160, True, "", True, True, False))
                         Continue For
                 End Select
-                col2 = New DataGridViewTextBoxColumn
-                col2.DataPropertyName = dt.Columns(i).ColumnName
-                col2.Name = dt.Columns(i).ColumnName
-                col2.Visible = False
-                .Columns.Add(col2)
+                col = New DataGridViewTextBoxColumn
+                col.DataPropertyName = dt.Columns(i).ColumnName
+                col.Name = dt.Columns(i).ColumnName
+                col.Visible = False
+                .Columns.Add(col)
             Next
 
 
