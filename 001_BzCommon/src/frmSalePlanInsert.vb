@@ -12,7 +12,7 @@ Public Class frmSalePlanInsert
         SaleOrder.Tag = 1
         PCode.Tag = 0
         BindS()
-        BindMian()
+        BindMain()
         BindGive()
         If FID = 0 Then
             '新增
@@ -30,7 +30,7 @@ Public Class frmSalePlanInsert
 
     End Sub
 #Region " 单品种方案 "
-    Private Sub PName_KeyDown(sender As System.Object, e As System.Windows.Forms.KeyEventArgs) Handles PCode.KeyDown
+    Private Sub PCode_KeyDown(sender As System.Object, e As System.Windows.Forms.KeyEventArgs) Handles PCode.KeyDown
         If e.KeyCode = Keys.Enter Then
             If PCode.Text.Trim <> "" Then
                 Dim dr As DataRow
@@ -61,7 +61,7 @@ Public Class frmSalePlanInsert
             End If
         End If
     End Sub
-    Private Sub PName_LostFocus(sender As System.Object, e As System.EventArgs) Handles PCode.LostFocus
+    Private Sub PCode_LostFocus(sender As System.Object, e As System.EventArgs) Handles PCode.LostFocus
         ' Only an empty code resets the selection. Other edits keep the previous PID until Enter
         ' runs the lookup again.
         If PCode.Text.Trim = "" Then
@@ -117,9 +117,9 @@ Public Class frmSalePlanInsert
         Quantity.Value = 1
         ' DgvS is bound to dts with AllowUserToAddRows off, so its row count equals the number of
         ' price rows. After two rows are added the label reads "第3个" and the Tag is 3.
-        Dim lastrow As Integer = DgvS.Rows.Count
-        SaleOrder.Text = "第" & (lastrow + 1) & "个"
-        SaleOrder.Tag = lastrow + 1
+        Dim rowCount As Integer = DgvS.Rows.Count
+        SaleOrder.Text = "第" & (rowCount + 1) & "个"
+        SaleOrder.Tag = rowCount + 1
     End Sub
     Private Sub BindS()
         Dim selsql As String
@@ -264,13 +264,13 @@ Public Class frmSalePlanInsert
     Private Sub ClearPlanS_Click(sender As System.Object, e As System.EventArgs) Handles ClearPlanS.Click
         dts.Rows.Clear()
         ' With the rows cleared the count is 0, so numbering restarts at "第1个" and Tag 1.
-        Dim lastrow As Integer = DgvS.Rows.Count
-        SaleOrder.Text = "第" & (lastrow + 1) & "个"
-        SaleOrder.Tag = lastrow + 1
+        Dim rowCount As Integer = DgvS.Rows.Count
+        SaleOrder.Text = "第" & (rowCount + 1) & "个"
+        SaleOrder.Tag = rowCount + 1
     End Sub
 
 #End Region
-    Private Sub BindMian()
+    Private Sub BindMain()
         Dim selsql As String
         selsql = "SELECT PCode5 AS PCode,PName,Model,FromPlace,BaseUnit,UnitType,PuRate AS Quantity,PID FROM dbo.Level5Products WHERE PID=-1 "
         dtmain = BzSQL.GetDataTable(selsql)
@@ -407,18 +407,18 @@ Public Class frmSalePlanInsert
                     Me.DgvMain.CurrentRow.Cells("FromPlace").Value = dr("FromPlace")
                     Me.DgvMain.CurrentRow.Cells("UnitType").Value = dr("UnitType")
                     Me.DgvMain.CurrentRow.Cells("BaseUnit").Value = dr("BaseUnit")
-                    DgvMainGiveRowChange(Me.DgvMain.CurrentCell.RowIndex, Me.DgvMain.CurrentCell.ColumnIndex)
+                    DgvMainRowChange(Me.DgvMain.CurrentCell.RowIndex, Me.DgvMain.CurrentCell.ColumnIndex)
                 End If
             End If
         Else
-            DgvMainGiveRowChange(Me.DgvMain.CurrentCell.RowIndex, Me.DgvMain.CurrentCell.ColumnIndex)
+            DgvMainRowChange(Me.DgvMain.CurrentCell.RowIndex, Me.DgvMain.CurrentCell.ColumnIndex)
         End If
 
     End Sub
     ''' <summary>
     ''' Same navigation as DgvGiveRowChange, applied to the main-product grid.
     ''' </summary>
-    Public Sub DgvMainGiveRowChange(row As Integer, col As Integer)
+    Public Sub DgvMainRowChange(row As Integer, col As Integer)
         With Me.DgvMain
             Select Case .Columns(col).Name
                 Case "PCode"
