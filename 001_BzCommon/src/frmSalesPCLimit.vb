@@ -6,7 +6,7 @@ Imports System.Data.SqlClient
 ''' </summary>
 Public Class frmSalesPCLimit
     Public LimitModel As Integer = 1
-    Private Sub frmProductSaleLimit_Client_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmSalesPCLimit_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Both boxes start with Tag 0, which stands for no picked client or product.
         ClientCode.Tag = 0
         PCode.Tag = 0
@@ -29,7 +29,7 @@ Public Class frmSalesPCLimit
         Sales.DisplayMember = "UserName"
         Sales.ValueMember = "UserID"
     End Sub
-    Private Sub Search_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SearchClient.Click
+    Private Sub SearchClient_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SearchClient.Click
         BindC(1)
     End Sub
     Private Sub AddRelation_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AddRelation.Click
@@ -160,7 +160,7 @@ Public Class frmSalesPCLimit
         ' underline marks the cell that CellClick uses to show linked clients.
         DgvP.Columns("PName").DefaultCellStyle.Font = New Font("宋体", 9, FontStyle.Underline)
         DgvP.Columns("PName").DefaultCellStyle.ForeColor = Color.Blue
-        DgvP.Columns("PName").ToolTipText = String.Format("查看相应绑定客户信息")
+        DgvP.Columns("PName").ToolTipText = "查看相应绑定客户信息"
     End Sub
     ''' <summary>
     ''' TypeID 1 searches clients. TypeID 2 lists the clients linked to PID. TypeID 3 lists all
@@ -175,13 +175,13 @@ Public Class frmSalesPCLimit
             ' Builds a quoted list from the comma-separated areas and doubles any single quote.
             ' For example, "A,B'C" gives 'A','B''C'. Split always returns at least one item, so
             ' the Substring that removes the trailing comma never fails. An empty box gives ''.
-            Dim strArr() As String = Area.Text.Trim.Split(",")
-            Dim tempArea As String = ""
-            For Each item In strArr
-                tempArea = tempArea + "'" + item.Replace("'", "''") + "',"
+            Dim areas() As String = Area.Text.Trim.Split(",")
+            Dim quotedAreas As String = ""
+            For Each item In areas
+                quotedAreas = quotedAreas + "'" + item.Replace("'", "''") + "',"
             Next
-            tempArea = tempArea.Substring(0, tempArea.Length - 1)
-            params(2) = New SqlParameter("@Area", tempArea)
+            quotedAreas = quotedAreas.Substring(0, quotedAreas.Length - 1)
+            params(2) = New SqlParameter("@Area", quotedAreas)
             dt = BzSQL.GetDataTableByProcedure("Client_Get2", params)
         ElseIf TypeID = 2 And LimitModel = 1 Then
             ' Returns with the grid unchanged if no product is given.
@@ -249,7 +249,7 @@ Public Class frmSalesPCLimit
         ' The result must contain ClientName for this styling.
         DgvC.Columns("ClientName").DefaultCellStyle.Font = New Font("宋体", 9, FontStyle.Underline)
         DgvC.Columns("ClientName").DefaultCellStyle.ForeColor = Color.Blue
-        DgvC.Columns("ClientName").ToolTipText = String.Format("查看相应绑定商品信息")
+        DgvC.Columns("ClientName").ToolTipText = "查看相应绑定商品信息"
     End Sub
     ''' <summary>
     ''' Removes the link for every ticked product and ticked client pair, one call per pair. For
@@ -352,7 +352,7 @@ Public Class frmSalesPCLimit
         ShowMsg("保存成功！")
     End Sub
 #Region "弹出查询"
-    Private Sub PName_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles PCode.KeyDown
+    Private Sub PCode_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles PCode.KeyDown
         If e.KeyCode = Keys.Enter Then
             If PCode.Text.Trim = "" Then Exit Sub
             ' Tag keeps the picked PID. A cancelled lookup clears both the text and the ID.
@@ -368,14 +368,14 @@ Public Class frmSalesPCLimit
             SendKeys.Send("{TAB}")
         End If
     End Sub
-    Private Sub PName_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles PCode.LostFocus
+    Private Sub PCode_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles PCode.LostFocus
         ' An emptied box drops any ID kept from an earlier pick.
         If PCode.Text.Trim = "" Then PCode.Tag = 0
     End Sub
     Private Sub SearchProduct_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SearchProduct.Click
         BindP(1)
     End Sub
-    Private Sub txtClientName_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles ClientCode.KeyDown
+    Private Sub ClientCode_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles ClientCode.KeyDown
         If e.KeyCode = Keys.Enter Then
             If ClientCode.Text.Trim() = "" Then Exit Sub
             Dim dr As DataRow = BzPop.PopClients(ClientCode.Text.Trim, BzPop.ClientTypes.Customer, False)
@@ -390,7 +390,7 @@ Public Class frmSalesPCLimit
             SendKeys.Send("{TAB}")
         End If
     End Sub
-    Private Sub ClientName_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles ClientCode.LostFocus
+    Private Sub ClientCode_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles ClientCode.LostFocus
         If ClientCode.Text.Trim = "" Then ClientCode.Tag = 0
     End Sub
     ''' <summary>
@@ -434,7 +434,6 @@ Public Class frmSalesPCLimit
                 DgvP.CurrentRow.Cells("PID").Value = dr("PID")
                 DgvP.CurrentRow.Cells("Model").Value = dr("Model")
                 DgvP.CurrentRow.Cells("FromPlace").Value = dr("FromPlace")
-                DgvP.CurrentRow.Cells("PID").Value = dr("PID")
                 DgvP.CurrentRow.Cells("flg").Value = 1
                 DgvPRowChange(DgvP.CurrentCell.RowIndex, DgvP.CurrentCell.ColumnIndex)
             End If
