@@ -29,10 +29,10 @@ Public Class frmTaskAssessSet2
             .DataSource = dt
             .ColumnHeadersDefaultCellStyle.WrapMode = DataGridViewTriState.[False]
 
-            Dim DgvTxtCol1 As DataGridViewTextBoxColumn = New DataGridViewTextBoxColumn()
+            Dim col As DataGridViewTextBoxColumn = New DataGridViewTextBoxColumn()
 
-            For i1 = 0 To dt.Columns.Count - 1
-                Select Case dt.Columns(i1).ColumnName
+            For i = 0 To dt.Columns.Count - 1
+                Select Case dt.Columns(i).ColumnName
                     Case "UserName"
                         .Columns.Add(BzDgv.NewTextColumn("考核人", "UserName", 80, True, "", True, True, False))
 
@@ -43,11 +43,11 @@ Public Class frmTaskAssessSet2
                     ' Other columns, such as UserID and DetailID, are added hidden so that Insert
                     ' and delete can still read them through Cells by name.
                     Case Else
-                        DgvTxtCol1 = New DataGridViewTextBoxColumn()
-                        DgvTxtCol1.DataPropertyName = dt.Columns.Item(i1).ColumnName
-                        DgvTxtCol1.Name = dt.Columns.Item(i1).ColumnName
-                        DgvTxtCol1.Visible = False
-                        .Columns.Add(DgvTxtCol1)
+                        col = New DataGridViewTextBoxColumn()
+                        col.DataPropertyName = dt.Columns.Item(i).ColumnName
+                        col.Name = dt.Columns.Item(i).ColumnName
+                        col.Visible = False
+                        .Columns.Add(col)
                 End Select
             Next
         End With
@@ -61,18 +61,18 @@ Public Class frmTaskAssessSet2
     Private Sub UserName_KeyDown(sender As Object, e As KeyEventArgs) Handles UserName.KeyDown
         If e.KeyCode = Keys.Enter Then
             ' This matches the Users alias in the query below.
-            Dim CurCol As String = "u"
+            Dim usersAlias As String = "u"
             Dim SQLString As String = "Select u.LoginID,u.UserName,s.StoreName,UserID  from 
-                Users u Join Stores s on u.StoreID=s.StoreID where Status=1" & BzSQL.UserCode_Seach(UserName.Text.Trim, CurCol)
+                Users u Join Stores s on u.StoreID=s.StoreID where Status=1" & BzSQL.UserCode_Seach(UserName.Text.Trim, usersAlias)
 
             Dim p As New List(Of System.Data.SqlClient.SqlParameter)
             p.Add(BzSQL.GetSqlParameter("@UserCode", SqlDbType.NVarChar, 50, UserName.Text.Trim))
-            Dim odt As DataTable = BzSQL.GetDataTableBySQL(SQLString, p)
-            Dim cx As popType = New popType()
-            With cx
+            Dim users As DataTable = BzSQL.GetDataTableBySQL(SQLString, p)
+            Dim picker As popType = New popType()
+            With picker
                 .frmText = "人员选择"
                 .frmWith = 450
-                .dt = odt
+                .dt = users
                 .StartPosition = FormStartPosition.CenterScreen
                 .ShowDialog()
                 ' Ret is Nothing when the picker closes without a choice, and then nothing is
