@@ -91,7 +91,7 @@ Public Class frmTaskProgressDetail
                 .Note.Text = Dgv.CurrentRow.Cells("Note").Value
                 .Progress.Value = Dgv.CurrentRow.Cells("Progress").Value
                 .DetailID = Dgv.CurrentRow.Cells("DetailID").Value
-                .LinkLabel1.Text = Dgv.CurrentRow.Cells("FileName").Value
+                .FileLink.Text = Dgv.CurrentRow.Cells("FileName").Value
                 .StartPosition = FormStartPosition.CenterScreen
                 .ShowDialog()
                 Bind() '重新加载数据

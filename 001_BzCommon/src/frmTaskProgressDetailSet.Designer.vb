@@ -25,7 +25,7 @@ Partial Class frmTaskProgressDetailSet
         Me.GroupBox1 = New System.Windows.Forms.GroupBox()
         Me.Note = New System.Windows.Forms.TextBox()
         Me.GroupBox2 = New System.Windows.Forms.GroupBox()
-        Me.LinkLabel1 = New System.Windows.Forms.LinkLabel()
+        Me.FileLink = New System.Windows.Forms.LinkLabel()
         Me.AddFile = New System.Windows.Forms.Button()
         Me.CompleteTask = New System.Windows.Forms.CheckBox()
         Me.Progress = New System.Windows.Forms.NumericUpDown()
@@ -57,7 +57,7 @@ Partial Class frmTaskProgressDetailSet
         '
         'GroupBox2
         '
-        Me.GroupBox2.Controls.Add(Me.LinkLabel1)
+        Me.GroupBox2.Controls.Add(Me.FileLink)
         Me.GroupBox2.Controls.Add(Me.AddFile)
         Me.GroupBox2.Controls.Add(Me.CompleteTask)
         Me.GroupBox2.Controls.Add(Me.Progress)
@@ -70,12 +70,12 @@ Partial Class frmTaskProgressDetailSet
         Me.GroupBox2.TabIndex = 1
         Me.GroupBox2.TabStop = False
         '
-        'LinkLabel1
+        'FileLink
         '
-        Me.LinkLabel1.Location = New System.Drawing.Point(106, 43)
-        Me.LinkLabel1.Name = "LinkLabel1"
-        Me.LinkLabel1.Size = New System.Drawing.Size(316, 24)
-        Me.LinkLabel1.TabIndex = 5
+        Me.FileLink.Location = New System.Drawing.Point(106, 43)
+        Me.FileLink.Name = "FileLink"
+        Me.FileLink.Size = New System.Drawing.Size(316, 24)
+        Me.FileLink.TabIndex = 5
         '
         'AddFile
         '
@@ -149,6 +149,6 @@ Partial Class frmTaskProgressDetailSet
     Friend WithEvents Progress As System.Windows.Forms.NumericUpDown
     Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents CompleteTask As System.Windows.Forms.CheckBox
-    Friend WithEvents LinkLabel1 As System.Windows.Forms.LinkLabel
+    Friend WithEvents FileLink As System.Windows.Forms.LinkLabel
     Friend WithEvents AddFile As System.Windows.Forms.Button
 End Class

@@ -21,9 +21,9 @@ Public Class frmTaskProgressDetailSet
             ShowMsg(strError)
             Exit Sub
         End If
-        ' Upload runs before the transaction because it rewrites LinkLabel1.Text to the download
+        ' Upload runs before the transaction because it rewrites FileLink.Text to the download
         ' address, which is what @FileName sends below; a failed upload stops the save.
-        If Not UpdateFile() Then Exit Sub
+        If Not UploadFile() Then Exit Sub
         Dim _com As New SqlCommand
         Dim _trans As SqlTransaction = Nothing
         Try
@@ -42,7 +42,7 @@ Public Class frmTaskProgressDetailSet
                 .Parameters.Add("@Note", SqlDbType.NVarChar, 4000).Value = Note.Text
                 .Parameters.Add("@Progress", SqlDbType.Int).Value = Progress.Value
                 .Parameters.Add("@UserID", SqlDbType.Int).Value = UserID
-                .Parameters.Add("@FileName", SqlDbType.NVarChar, 255).Value = LinkLabel1.Text
+                .Parameters.Add("@FileName", SqlDbType.NVarChar, 255).Value = FileLink.Text
                 If CompleteTask.Checked = True Then
                     .Parameters.Add("@CompleteTask", SqlDbType.TinyInt).Value = 1
                 Else
@@ -104,49 +104,49 @@ Public Class frmTaskProgressDetailSet
 
     Private Sub AddFile_Click(sender As Object, e As EventArgs) Handles AddFile.Click
         Dim strPath As String
-        strPath = AskSaveAsFile("选择附件")
+        strPath = AskOpenFile("选择附件")
         If strPath <> "" Then
-            Me.LinkLabel1.Enabled = True
-            Me.LinkLabel1.Links.Clear()
-            Me.LinkLabel1.Links.Add(0, Len(strPath), strPath)
-            Me.LinkLabel1.Text = strPath
+            Me.FileLink.Enabled = True
+            Me.FileLink.Links.Clear()
+            Me.FileLink.Links.Add(0, Len(strPath), strPath)
+            Me.FileLink.Text = strPath
         End If
     End Sub
     '选择文件路径
-    Public Function AskSaveAsFile(Title As String) As String
+    Public Function AskOpenFile(Title As String) As String
         Dim dlg As New OpenFileDialog()
         dlg.Title = Title
         If (dlg.ShowDialog = DialogResult.OK) Then
-            AskSaveAsFile = dlg.FileName
+            AskOpenFile = dlg.FileName
         Else
-            AskSaveAsFile = ""
+            AskOpenFile = ""
         End If
     End Function
-    Private Sub LinkLabel1_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles LinkLabel1.LinkClicked
-        Me.LinkLabel1.Links(Me.LinkLabel1.Links.IndexOf(e.Link)).Visited = True
+    Private Sub FileLink_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles FileLink.LinkClicked
+        Me.FileLink.Links(Me.FileLink.Links.IndexOf(e.Link)).Visited = True
         ' 打开超过链接关联的文件或网页。
         System.Diagnostics.Process.Start(e.Link.LinkData.ToString())
     End Sub
     '上传附件
-    Public Function UpdateFile() As Boolean
+    Public Function UploadFile() As Boolean
         Dim up As New BzUpLoadFile
         Try
             Dim filePath As String
-            filePath = CNull(Me.LinkLabel1.Text, "")
+            filePath = CNull(Me.FileLink.Text, "")
             ' Text starting with "http" is already an uploaded address, so a second submit does
             ' not upload it again.
             If filePath <> "" AndAlso Strings.Left(filePath, 4) <> "http" Then
                 Dim filename As String = My.Computer.FileSystem.GetName(filePath)
-                filename = CreateObject("Scripting.FileSystemObject").GetExtensionName(filename)
+                Dim extension As String = CreateObject("Scripting.FileSystemObject").GetExtensionName(filename)
                 ' Stored name is a 14-digit timestamp, GenerateRandom(8), and the original
                 ' extension; "a.docx" becomes those 22 characters plus ".docx".
-                filename = Format(Now, "yyyyMMddHHmmss") & GenerateRandom(8) & "." & filename
+                filename = Format(Now, "yyyyMMddHHmmss") & GenerateRandom(8) & "." & extension
                 up.UpFile(filePath, filename)
                 ' Only the file-name part of the local path is swapped for the new name before
                 ' GetDownAddress maps it.
                 filePath = Replace(filePath, My.Computer.FileSystem.GetName(filePath), filename)
                 filePath = up.GetDownAddress(filePath)
-                Me.LinkLabel1.Text = filePath
+                Me.FileLink.Text = filePath
             End If
         Catch exp As Exception
             ShowErr(exp.Message)

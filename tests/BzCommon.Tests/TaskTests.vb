@@ -147,7 +147,7 @@ Public Class TaskTests
                           Dim s = DirectCast(d, frmTaskProgressDetailSet)
                           s.Note.Text = "器械区附件"
                           s.Progress.Value = 30
-                          s.LinkLabel1.Text = file   ' as AddFile sets it after its file dialog
+                          s.FileLink.Text = file   ' as AddFile sets it after its file dialog
                           s.BeginInvoke(Sub() s.Submit.PerformClick())
                       End Sub)
         Assert.Equal({"保存成功！"}, shown)
@@ -223,7 +223,7 @@ Public Class TaskTests
         Return Dialog(Sub() p.NewTask.PerformClick(), Sub(d)
                                                           Dim s = DirectCast(d, frmTaskProgressDetailSet)
                                                           s.Note.Text = note
-                                                          s.LinkLabel1.Text = file
+                                                          s.FileLink.Text = file
                                                           If progress > 0 Then s.Progress.Value = progress Else s.CompleteTask.Checked = True
                                                           shownProgress.Add(s.Progress.Value)
                                                           If submit Then s.Submit.PerformClick()
