@@ -9,7 +9,6 @@ Public Class frmTaskProgressDetail
     End Sub
 
     Private Sub Bind()
-        Dim ColName As String
         Dim Col As DataGridViewTextBoxColumn
         Dim i As Integer
         Dim Dt As DataTable = GetDataTable("SELECT  Note,Progress,u.UserName,DetailID,SystemDate,TaskID,td.FileName 
@@ -31,8 +30,7 @@ Public Class frmTaskProgressDetail
             .ColumnHeadersDefaultCellStyle.WrapMode = DataGridViewTriState.False
             Col = New DataGridViewTextBoxColumn
             For i = 0 To Dt.Columns.Count - 1
-                ColName = Dt.Columns(i).ColumnName
-                Select Case ColName
+                Select Case Dt.Columns(i).ColumnName
                     Case "UserName"
                         .Columns.Add(NewTextColumn("创建人", "UserName", 80, True, "", True, True, False))
                     Case "Note"
