@@ -120,20 +120,20 @@ Public Class frmTaskSet2
     End Function
 
     Sub Insert()
-        Dim Uperr = SubmitValidate()
-        If Uperr <> "" Then
-            ShowMsg(Uperr)
+        Dim msg = SubmitValidate()
+        If msg <> "" Then
+            ShowMsg(msg)
             Exit Sub
         End If
 
         Dim cmd As New SqlCommand
-        Dim com As SqlTransaction = Nothing
+        Dim trans As SqlTransaction = Nothing
         Dim i As Integer
 
         Try
             conn.Open()
-            com = conn.BeginTransaction
-            cmd.Transaction = com
+            trans = conn.BeginTransaction
+            cmd.Transaction = trans
             cmd.Connection = conn
             With cmd
                 .CommandType = CommandType.StoredProcedure
@@ -152,11 +152,11 @@ Public Class frmTaskSet2
                     End If
                 Next
             End With
-            com.Commit()
+            trans.Commit()
         Catch ex As Exception
             ' A failure on any row undoes the rows already written in this save, so the database
             ' gets all rows or none.
-            If com IsNot Nothing Then com.Rollback()
+            If trans IsNot Nothing Then trans.Rollback()
             ShowErr(ex.Message)
             Exit Sub
         Finally
@@ -164,7 +164,7 @@ Public Class frmTaskSet2
             ' failure too.
             conn.Close()
             cmd.Dispose()
-            If com IsNot Nothing Then com.Dispose()
+            If trans IsNot Nothing Then trans.Dispose()
         End Try
         ShowMsg("保存成功！")
         Bind()
