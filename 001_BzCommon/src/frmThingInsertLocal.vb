@@ -6,7 +6,7 @@ Public Class frmThingInsertLocal
     Public ID As Long = 0
     '进货记录的商品ID
     Public PID As Long = 0
-    Private Sub frmThingInsert_Load(sender As Object, e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmThingInsertLocal_Load(sender As Object, e As System.EventArgs) Handles MyBase.Load
         ' PName.Tag holds the chosen product ID. 0 means none, and SubMit refuses to save while it
         ' is 0.
         PName.Tag = 0
@@ -92,8 +92,6 @@ Public Class frmThingInsertLocal
             ClientName.Text = CNull(dr("ClientName"), "")
         Catch ex As Exception
             Module1.ShowErr(ex.Message)
-        Finally
-
         End Try
     End Sub
 
@@ -138,15 +136,15 @@ Public Class frmThingInsertLocal
             Exit Sub
         End If
         Dim comm As New SqlClient.SqlCommand()
-        Dim transFlag As SqlClient.SqlTransaction = Nothing
+        Dim trans As SqlClient.SqlTransaction = Nothing
         Dim conn As New SqlClient.SqlConnection(BzLocal.localconnstr)
         Try
             conn.Open()
             comm.Connection = conn
             ' On any error the save is rolled back and Exit Sub skips the success message, leaving
             ' the form open.
-            transFlag = conn.BeginTransaction()
-            comm.Transaction = transFlag
+            trans = conn.BeginTransaction()
+            comm.Transaction = trans
             With comm
                 .CommandType = CommandType.StoredProcedure
                 .CommandText = "Product_Thing_set"
@@ -174,15 +172,15 @@ Public Class frmThingInsertLocal
                 .Parameters.Add("@WarnCycle", SqlDbType.TinyInt).Value = Math.Max(WarnCycle.SelectedIndex, 0)
                 .ExecuteNonQuery()
             End With
-            transFlag.Commit()
+            trans.Commit()
         Catch ex As Exception
-            If transFlag IsNot Nothing Then transFlag.Rollback()
+            If trans IsNot Nothing Then trans.Rollback()
             BzMsg.ShowErr(ex.Message)
             Exit Sub
         Finally
             conn.Close()
             comm.Dispose()
-            If transFlag IsNot Nothing Then transFlag.Dispose()
+            If trans IsNot Nothing Then trans.Dispose()
         End Try
         BzMsg.ShowMsg("保存成功！")
         Me.Close()
