@@ -55,14 +55,14 @@ FROM    dbo.SalePlan s
 
         ' All five parameters are always added, whichever filters were appended; the query uses
         ' only the ones its text names.
-        Dim Listsql As New List(Of SqlParameter)
-        Listsql.Add(BzSQL.GetSqlParameter("StoreID", SqlDbType.Int, StoreID))
+        Dim params As New List(Of SqlParameter)
+        params.Add(BzSQL.GetSqlParameter("StoreID", SqlDbType.Int, StoreID))
         ' Format drops the time of day, so the range compares whole days.
-        Listsql.Add(BzSQL.GetSqlParameter("BeginDate", SqlDbType.DateTime, Format(BeginDate.Value, "yyyy-MM-dd")))
-        Listsql.Add(BzSQL.GetSqlParameter("EndDate", SqlDbType.DateTime, Format(EndDate.Value, "yyyy-MM-dd")))
-        Listsql.Add(BzSQL.GetSqlParameter("PlanTypeID", SqlDbType.TinyInt, PlanType.SelectedValue))
-        Listsql.Add(BzSQL.GetSqlParameter("PlanTitle", SqlDbType.NVarChar, 50, PlanTitle.Text))
-        Dim dt As DataTable = BzSQL.GetDataTableBySQL(sql, Listsql)
+        params.Add(BzSQL.GetSqlParameter("BeginDate", SqlDbType.DateTime, Format(BeginDate.Value, "yyyy-MM-dd")))
+        params.Add(BzSQL.GetSqlParameter("EndDate", SqlDbType.DateTime, Format(EndDate.Value, "yyyy-MM-dd")))
+        params.Add(BzSQL.GetSqlParameter("PlanTypeID", SqlDbType.TinyInt, PlanType.SelectedValue))
+        params.Add(BzSQL.GetSqlParameter("PlanTitle", SqlDbType.NVarChar, 50, PlanTitle.Text))
+        Dim dt As DataTable = BzSQL.GetDataTableBySQL(sql, params)
         With Dgv
             .Columns.Clear()
             .MultiSelect = False
@@ -143,9 +143,9 @@ FROM    dbo.SalePlanDetail sd
 		"
         End If
 
-        Dim ListSql As New List(Of SqlParameter)
-        ListSql.Add(BzSQL.GetSqlParameter("FID", SqlDbType.Int, DgvDetail.Tag))
-        Dim dt As DataTable = BzSQL.GetDataTableBySQL(sql, ListSql)
+        Dim params As New List(Of SqlParameter)
+        params.Add(BzSQL.GetSqlParameter("FID", SqlDbType.Int, DgvDetail.Tag))
+        Dim dt As DataTable = BzSQL.GetDataTableBySQL(sql, params)
         ' The grid and the navigator share one BindingSource so their positions stay in step.
         Dim bs As New BindingSource
         bs.DataSource = dt
