@@ -84,30 +84,30 @@ Public Class frmSalePlanInsert
             ShowErr("请选择一种销售价格方案！")
             Exit Sub
         End If
-        Dim drin As DataRow = dts.NewRow
-        drin("OrderName") = SaleOrder.Text
-        drin("SaleOrder") = SaleOrder.Tag
+        Dim priceRow As DataRow = dts.NewRow
+        priceRow("OrderName") = SaleOrder.Text
+        priceRow("SaleOrder") = SaleOrder.Tag
         ' Exactly one pricing mode is kept per row, in this priority: original price, then a
         ' non-zero fixed price, then the discount. An original-price row is saved as SalePrice 0
         ' and SaleRebate 0, because OriginalPrice is not a SalePlanDetail column.
         If OriginalPrice.Checked Then
-            drin("OriginalPrice") = 1
-            drin("SalePrice") = 0
-            drin("SaleRebate") = 0
+            priceRow("OriginalPrice") = 1
+            priceRow("SalePrice") = 0
+            priceRow("SaleRebate") = 0
         Else
-            drin("OriginalPrice") = 0
+            priceRow("OriginalPrice") = 0
             If SalePrice.Value <> 0 Then
-                drin("SalePrice") = SalePrice.Value
-                drin("SaleRebate") = 0
+                priceRow("SalePrice") = SalePrice.Value
+                priceRow("SaleRebate") = 0
             Else
-                drin("SalePrice") = 0
-                drin("SaleRebate") = SaleRebate.Value
+                priceRow("SalePrice") = 0
+                priceRow("SaleRebate") = SaleRebate.Value
             End If
         End If
 
-        drin("Quantity") = Quantity.Value
+        priceRow("Quantity") = Quantity.Value
 
-        dts.Rows.Add(drin)
+        dts.Rows.Add(priceRow)
         ' Every price row is saved with the same PID from PCode.Tag, so the product is locked once
         ' a row exists.
         Me.PCode.ReadOnly = True    '添加了方案，产品不能改
