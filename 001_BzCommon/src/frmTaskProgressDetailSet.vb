@@ -24,17 +24,17 @@ Public Class frmTaskProgressDetailSet
         ' Upload runs before the transaction because it rewrites FileLink.Text to the download
         ' address, which is what @FileName sends below; a failed upload stops the save.
         If Not UploadFile() Then Exit Sub
-        Dim _com As New SqlCommand
-        Dim _trans As SqlTransaction = Nothing
+        Dim cmd As New SqlCommand
+        Dim trans As SqlTransaction = Nothing
         Try
             conn.Open()
             ' 打开事务
-            _trans = conn.BeginTransaction()
+            trans = conn.BeginTransaction()
             ' 分配事务到命令对象 
-            _com.Transaction = _trans
+            cmd.Transaction = trans
             ' 分配连接到命令对象
-            _com.Connection = conn
-            With _com
+            cmd.Connection = conn
+            With cmd
                 .CommandType = CommandType.StoredProcedure
                 .CommandText = "Task_Detail_Set"
                 .Parameters.Add("@DetailID", SqlDbType.Int).Value = DetailID
@@ -57,18 +57,18 @@ Public Class frmTaskProgressDetailSet
                 End If
             End With
             ' 事务提交
-            _trans.Commit()
+            trans.Commit()
 
         Catch exp As Exception
-            If _trans IsNot Nothing Then _trans.Rollback()
+            If trans IsNot Nothing Then trans.Rollback()
             ShowErr(exp.Message)
             ' Return skips the success message and Close, so the form keeps its input; Finally
             ' still closes the connection.
             Return
         Finally
             conn.Close()
-            _com.Dispose()
-            If _trans IsNot Nothing Then _trans.Dispose()
+            cmd.Dispose()
+            If trans IsNot Nothing Then trans.Dispose()
         End Try
         ShowMsg("保存成功！")
         Me.Close()
