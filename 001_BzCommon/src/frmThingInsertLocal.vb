@@ -26,20 +26,20 @@ Public Class frmThingInsertLocal
             Else
                 StrSQL += " @ID=" & Me.ID
             End If
-            Dim dat = BzLocal.GetDataTable(StrSQL)
+            Dim notes = BzLocal.GetDataTable(StrSQL)
             ' The local procedure returns only IDs. These name columns are filled from the second
             ' query below.
-            dat.Columns.Add("PName")
-            dat.Columns.Add("Model")
-            dat.Columns.Add("PCode")
-            dat.Columns.Add("FromPlace")
-            dat.Columns.Add("ClientName")
-            If dat.Rows.Count <> 0 Then
+            notes.Columns.Add("PName")
+            notes.Columns.Add("Model")
+            notes.Columns.Add("PCode")
+            notes.Columns.Add("FromPlace")
+            notes.Columns.Add("ClientName")
+            If notes.Rows.Count <> 0 Then
                 Dim PIDS = ""
                 Dim ClientIDS = ""
-                For i As Integer = 0 To dat.Rows.Count - 1
-                    PIDS &= dat.Rows(i)("PID") & ","
-                    ClientIDS &= dat.Rows(i)("ClientID") & ","
+                For i As Integer = 0 To notes.Rows.Count - 1
+                    PIDS &= notes.Rows(i)("PID") & ","
+                    ClientIDS &= notes.Rows(i)("ClientID") & ","
                 Next
                 ' Drop the trailing comma, e.g. PIDs 12 and 15 give "12,15".
                 PIDS = PIDS.Substring(0, PIDS.Length - 1)
@@ -49,29 +49,29 @@ Public Class frmThingInsertLocal
                 StrSQL += " @ClientIDs='" & ClientIDS & "'"
                 Dim ds = BzSQL.GetDataSet(StrSQL, "ds")
                 Dim dv = ds.Tables(0).DefaultView
-                For i As Integer = 0 To dat.Rows.Count - 1
+                For i As Integer = 0 To notes.Rows.Count - 1
                     ' Every PID must have a row in the first result table; dv(0) takes the first
                     ' match.
-                    dv.RowFilter = "PID=" & dat.Rows(i)("PID")
-                    dat.Rows(i)("PCode") = dv(0)("PCode")
-                    dat.Rows(i)("PName") = dv(0)("PName")
-                    dat.Rows(i)("Model") = dv(0)("Model")
-                    dat.Rows(i)("FromPlace") = dv(0)("FromPlace")
+                    dv.RowFilter = "PID=" & notes.Rows(i)("PID")
+                    notes.Rows(i)("PCode") = dv(0)("PCode")
+                    notes.Rows(i)("PName") = dv(0)("PName")
+                    notes.Rows(i)("Model") = dv(0)("Model")
+                    notes.Rows(i)("FromPlace") = dv(0)("FromPlace")
                 Next
                 dv.RowFilter = ""
                 dv = ds.Tables(1).DefaultView
-                For i As Integer = 0 To dat.Rows.Count - 1
+                For i As Integer = 0 To notes.Rows.Count - 1
                     ' Rows with a null ClientID keep ClientName null, which CNull later turns into
                     ' "".
-                    If Not IsDBNull(dat.Rows(i)("ClientID")) Then
-                        dv.RowFilter = "ClientID=" & dat.Rows(i)("ClientID")
-                        dat.Rows(i)("ClientName") = dv(0)("ClientName")
+                    If Not IsDBNull(notes.Rows(i)("ClientID")) Then
+                        dv.RowFilter = "ClientID=" & notes.Rows(i)("ClientID")
+                        notes.Rows(i)("ClientName") = dv(0)("ClientName")
                     End If
                 Next
             End If
             ' Only the first row fills the form. An empty result makes Rows(0) throw, and the
             ' catch shows the message.
-            Dim dr = dat.Rows(0)
+            Dim dr = notes.Rows(0)
             PName.Tag = dr("PID")
             PName.Text = dr("PName")
             Model.Text = dr("Model")
