@@ -12,7 +12,7 @@ Public Class frmSalePlanInsert
         SaleOrder.Tag = 1
         PCode.Tag = 0
         BindS()
-        BindMian()
+        BindMain()
         BindGive()
         If FID = 0 Then
             '新增
@@ -30,7 +30,7 @@ Public Class frmSalePlanInsert
 
     End Sub
 #Region " 单品种方案 "
-    Private Sub PName_KeyDown(sender As System.Object, e As System.Windows.Forms.KeyEventArgs) Handles PCode.KeyDown
+    Private Sub PCode_KeyDown(sender As System.Object, e As System.Windows.Forms.KeyEventArgs) Handles PCode.KeyDown
         If e.KeyCode = Keys.Enter Then
             If PCode.Text.Trim <> "" Then
                 Dim dr As DataRow
@@ -61,7 +61,7 @@ Public Class frmSalePlanInsert
             End If
         End If
     End Sub
-    Private Sub PName_LostFocus(sender As System.Object, e As System.EventArgs) Handles PCode.LostFocus
+    Private Sub PCode_LostFocus(sender As System.Object, e As System.EventArgs) Handles PCode.LostFocus
         ' Only an empty code resets the selection. Other edits keep the previous PID until Enter
         ' runs the lookup again.
         If PCode.Text.Trim = "" Then
@@ -84,30 +84,30 @@ Public Class frmSalePlanInsert
             ShowErr("请选择一种销售价格方案！")
             Exit Sub
         End If
-        Dim drin As DataRow = dts.NewRow
-        drin("OrderName") = SaleOrder.Text
-        drin("SaleOrder") = SaleOrder.Tag
+        Dim priceRow As DataRow = dts.NewRow
+        priceRow("OrderName") = SaleOrder.Text
+        priceRow("SaleOrder") = SaleOrder.Tag
         ' Exactly one pricing mode is kept per row, in this priority: original price, then a
         ' non-zero fixed price, then the discount. An original-price row is saved as SalePrice 0
         ' and SaleRebate 0, because OriginalPrice is not a SalePlanDetail column.
         If OriginalPrice.Checked Then
-            drin("OriginalPrice") = 1
-            drin("SalePrice") = 0
-            drin("SaleRebate") = 0
+            priceRow("OriginalPrice") = 1
+            priceRow("SalePrice") = 0
+            priceRow("SaleRebate") = 0
         Else
-            drin("OriginalPrice") = 0
+            priceRow("OriginalPrice") = 0
             If SalePrice.Value <> 0 Then
-                drin("SalePrice") = SalePrice.Value
-                drin("SaleRebate") = 0
+                priceRow("SalePrice") = SalePrice.Value
+                priceRow("SaleRebate") = 0
             Else
-                drin("SalePrice") = 0
-                drin("SaleRebate") = SaleRebate.Value
+                priceRow("SalePrice") = 0
+                priceRow("SaleRebate") = SaleRebate.Value
             End If
         End If
 
-        drin("Quantity") = Quantity.Value
+        priceRow("Quantity") = Quantity.Value
 
-        dts.Rows.Add(drin)
+        dts.Rows.Add(priceRow)
         ' Every price row is saved with the same PID from PCode.Tag, so the product is locked once
         ' a row exists.
         Me.PCode.ReadOnly = True    '添加了方案，产品不能改
@@ -117,9 +117,9 @@ Public Class frmSalePlanInsert
         Quantity.Value = 1
         ' DgvS is bound to dts with AllowUserToAddRows off, so its row count equals the number of
         ' price rows. After two rows are added the label reads "第3个" and the Tag is 3.
-        Dim lastrow As Integer = DgvS.Rows.Count
-        SaleOrder.Text = "第" & (lastrow + 1) & "个"
-        SaleOrder.Tag = lastrow + 1
+        Dim rowCount As Integer = DgvS.Rows.Count
+        SaleOrder.Text = "第" & (rowCount + 1) & "个"
+        SaleOrder.Tag = rowCount + 1
     End Sub
     Private Sub BindS()
         Dim selsql As String
@@ -264,13 +264,13 @@ Public Class frmSalePlanInsert
     Private Sub ClearPlanS_Click(sender As System.Object, e As System.EventArgs) Handles ClearPlanS.Click
         dts.Rows.Clear()
         ' With the rows cleared the count is 0, so numbering restarts at "第1个" and Tag 1.
-        Dim lastrow As Integer = DgvS.Rows.Count
-        SaleOrder.Text = "第" & (lastrow + 1) & "个"
-        SaleOrder.Tag = lastrow + 1
+        Dim rowCount As Integer = DgvS.Rows.Count
+        SaleOrder.Text = "第" & (rowCount + 1) & "个"
+        SaleOrder.Tag = rowCount + 1
     End Sub
 
 #End Region
-    Private Sub BindMian()
+    Private Sub BindMain()
         Dim selsql As String
         selsql = "SELECT PCode5 AS PCode,PName,Model,FromPlace,BaseUnit,UnitType,PuRate AS Quantity,PID FROM dbo.Level5Products WHERE PID=-1 "
         dtmain = BzSQL.GetDataTable(selsql)
@@ -407,18 +407,18 @@ Public Class frmSalePlanInsert
                     Me.DgvMain.CurrentRow.Cells("FromPlace").Value = dr("FromPlace")
                     Me.DgvMain.CurrentRow.Cells("UnitType").Value = dr("UnitType")
                     Me.DgvMain.CurrentRow.Cells("BaseUnit").Value = dr("BaseUnit")
-                    DgvMainGiveRowChange(Me.DgvMain.CurrentCell.RowIndex, Me.DgvMain.CurrentCell.ColumnIndex)
+                    DgvMainRowChange(Me.DgvMain.CurrentCell.RowIndex, Me.DgvMain.CurrentCell.ColumnIndex)
                 End If
             End If
         Else
-            DgvMainGiveRowChange(Me.DgvMain.CurrentCell.RowIndex, Me.DgvMain.CurrentCell.ColumnIndex)
+            DgvMainRowChange(Me.DgvMain.CurrentCell.RowIndex, Me.DgvMain.CurrentCell.ColumnIndex)
         End If
 
     End Sub
     ''' <summary>
     ''' Same navigation as DgvGiveRowChange, applied to the main-product grid.
     ''' </summary>
-    Public Sub DgvMainGiveRowChange(row As Integer, col As Integer)
+    Public Sub DgvMainRowChange(row As Integer, col As Integer)
         With Me.DgvMain
             Select Case .Columns(col).Name
                 Case "PCode"
