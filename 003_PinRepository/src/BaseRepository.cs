@@ -264,12 +264,12 @@ namespace Pin.Repository
         /// 获取查询集合
         /// </summary>
         /// <param name="sql"></param>
-        /// <param name="strParameter"></param>
+        /// <param name="parameters"></param>
         /// <returns></returns>
-        public List<T> GetList<T>(string sql, params DBCoreParameter[] strParameter) where T : new()
+        public List<T> GetList<T>(string sql, params DBCoreParameter[] parameters) where T : new()
         {
             // Columns of the result table are mapped onto T by ModelConvetor.
-            return ModelConvetor.ConvertToModel<T>(GetDataTable(sql, strParameter));
+            return ModelConvetor.ConvertToModel<T>(GetDataTable(sql, parameters));
         }
 
 
@@ -278,21 +278,21 @@ namespace Pin.Repository
         /// 用于Select性操作,返回DataTable对象
         /// </summary>
         /// <param name="sql">sql语句</param>
-        /// <param name="strParameter">参数</param>
+        /// <param name="parameters">参数</param>
         /// <returns></returns>
-        public DataTable GetDataTable(string sql, params DBCoreParameter[] strParameter)
+        public DataTable GetDataTable(string sql, params DBCoreParameter[] parameters)
         {
-            return DbContext.GetDataTable(sql, strParameter);
+            return DbContext.GetDataTable(sql, parameters);
         }
         /// <summary>
         /// 用于Select性操作,返回DataSet对象
         /// </summary>
         /// <param name="sql">sql语句</param>
-        /// <param name="strParameter">参数</param>
+        /// <param name="parameters">参数</param>
         /// <returns></returns>
-        public DataSet GetDataSet(string sql, params DBCoreParameter[] strParameter)
+        public DataSet GetDataSet(string sql, params DBCoreParameter[] parameters)
         {
-            return DbContext.GetDataSet(sql, strParameter);
+            return DbContext.GetDataSet(sql, parameters);
         }
         #endregion
 
@@ -343,25 +343,25 @@ namespace Pin.Repository
         /// <param name="pageSize">每页行数</param>
         /// <param name="SelectSQL">查询的列名 如果为*那么就是select *...</param>
         /// <param name="OrderBy">排序</param>
-        /// <param name="strParameter">参数</param>
+        /// <param name="parameters">参数</param>
         /// <returns></returns>
-        public List<T> GetPage<T>(int PageNo, int pageSize, string SelectSQL, string OrderBy, params DBCoreParameter[] strParameter) where T : new()
+        public List<T> GetPage<T>(int PageNo, int pageSize, string SelectSQL, string OrderBy, params DBCoreParameter[] parameters) where T : new()
         {
             // pageSize 0 means no paging: the whole ordered result is returned and PageNo is
             // ignored.
             if (pageSize == 0)
             {
-                return GetList<T>("Select " + SelectSQL + " Order by " + OrderBy, strParameter);
+                return GetList<T>("Select " + SelectSQL + " Order by " + OrderBy, parameters);
             }
             // Extra pageNo and pageSize parameters are appended after the caller's ones; the LIMIT
             // form inlines both numbers, so they are only read by SQL that names them.
             string strSQL = GetPageTotal(PageNo, pageSize, SelectSQL, OrderBy, "");
             // Array.Resize assigns a new array to the local, so the caller's array keeps its
             // length and contents.
-            Array.Resize(ref strParameter, strParameter.Length + 2);
-            strParameter[strParameter.Length - 2] = BzDBCore.GetParameter("pageNo", PageNo, DBCoreDataType.Int);
-            strParameter[strParameter.Length - 1] = BzDBCore.GetParameter("pageSize", pageSize, DBCoreDataType.Int);
-            return GetList<T>(strSQL, strParameter);
+            Array.Resize(ref parameters, parameters.Length + 2);
+            parameters[parameters.Length - 2] = BzDBCore.GetParameter("pageNo", PageNo, DBCoreDataType.Int);
+            parameters[parameters.Length - 1] = BzDBCore.GetParameter("pageSize", pageSize, DBCoreDataType.Int);
+            return GetList<T>(strSQL, parameters);
         }
         /// <summary>
         /// 分页获取
@@ -374,24 +374,24 @@ namespace Pin.Repository
         /// <param name="SelectSQL"></param>
         /// <param name="OrderBy"></param>
         /// <param name="TotalSQL"></param>
-        /// <param name="strParameter"></param>
+        /// <param name="parameters"></param>
         /// <returns></returns>
-        public PageModel<M, T> GetPage<M, T>(int PageNo, int PageSize, string SelectSQL, string OrderBy, string TotalSQL, params DBCoreParameter[] strParameter) where M : new() where T : new()
+        public PageModel<M, T> GetPage<M, T>(int PageNo, int PageSize, string SelectSQL, string OrderBy, string TotalSQL, params DBCoreParameter[] parameters) where M : new() where T : new()
         {
             PageModel<M, T> pageModel = new PageModel<M, T>();
             if (PageSize == 0)
             {
                 // With PageSize 0 only Models is filled; Total keeps the default of PageModel.
-                pageModel.Models = GetList<M>("Select " + SelectSQL + " Order by " + OrderBy, strParameter);
+                pageModel.Models = GetList<M>("Select " + SelectSQL + " Order by " + OrderBy, parameters);
                 return pageModel;
             }
             // The statement returns two result sets: table 0 is the page rows, table 1 the count
             // row.
             string strSql = GetPage(PageNo, PageSize, SelectSQL, OrderBy, TotalSQL);
-            Array.Resize(ref strParameter, strParameter.Length + 2);
-            strParameter[strParameter.Length - 2] = BzDBCore.GetParameter("PageNo", PageNo, DBCoreDataType.Int);
-            strParameter[strParameter.Length - 1] = BzDBCore.GetParameter("PageSize", PageSize, DBCoreDataType.Int);
-            DataSet ds = GetDataSet(strSql, strParameter);
+            Array.Resize(ref parameters, parameters.Length + 2);
+            parameters[parameters.Length - 2] = BzDBCore.GetParameter("PageNo", PageNo, DBCoreDataType.Int);
+            parameters[parameters.Length - 1] = BzDBCore.GetParameter("PageSize", PageSize, DBCoreDataType.Int);
+            DataSet ds = GetDataSet(strSql, parameters);
 
             pageModel.Models = ModelConvetor.ConvertToModel<M>(ds.Tables[0]);
             // Takes the first row of the count result; an empty count table would make this index
@@ -411,23 +411,23 @@ namespace Pin.Repository
         /// <param name="SelectSQL"></param>
         /// <param name="OrderBy"></param>
         /// <param name="TotalSQL"></param>
-        /// <param name="strParameter"></param>
+        /// <param name="parameters"></param>
         /// <returns></returns>
-        public PageModel<M, T> GetPageTotal<M, T>(int PageNo, int PageSize, string SelectSQL, string OrderBy, string TotalSQL, params DBCoreParameter[] strParameter) where M : new() where T : new()
+        public PageModel<M, T> GetPageTotal<M, T>(int PageNo, int PageSize, string SelectSQL, string OrderBy, string TotalSQL, params DBCoreParameter[] parameters) where M : new() where T : new()
         {
             PageModel<M, T> pageModel = new PageModel<M, T>();
             if (PageSize == 0)
             {
-                pageModel.Models = GetList<M>("Select " + SelectSQL + " Order by " + OrderBy, strParameter);
+                pageModel.Models = GetList<M>("Select " + SelectSQL + " Order by " + OrderBy, parameters);
                 return pageModel;
             }
             // Here TotalSQL is a full statement of its own that becomes the second result set,
             // rather than extra columns next to COUNT(*).
             string strSql = GetPageTotal(PageNo, PageSize, SelectSQL, OrderBy, TotalSQL);
-            Array.Resize(ref strParameter, strParameter.Length + 2);
-            strParameter[strParameter.Length - 2] = BzDBCore.GetParameter("PageNo", PageNo, DBCoreDataType.Int);
-            strParameter[strParameter.Length - 1] = BzDBCore.GetParameter("PageSize", PageSize, DBCoreDataType.Int);
-            DataSet ds = GetDataSet(strSql, strParameter);
+            Array.Resize(ref parameters, parameters.Length + 2);
+            parameters[parameters.Length - 2] = BzDBCore.GetParameter("PageNo", PageNo, DBCoreDataType.Int);
+            parameters[parameters.Length - 1] = BzDBCore.GetParameter("PageSize", PageSize, DBCoreDataType.Int);
+            DataSet ds = GetDataSet(strSql, parameters);
 
             pageModel.Models = ModelConvetor.ConvertToModel<M>(ds.Tables[0]);
             pageModel.Total = ModelConvetor.ConvertToModel<T>(ds.Tables[1])[0];
@@ -443,17 +443,17 @@ namespace Pin.Repository
         /// <param name="SelectSQL"></param>
         /// <param name="OrderBy"></param>
         /// <param name="TotalSQL"></param>
-        /// <param name="strParameter"></param>
+        /// <param name="parameters"></param>
         /// <returns></returns>
-        public DataSet GetPage(int PageNo, int PageSize, string SelectSQL, string OrderBy, string TotalSQL, params DBCoreParameter[] strParameter)
+        public DataSet GetPage(int PageNo, int PageSize, string SelectSQL, string OrderBy, string TotalSQL, params DBCoreParameter[] parameters)
         {
             // No PageSize 0 shortcut here: 0 yields "limit n,0" and an empty page with the total
             // still computed.
             string strSql = GetPage(PageNo, PageSize, SelectSQL, OrderBy, TotalSQL);
-            Array.Resize(ref strParameter, strParameter.Length + 2);
-            strParameter[strParameter.Length - 2] = BzDBCore.GetParameter("PageNo", PageNo, DBCoreDataType.Int);
-            strParameter[strParameter.Length - 1] = BzDBCore.GetParameter("PageSize", PageSize, DBCoreDataType.Int);
-            return GetDataSet(strSql, strParameter);
+            Array.Resize(ref parameters, parameters.Length + 2);
+            parameters[parameters.Length - 2] = BzDBCore.GetParameter("PageNo", PageNo, DBCoreDataType.Int);
+            parameters[parameters.Length - 1] = BzDBCore.GetParameter("PageSize", PageSize, DBCoreDataType.Int);
+            return GetDataSet(strSql, parameters);
         }
         /// <summary>
         /// 分页获取
@@ -464,15 +464,15 @@ namespace Pin.Repository
         /// <param name="SelectSQL"></param>
         /// <param name="OrderBy"></param>
         /// <param name="TotalSQL"></param>
-        /// <param name="strParameter"></param>
+        /// <param name="parameters"></param>
         /// <returns></returns>
-        public DataSet GetPageTotal(int PageNo, int PageSize, string SelectSQL, string OrderBy, string TotalSQL, params DBCoreParameter[] strParameter)
+        public DataSet GetPageTotal(int PageNo, int PageSize, string SelectSQL, string OrderBy, string TotalSQL, params DBCoreParameter[] parameters)
         {
             string strSql = GetPageTotal(PageNo, PageSize, SelectSQL, OrderBy, TotalSQL);
-            Array.Resize(ref strParameter, strParameter.Length + 2);
-            strParameter[strParameter.Length - 2] = BzDBCore.GetParameter("PageNo", PageNo, DBCoreDataType.Int);
-            strParameter[strParameter.Length - 1] = BzDBCore.GetParameter("PageSize", PageSize, DBCoreDataType.Int);
-            return GetDataSet(strSql, strParameter);
+            Array.Resize(ref parameters, parameters.Length + 2);
+            parameters[parameters.Length - 2] = BzDBCore.GetParameter("PageNo", PageNo, DBCoreDataType.Int);
+            parameters[parameters.Length - 1] = BzDBCore.GetParameter("PageSize", PageSize, DBCoreDataType.Int);
+            return GetDataSet(strSql, parameters);
         }
 
 
@@ -635,7 +635,7 @@ namespace Pin.Repository
             // or rolls back.
             if (!DbContext.IsBeginTransaction)
             {
-                using (DbContextTransaction dc = DbContext.Database.BeginTransaction())
+                using (DbContextTransaction transaction = DbContext.Database.BeginTransaction())
                 {
                     try
                     {
@@ -643,14 +643,14 @@ namespace Pin.Repository
                         // repository calls made inside act see the transaction already open.
                         DbContext.IsBeginTransaction = true;
                         DbContext.command = DbContext.Database.Connection.CreateCommand();
-                        DbContext.command.Transaction = dc.UnderlyingTransaction;
+                        DbContext.command.Transaction = transaction.UnderlyingTransaction;
                         act();
-                        dc.Commit();
+                        transaction.Commit();
                         DbContext.IsBeginTransaction = false;
                     }
                     catch (Exception ex)
                     {
-                        dc.Rollback();
+                        transaction.Rollback();
                         DbContext.IsBeginTransaction = false;
                         // The original exception is wrapped with its message only, so its type and
                         // stack trace are lost.
@@ -669,18 +669,18 @@ namespace Pin.Repository
         /// </summary>
         private DbContextThing BeginTransaction()
         {
-            DbContextThing sm = new DbContextThing();
-            sm.connection = DbContext.Database.Connection;
-            if (sm.connection.State != ConnectionState.Open)
+            DbContextThing transaction = new DbContextThing();
+            transaction.connection = DbContext.Database.Connection;
+            if (transaction.connection.State != ConnectionState.Open)
             {
-                sm.connection.Open();
+                transaction.connection.Open();
             }
-            sm.dbtransaction = sm.connection.BeginTransaction();
-            DbContext.Database.UseTransaction(sm.dbtransaction);
-            sm.command = sm.connection.CreateCommand();
-            sm.command.Transaction = sm.dbtransaction;
-            sm.command.Connection = sm.connection;
-            return sm;
+            transaction.dbtransaction = transaction.connection.BeginTransaction();
+            DbContext.Database.UseTransaction(transaction.dbtransaction);
+            transaction.command = transaction.connection.CreateCommand();
+            transaction.command.Transaction = transaction.dbtransaction;
+            transaction.command.Connection = transaction.connection;
+            return transaction;
         }
 
         /// <summary>
@@ -695,21 +695,21 @@ namespace Pin.Repository
             // set below to the transaction's command.
             if (!DbContext.IsBeginTransaction)
             {
-                using (DbContextThing sm = BeginTransaction())
+                using (DbContextThing transaction = BeginTransaction())
                 {
                     try
                     {
                         DbContext.IsBeginTransaction = true;
-                        DbContext.command = sm.command;
-                        act(sm.command);
+                        DbContext.command = transaction.command;
+                        act(transaction.command);
                         // Commit marks the holder done, so Dispose does not commit again.
-                        sm.Commit();
+                        transaction.Commit();
                         DbContext.Database.UseTransaction(null);
                         DbContext.IsBeginTransaction = false;
                     }
                     catch (Exception ex)
                     {
-                        sm.Rollback();
+                        transaction.Rollback();
                         DbContext.Database.UseTransaction(null);
                         DbContext.IsBeginTransaction = false;
                         throw new HtmlException(ex.Message);
@@ -773,7 +773,7 @@ namespace Pin.Repository
             }
             else
             {
-                int flag = 0;
+                int affectedRows = 0;
                 DbConnection connection = db.Database.Connection;
                 if (connection.State != System.Data.ConnectionState.Open)
                 {
@@ -789,7 +789,7 @@ namespace Pin.Repository
                         {
                             command.Parameters.AddRange(ChangeParameter(db, parameters).ToArray());
                         }
-                        flag = command.ExecuteNonQuery();
+                        affectedRows = command.ExecuteNonQuery();
                     }
                 }
                 finally
@@ -798,7 +798,7 @@ namespace Pin.Repository
                     // already open on entry.
                     connection.Close();
                 }
-                return flag;
+                return affectedRows;
             }
         }
         public static async Task<int> ExecuteSqlAsync(this BzDbContext db, string sql, params DBCoreParameter[] parameters)
@@ -818,7 +818,7 @@ namespace Pin.Repository
             {
                 // The query is awaited inside the using block, before the command is disposed and
                 // the connection closed.
-                int answer;
+                int affectedRows;
                 DbConnection connection = db.Database.Connection;
                 if (connection.State != System.Data.ConnectionState.Open)
                 {
@@ -834,14 +834,14 @@ namespace Pin.Repository
                         {
                             command.Parameters.AddRange(ChangeParameter(db, parameters).ToArray());
                         }
-                        answer = await command.ExecuteNonQueryAsync();
+                        affectedRows = await command.ExecuteNonQueryAsync();
                     }
                 }
                 finally
                 {
                     connection.Close();
                 }
-                return answer;
+                return affectedRows;
             }
         }
         public static object ExecuteScalar(this BzDbContext db, string sql, params DBCoreParameter[] parameters)
@@ -859,7 +859,7 @@ namespace Pin.Repository
             }
             else
             {
-                object flag = 0;
+                object result = 0;
                 DbConnection connection = db.Database.Connection;
                 if (connection.State != System.Data.ConnectionState.Open)
                 {
@@ -875,17 +875,17 @@ namespace Pin.Repository
                         {
                             command.Parameters.AddRange(ChangeParameter(db, parameters).ToArray());
                         }
-                        flag = command.ExecuteScalar();
+                        result = command.ExecuteScalar();
                     }
                 }
                 finally
                 {
                     connection.Close();
                 }
-                return flag;
+                return result;
             }
         }
-        public static DataTable GetDataTable(this BzDbContext db, string sql, params DBCoreParameter[] strParameter)
+        public static DataTable GetDataTable(this BzDbContext db, string sql, params DBCoreParameter[] parameters)
         {
             DataTable dt = new DataTable();
             if (db.IsBeginTransaction)
@@ -896,9 +896,9 @@ namespace Pin.Repository
                 db.command.CommandText = sql;
                 db.command.CommandType = System.Data.CommandType.Text;
                 db.command.Parameters.Clear();
-                if (strParameter.Length > 0)
+                if (parameters.Length > 0)
                 {
-                    db.command.Parameters.AddRange(ChangeParameter(db, strParameter).ToArray());
+                    db.command.Parameters.AddRange(ChangeParameter(db, parameters).ToArray());
                 }
                 DbDataAdapter adapter = factory.CreateDataAdapter();
                 adapter.SelectCommand = db.command;
@@ -920,9 +920,9 @@ namespace Pin.Repository
                     {
                         command.CommandText = sql;
                         command.CommandType = System.Data.CommandType.Text;
-                        if (strParameter.Length > 0)
+                        if (parameters.Length > 0)
                         {
-                            command.Parameters.AddRange(ChangeParameter(db, strParameter).ToArray());
+                            command.Parameters.AddRange(ChangeParameter(db, parameters).ToArray());
                         }
                         DbDataAdapter adapter = factory.CreateDataAdapter();
                         adapter.SelectCommand = command;
@@ -937,27 +937,27 @@ namespace Pin.Repository
                 return dt;
             }
         }
-        public static DataSet GetDataSet(this BzDbContext db, string sql, params DBCoreParameter[] strParameter)
+        public static DataSet GetDataSet(this BzDbContext db, string sql, params DBCoreParameter[] parameters)
         {
 
             // Fill adds one table per result set, so a paged two-statement query gives Tables[0]
             // and Tables[1].
-            DataSet dt = new DataSet();
+            DataSet ds = new DataSet();
             if (db.IsBeginTransaction)
             {
                 DbProviderFactory factory = DbConfiguration.DependencyResolver.GetService<IDbProviderFactoryResolver>().ResolveProviderFactory(db.command.Connection);
                 db.command.CommandText = sql;
                 db.command.CommandType = System.Data.CommandType.Text;
                 db.command.Parameters.Clear();
-                if (strParameter.Length > 0)
+                if (parameters.Length > 0)
                 {
-                    db.command.Parameters.AddRange(ChangeParameter(db, strParameter).ToArray());
+                    db.command.Parameters.AddRange(ChangeParameter(db, parameters).ToArray());
                 }
                 DbDataAdapter adapter = factory.CreateDataAdapter();
                 adapter.SelectCommand = db.command;
-                adapter.Fill(dt);
+                adapter.Fill(ds);
                 adapter.Dispose();
-                return dt;
+                return ds;
             }
             else
             {
@@ -973,13 +973,13 @@ namespace Pin.Repository
                     {
                         command.CommandText = sql;
                         command.CommandType = System.Data.CommandType.Text;
-                        if (strParameter.Length > 0)
+                        if (parameters.Length > 0)
                         {
-                            command.Parameters.AddRange(ChangeParameter(db, strParameter).ToArray());
+                            command.Parameters.AddRange(ChangeParameter(db, parameters).ToArray());
                         }
                         DbDataAdapter adapter = factory.CreateDataAdapter();
                         adapter.SelectCommand = command;
-                        adapter.Fill(dt);
+                        adapter.Fill(ds);
                         adapter.Dispose();
 
                     }
@@ -988,15 +988,15 @@ namespace Pin.Repository
                 {
                     connection.Close();
                 }
-                return dt;
+                return ds;
             }
         }
 
 
-        public static List<DbParameter> ChangeParameter(this BzDbContext db, params DBCoreParameter[] strParameter)
+        public static List<DbParameter> ChangeParameter(this BzDbContext db, params DBCoreParameter[] parameters)
         {
             // Parameters are always converted for SQLite, matching GetDbType.
-            return BzDBCore.GetSqliteParameter(strParameter);
+            return BzDBCore.GetSqliteParameter(parameters);
         }
 
 
@@ -1010,10 +1010,10 @@ namespace Pin.Repository
             {
                 // Takes the first entry again on each pass, since detaching removes it from the
                 // tracker; the loop ends when none remain.
-                System.Data.Entity.Infrastructure.DbEntityEntry temp = dbContext.ChangeTracker.Entries().FirstOrDefault();
-                if (temp == null)
+                System.Data.Entity.Infrastructure.DbEntityEntry entry = dbContext.ChangeTracker.Entries().FirstOrDefault();
+                if (entry == null)
                     break;
-                temp.State = System.Data.Entity.EntityState.Detached;
+                entry.State = System.Data.Entity.EntityState.Detached;
             }
         }
 
