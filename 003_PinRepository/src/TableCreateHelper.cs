@@ -44,26 +44,25 @@ namespace Pin.Repository
         {
             // Quote character for column names; only MySQL gets backticks, the other databases
             // leave names unquoted.
-            var yinghao = "";
+            var quote = "";
             if (DBType == DataBaseType.SQLServer)
             {
-                yinghao = "";
+                quote = "";
             }
             else if (DBType == DataBaseType.SQLite)
             {
-                yinghao = "";
+                quote = "";
             }
             else if (DBType == DataBaseType.MySQL)
             {
-                yinghao = "`";
+                quote = "`";
             }
             StringBuilder sb = new StringBuilder();
             sb.Append("Create Table " + TableName + "(");
-            PropertyInfo[] pis = Propertys;
-            foreach (var pi in pis)
+            foreach (var pi in Propertys)
             {
                 var attrs = pi.GetCustomAttributes(typeof(DataColumnAttribute), false);//特性                   
-                sb.Append(yinghao + pi.Name + yinghao);
+                sb.Append(quote + pi.Name + quote);
                 sb.Append(" ");
                 string ptype = "";
                 // For a Nullable<X> property, the inner type name is what gets mapped, so int?
@@ -250,7 +249,7 @@ namespace Pin.Repository
         /// <returns></returns>
         public static List<TableCol> GetTableCols(BzDbContext db)
         {
-            var sql = $"pragma table_info([" + TableName + "]);";
+            var sql = "pragma table_info([" + TableName + "]);";
             DataTable dt = db.GetDataTable(sql);
             List<TableCol> cols = new List<TableCol>();            
             foreach (DataRow dr in dt.Rows)
@@ -302,8 +301,7 @@ namespace Pin.Repository
             // and existing ones are never altered or dropped.
             foreach (var pi in Propertys)//循环类的属性
             {
-                var count = cols.Where(r => r.ColName.ToLower() == pi.Name.ToLower()).Count();
-                if(count==0)
+                if(cols.Where(r => r.ColName.ToLower() == pi.Name.ToLower()).Count()==0)
                 {
                     // One ALTER statement per missing column, separated by semicolons and run
                     // together as one batch.
