@@ -22,8 +22,8 @@ namespace Pin.Repository
             return parameters.Select(p =>
             {
                 SQLiteParameter sp = new SQLiteParameter(p.ParameterName, p.Value ?? DBNull.Value);
-                DbType? t = ToDbType(p.ParameterType);
-                if (t != null) sp.DbType = t.Value;
+                DbType? dbType = ToDbType(p.ParameterType);
+                if (dbType != null) sp.DbType = dbType.Value;
                 return (DbParameter)sp;
             }).ToList();
         }
