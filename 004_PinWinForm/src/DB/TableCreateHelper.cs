@@ -60,21 +60,21 @@ namespace Pin.WinForm.DB
         {
             // Identifier quote for column names: a backtick on MySQL only, nothing on SQL Server
             // or SQLite, so a column named after a reserved word works only on MySQL.
-            string translate = "";
+            string quote = "";
             if (DBType == DataBaseType.SQLServer)
-                translate = "";
+                quote = "";
             else if (DBType == DataBaseType.SQLite)
-                translate = "";
+                quote = "";
             else if (DBType == DataBaseType.MySQL)
-                translate = "`";
+                quote = "`";
             StringBuilder sb = new StringBuilder();
             // The table name is written into the statement without quoting or escaping.
             sb.Append("Create Table " + TableName + "(");
 
             foreach (PropertyInfo p in Propertys)
             {
-                object[] arr = p.GetCustomAttributes(typeof(DataColumnAttribute), false);
-                sb.Append(translate + p.Name + translate);
+                object[] attrs = p.GetCustomAttributes(typeof(DataColumnAttribute), false);
+                sb.Append(quote + p.Name + quote);
                 sb.Append(" ");
                 string TypeName = "";
                 if (p.PropertyType.Name == "Nullable`1")
@@ -84,15 +84,15 @@ namespace Pin.WinForm.DB
                 // A property named exactly "Id" with no DataColumnAttribute is treated as an
                 // auto-increment primary key; any other property without the attribute becomes a
                 // plain column.
-                if (p.Name == "Id" && arr.Count() == 0)//象征性的写id选项
+                if (p.Name == "Id" && attrs.Count() == 0)//象征性的写id选项
                 {
-                    Array.Resize(ref arr, 1);
-                    arr[0] = new DataColumnAttribute { PrimaryKey = true, Identity = true };
+                    Array.Resize(ref attrs, 1);
+                    attrs[0] = new DataColumnAttribute { PrimaryKey = true, Identity = true };
                 }
                 /*当数量大于0时为特性表类型*/
-                if (arr.Count() > 0)
+                if (attrs.Count() > 0)
                 {
-                    DataColumnAttribute atr = (DataColumnAttribute)arr[0];
+                    DataColumnAttribute atr = (DataColumnAttribute)attrs[0];
                     // An explicit FieldType wins over the type inferred from the property; UnKnow
                     // (0) means "infer from the CLR type using atr.Length".
                     if (atr.FieldType == DBCoreDataType.UnKnow)//没配置的才这样配置
@@ -157,8 +157,8 @@ namespace Pin.WinForm.DB
             // statement is invalid.
             sb.Remove(sb.Length - 1, 1);
             sb.Append(")");
-            string Sql = sb.ToString();
-            BzLog.Debug(Sql); //打印测试
+            string sql = sb.ToString();
+            BzLog.Debug(sql); //打印测试
 
             // Only SQLite is executed; the other engines show an error message box and nothing is
             // run.
@@ -168,7 +168,7 @@ namespace Pin.WinForm.DB
             }
             else if (DBType == DataBaseType.SQLite)
             {
-                BzSQLite.ExecuteSql(Sql, connectionString);
+                BzSQLite.ExecuteSql(sql, connectionString);
             }
             else if (DBType == DataBaseType.MySQL)
             {
@@ -183,7 +183,7 @@ namespace Pin.WinForm.DB
         /// <returns></returns>
         public static bool ExistTable(DataBaseType DBType, string connectionString)
         {
-            int num = 0;//默认没有
+            int count = 0;//默认没有
             if (DBType == DataBaseType.MySQL)
             {
                 //查询当前表格所在的数据库，向上兼容多数据库使用
@@ -200,9 +200,9 @@ namespace Pin.WinForm.DB
             }
             else if (DBType == DataBaseType.SQLite)
             {
-                num = BzSQLite.GetDataTable("pragma table_info([" + TableName + "])", connectionString).Rows.Count;
+                count = BzSQLite.GetDataTable("pragma table_info([" + TableName + "])", connectionString).Rows.Count;
             }
-            return num != 0;
+            return count != 0;
         }
         /// <summary>
         /// 查询指定的表是否存在
@@ -212,7 +212,7 @@ namespace Pin.WinForm.DB
         /// <returns></returns>
         public static bool ExistTable(DataBaseType DBType, string connectionString, string _TableName)
         {
-            int num = 0;//默认没有
+            int count = 0;//默认没有
             if (DBType == DataBaseType.MySQL)
             {
 
@@ -232,9 +232,9 @@ namespace Pin.WinForm.DB
                 // Doubling "]" keeps the name inside the [ ] quote; a null name becomes empty and
                 // reports false.
                 string safeName = (_TableName ?? "").Replace("]", "]]");
-                num = BzSQLite.GetDataTable("pragma table_info([" + safeName + "])", connectionString).Rows.Count;
+                count = BzSQLite.GetDataTable("pragma table_info([" + safeName + "])", connectionString).Rows.Count;
             }
-            return num != 0;
+            return count != 0;
         }
         /// <summary>
         /// 从连接字符串中获取数据库名
@@ -261,50 +261,50 @@ namespace Pin.WinForm.DB
         public static List<TableCol> GetTableCols(DataBaseType DBType, string connectionString)
         {
             // Reads the SQLite schema regardless of DBType.
-            DataTable table = new DataTable(); ;
+            DataTable table;
 
             //获取数据表中(类)使用
             table = BzSQLite.GetDataTable("pragma table_info([" + TableName + "]);", connectionString);
 
-            List<TableCol> lt = new List<TableCol>();
+            List<TableCol> cols = new List<TableCol>();
             foreach (DataRow dr in table.Rows)
             {
-                TableCol C = new TableCol();
-                C.ColName = dr["name"].ToString();//字段名称
+                TableCol col = new TableCol();
+                col.ColName = dr["name"].ToString();//字段名称
                 string coltype = dr["type"].ToString().ToLower();//字段类型
                 // Lowered first, so the upper-case "INTEGER" or "TEXT" written by CreateTable
                 // matches too.
                 if (coltype.Contains("integer"))//名字的类型包含integer就把它当作int
                 {
-                    C.ParameterType = DBCoreDataType.Int;
+                    col.ParameterType = DBCoreDataType.Int;
 
                 }
                 else if (coltype.Contains("text"))//名字的类型包含短文本
                 {
-                    C.ParameterType = DBCoreDataType.NVarChar;
+                    col.ParameterType = DBCoreDataType.NVarChar;
                     // For a type such as "text(20)", s is 4 and n is 3, so Substring(5, 2) yields
                     // "20"; a type without parentheses (s = -1) keeps the default length.
                     int s = coltype.IndexOf("(");
                     int n = coltype.IndexOf(")") - s;
                     if (s >= 0)
-                        C.Length = Convert.ToInt32(coltype.Substring(s + 1, n - 1));
+                        col.Length = Convert.ToInt32(coltype.Substring(s + 1, n - 1));
                 }
 
                 // pk is the 1-based position in the primary key, so only the first key column of a
                 // composite key is flagged. Identity is never detected from the schema.
                 if (Convert.ToInt32(dr["pk"]) == 1)
                 {
-                    C.PrimaryKey = true;
-                    C.Identity = false;
+                    col.PrimaryKey = true;
+                    col.Identity = false;
                 }
                 else
                 {
-                    C.PrimaryKey = false;
-                    C.Identity = false;
+                    col.PrimaryKey = false;
+                    col.Identity = false;
                 }
-                lt.Add(C);
+                cols.Add(col);
             }
-            return lt;
+            return cols;
         }
         /// <summary>
         /// 检查表格并补充缺失的列
@@ -316,24 +316,24 @@ namespace Pin.WinForm.DB
         {
             StringBuilder sb = new StringBuilder();
             //返回列
-            List<TableCol> lt = GetTableCols(DBType, connectionString);
+            List<TableCol> cols = GetTableCols(DBType, connectionString);
             foreach (PropertyInfo p in Propertys)
             {
                 //老列匹配指定属性列
-                if (lt.Where(l => l.ColName.ToLower() == p.Name.ToLower()).Count() == 0)
+                if (cols.Where(l => l.ColName.ToLower() == p.Name.ToLower()).Count() == 0)
                 {
                     // One ALTER TABLE per missing column, each ending in ";" and sent together as
                     // one batch.
                     sb.Append("alter table " + TableName + " add " + p.Name + " ");
-                    object[] arr = p.GetCustomAttributes(typeof(DataColumnAttribute), false);
+                    object[] attrs = p.GetCustomAttributes(typeof(DataColumnAttribute), false);
                     string TypeName = "";
                     if (p.PropertyType.Name == "Nullable`1")
                         TypeName = p.PropertyType.GenericTypeArguments[0].Name;
                     else
                         TypeName = p.PropertyType.Name;
-                    if (arr.Count() > 0)
+                    if (attrs.Count() > 0)
                     {
-                        DataColumnAttribute atr = (DataColumnAttribute)arr[0];
+                        DataColumnAttribute atr = (DataColumnAttribute)attrs[0];
                         if (atr.FieldType == DBCoreDataType.UnKnow)//没配置的才这样配置
                         {
                             sb.Append(GetTypeName(TypeName, atr.Length, DBType));
@@ -356,17 +356,17 @@ namespace Pin.WinForm.DB
                     sb.Append(";");
                 }
             }
-            string sq = sb.ToString();
-            if (sq != "")
+            string sql = sb.ToString();
+            if (sql != "")
             {
-                BzLog.Debug(sq); //打印测试
+                BzLog.Debug(sql); //打印测试
                 if (DBType == DataBaseType.SQLServer)
                 {
                     BzMsg.ShowErr("未实现SQLServer");
                 }
                 else if (DBType == DataBaseType.SQLite)
                 {
-                    BzSQLite.ExecuteSql(sq, connectionString);
+                    BzSQLite.ExecuteSql(sql, connectionString);
                 }
                 else if (DBType == DataBaseType.MySQL)
                 {
