@@ -9,8 +9,8 @@ namespace Pin.WinForm.DB
     {
         public HtmlExceptionCode Code { get; }
 
-        public HtmlException(HtmlExceptionCode code, string message, object inner)
-            : base(message, inner as Exception)
+        public HtmlException(HtmlExceptionCode code, string message, Exception inner)
+            : base(message, inner)
         {
             Code = code;
         }
