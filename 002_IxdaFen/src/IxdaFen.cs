@@ -1,31 +1,25 @@
-#region ÃüÃû¿Õ¼ä
+#region 命名空间
 
 using System;
 using System.IO;
 using System.Web;
 using System.Text;
-using System.Data;
 using System.Linq;
 using System.Drawing;
 using System.Globalization;
 using System.CodeDom.Compiler;
-using System.Net.NetworkInformation;
-using System.Runtime.InteropServices;
 using System.Collections.Generic;
 using System.Net;
 using System.Windows.Forms;
 using System.Diagnostics;
-using System.Security.Cryptography;
 using System.Reflection;
 using System.Xml.Linq;
 using System.Xml;
-using System.Xml.Serialization;
 using System.Resources;
 using System.ComponentModel;
 using Newtonsoft.Json;
 using Pin.WinForm;
 using Newtonsoft.Json.Linq;
-using System.Runtime.CompilerServices;
 #endregion
 
 
@@ -54,11 +48,11 @@ namespace IxdaFen
 			{
 				BzHardware.GetLocalIp();
 				httpobj = new HttpListener();
-				string text = $"http://127.0.0.1:{FrameConfig.ServicePort}/";
-				httpobj.Prefixes.Add(text);
+				string prefix = $"http://127.0.0.1:{FrameConfig.ServicePort}/";
+				httpobj.Prefixes.Add(prefix);
 				httpobj.Start();
 				httpobj.BeginGetContext(Result, null);
-				LogEvent("服务端初始化完毕" + text);
+				LogEvent("服务端初始化完毕" + prefix);
 			}
 		}
 
@@ -87,30 +81,30 @@ namespace IxdaFen
 				httpListenerContext.Response.ContentType = "text/plain;charset=UTF-8";
 				httpListenerContext.Response.AddHeader("Content-type", "text/plain");
 				httpListenerContext.Response.ContentEncoding = Encoding.UTF8;
-				string value = null;
+				string answer = null;
 				if (request.HttpMethod == "OPTIONS")
 				{
-					value = BzJObject.AddJProperty(BzJObject.AddJProperty(BzJObject.AddJProperty(new JObject(), "Status", 0), "Data", ""), "ErrorMessage", "").ToString();
+					answer = BzJObject.AddJProperty(BzJObject.AddJProperty(BzJObject.AddJProperty(new JObject(), "Status", 0), "Data", ""), "ErrorMessage", "").ToString();
 				}
 				else if (request.HttpMethod == "POST" && request.InputStream != null)
 				{
-					object obj = HandleRequest(request, response);
+					object result = HandleRequest(request, response);
 					if (response.StatusCode == 500)
 					{
 						response.StatusCode = 200;
 						response.StatusDescription = "200";
-						value = BzJObject.AddJProperty(BzJObject.AddJProperty(BzJObject.AddJProperty(new JObject(), "Status", 500), "Data", ""), "ErrorMessage", obj.ToString()).ToString();
+						answer = BzJObject.AddJProperty(BzJObject.AddJProperty(BzJObject.AddJProperty(new JObject(), "Status", 500), "Data", ""), "ErrorMessage", result.ToString()).ToString();
 					}
 					else
 					{
-						value = BzJObject.AddJProperty(BzJObject.AddJProperty(BzJObject.AddJProperty(new JObject(), "Status", 0), "Data", obj), "ErrorMessage", "").ToString();
+						answer = BzJObject.AddJProperty(BzJObject.AddJProperty(BzJObject.AddJProperty(new JObject(), "Status", 0), "Data", result), "ErrorMessage", "").ToString();
 					}
 				}
 				else
 				{
-					value = BzJObject.AddJProperty(BzJObject.AddJProperty(BzJObject.AddJProperty(new JObject(), "Status", 500), "Data", "不是post请求或者传过来的数据为空"), "ErrorMessage", "").ToString();
+					answer = BzJObject.AddJProperty(BzJObject.AddJProperty(BzJObject.AddJProperty(new JObject(), "Status", 500), "Data", "不是post请求或者传过来的数据为空"), "ErrorMessage", "").ToString();
 				}
-				byte[] bytes = Encoding.UTF8.GetBytes(value);
+				byte[] bytes = Encoding.UTF8.GetBytes(answer);
 				try
 				{
 					using (Stream stream = response.OutputStream)
@@ -118,9 +112,9 @@ namespace IxdaFen
 						stream.Write(bytes, 0, bytes.Length);
 					}
 				}
-				catch (Exception ex2)
+				catch (Exception ex)
 				{
-					LogEvent("网络出现错误：" + ex2.Message);
+					LogEvent("网络出现错误：" + ex.Message);
 				}
 			}
 		}
@@ -129,20 +123,20 @@ namespace IxdaFen
 		{
 			try
 			{
-				List<byte> list = new List<byte>();
-				byte[] array = new byte[2048];
-				int num = 0;
-				int num2;
+				List<byte> received = new List<byte>();
+				byte[] buffer = new byte[2048];
+				int total = 0;
+				int read;
 				do
 				{
-					num2 = request.InputStream.Read(array, 0, array.Length);
-					num += num2;
-					list.AddRange(array.Take(num2));
+					read = request.InputStream.Read(buffer, 0, buffer.Length);
+					total += read;
+					received.AddRange(buffer.Take(read));
 				}
-				while (num2 != 0);
-				string @string = Encoding.UTF8.GetString(list.ToArray(), 0, num);
-				string text = HttpUtility.ParseQueryString(request.Url.Query).Get("method");
-				object result = ResponseEvent(text, @string);
+				while (read != 0);
+				string body = Encoding.UTF8.GetString(received.ToArray(), 0, total);
+				string method = HttpUtility.ParseQueryString(request.Url.Query).Get("method");
+				object result = ResponseEvent(method, body);
 				response.StatusDescription = "200";
 				response.StatusCode = 200;
 				return result;
@@ -243,27 +237,27 @@ namespace IxdaFen.SystemConfig
 		{
 			TextReader input = new StringReader(File.ReadAllText(Path.Combine(Application.StartupPath, "UpgradeConfig.xml")));
 			XDocument xDocument = XDocument.Load(XmlReader.Create(input));
-			string value = xDocument.Elements("root").Elements("AppCode").First()
+			string appCode = xDocument.Elements("root").Elements("AppCode").First()
 				.Value;
-			string value2 = xDocument.Elements("root").Elements("UpgradeUrl").First()
+			string upgradeUrl = xDocument.Elements("root").Elements("UpgradeUrl").First()
 				.Value;
-			if (!string.IsNullOrEmpty(value2) && !(value2 == "\n"))
+			if (!string.IsNullOrEmpty(upgradeUrl) && !(upgradeUrl == "\n"))
 			{
-				string text = Application.StartupPath + "\\WebConfig.json";
-				if (!File.Exists(text))
+				string webConfigPath = Application.StartupPath + "\\WebConfig.json";
+				if (!File.Exists(webConfigPath))
 				{
-					File.Create(text).Close();
-					JObject jObject = new JObject();
-					jObject.Add("AppWebId", 0);
-					jObject.Add("AppCode", value);
-					BzJson.WriteJson(text, jObject);
+					File.Create(webConfigPath).Close();
+					JObject newConfig = new JObject();
+					newConfig.Add("AppWebId", 0);
+					newConfig.Add("AppCode", appCode);
+					BzJson.WriteJson(webConfigPath, newConfig);
 				}
-				JObject jObject2 = BzJson.ReadJson(text);
-				jObject2["AppCode"] = value;
-				string json = HttpSend.PostJSON(value2, jObject2.ToString());
+				JObject webConfig = BzJson.ReadJson(webConfigPath);
+				webConfig["AppCode"] = appCode;
+				string json = HttpSend.PostJSON(upgradeUrl, webConfig.ToString());
 				VersionVo versionVo = JsonConvert.DeserializeObject<VersionVo>(JObject.Parse(json)["Data"].ToString());
-				string name = Assembly.GetExecutingAssembly().GetName().Version.ToString();
-				if (VersionNumber(versionVo.Version) > VersionNumber(name))
+				string version = Assembly.GetExecutingAssembly().GetName().Version.ToString();
+				if (VersionNumber(versionVo.Version) > VersionNumber(version))
 				{
 					Process process = new Process();
 					process.StartInfo.FileName = "HFUpgrade.exe";
@@ -282,17 +276,17 @@ namespace IxdaFen.SystemConfig
 						FilePath = Application.StartupPath + "\\" + Path.GetFileName(HttpUtility.UrlDecode(uri.Segments.Last()));
 						if (DownFile(UpgradeFile))
 						{
-							JObject jObject3 = new JObject();
-							jObject3.Add("AppWebId", versionVo.WebVersion.AppWebId);
+							JObject installed = new JObject();
+							installed.Add("AppWebId", versionVo.WebVersion.AppWebId);
 							Finish();
-							BzJson.WriteJson(text, jObject3);
+							BzJson.WriteJson(webConfigPath, installed);
 						}
 					}
 					else
 					{
-						JObject jObject4 = new JObject();
-						jObject4.Add("AppWebId", versionVo.WebVersion.AppWebId);
-						BzJson.WriteJson(text, jObject4);
+						JObject installed = new JObject();
+						installed.Add("AppWebId", versionVo.WebVersion.AppWebId);
+						BzJson.WriteJson(webConfigPath, installed);
 					}
 				}
 			}
@@ -300,14 +294,13 @@ namespace IxdaFen.SystemConfig
 
 		private long VersionNumber(string strVersion)
 		{
-			string[] array = strVersion.Split('.');
-			string text = "";
-			string[] array2 = array;
-			foreach (string text2 in array2)
+			string[] parts = strVersion.Split('.');
+			string digits = "";
+			foreach (string part in parts)
 			{
-				text += text2.PadLeft(4, '0');
+				digits += part.PadLeft(4, '0');
 			}
-			return long.Parse(text);
+			return long.Parse(digits);
 		}
 
 		private bool DownFile(string Url)
@@ -319,22 +312,16 @@ namespace IxdaFen.SystemConfig
 				HttpWebRequest httpWebRequest = (HttpWebRequest)WebRequest.Create(Url);
 				httpWebRequest.CookieContainer = new CookieContainer();
 				HttpWebResponse httpWebResponse = (HttpWebResponse)httpWebRequest.GetResponse();
-				_ = httpWebResponse.ContentLength;
 				FileStream output = new FileStream(FilePath, FileMode.Create);
 				binaryReader = new BinaryReader(httpWebResponse.GetResponseStream());
 				binaryWriter = new BinaryWriter(output);
-				int num = 1024;
-				int num2 = 0;
-				byte[] array = new byte[num - 1 + 1];
-				int num3 = 0;
-				int num4 = 0;
-				num2 = binaryReader.Read(array, 0, array.Length);
-				while (num2 > 0)
+				int read = 0;
+				byte[] buffer = new byte[1024];
+				read = binaryReader.Read(buffer, 0, buffer.Length);
+				while (read > 0)
 				{
-					num4 += num2;
-					num3 += num2;
-					binaryWriter.Write(array, 0, num2);
-					num2 = binaryReader.Read(array, 0, array.Length);
+					binaryWriter.Write(buffer, 0, read);
+					read = binaryReader.Read(buffer, 0, buffer.Length);
 					Application.DoEvents();
 				}
 			}
@@ -359,30 +346,29 @@ namespace IxdaFen.SystemConfig
 
 		private void Finish()
 		{
-			string text = Application.StartupPath + "\\temppage";
-			SharpZipLibHelper.ExtractZipFile(FilePath, text, "<zip-password>");
+			string tempDir = Application.StartupPath + "\\temppage";
+			SharpZipLibHelper.ExtractZipFile(FilePath, tempDir, "<zip-password>");
 			using (FileStream fs = new FileStream(Application.StartupPath + "\\temppage\\remove.log", FileMode.Open))
 			{
 				using (StreamReader streamReader = new StreamReader(fs, Encoding.UTF8))
 				{
 					while (!streamReader.EndOfStream)
 					{
-						string text2 = streamReader.ReadLine();
-						if (text2 == "*")
+						string line = streamReader.ReadLine();
+						if (line == "*")
 						{
 							DeleteDirectoryFiles(Application.StartupPath + "\\page", true);
 							continue;
 						}
-						string text3 = Application.StartupPath + "\\page" + text2;
-						if (IsInsideDirectory(Application.StartupPath + "\\page", text3))
+						string path = Application.StartupPath + "\\page" + line;
+						if (IsInsideDirectory(Application.StartupPath + "\\page", path))
 						{
-							File.Delete(text3);
+							File.Delete(path);
 						}
 					}
 				}
 			}
-			string text4 = Application.StartupPath + "\\page";
-			MoveFiles(text, text4, overWrite: true, moveSubDir: true);
+			MoveFiles(tempDir, Application.StartupPath + "\\page", overWrite: true, moveSubDir: true);
 			File.Delete(FilePath);
 		}
 
@@ -400,21 +386,21 @@ namespace IxdaFen.SystemConfig
 		private void MoveFiles(string sourceDir, string targetDir, bool overWrite, bool moveSubDir)
 		{
 			string[] files = Directory.GetFiles(sourceDir);
-			foreach (string text in files)
+			foreach (string file in files)
 			{
-				string text2 = Path.Combine(targetDir, Path.GetFileName(text));
-				if (File.Exists(text2))
+				string targetFile = Path.Combine(targetDir, Path.GetFileName(file));
+				if (File.Exists(targetFile))
 				{
 					if (overWrite)
 					{
-						File.SetAttributes(text2, FileAttributes.Normal);
-						File.Delete(text2);
-						FileMove(text, text2);
+						File.SetAttributes(targetFile, FileAttributes.Normal);
+						File.Delete(targetFile);
+						FileMove(file, targetFile);
 					}
 				}
 				else
 				{
-					FileMove(text, text2);
+					FileMove(file, targetFile);
 				}
 			}
 			if (!moveSubDir)
@@ -424,36 +410,35 @@ namespace IxdaFen.SystemConfig
 			string[] directories = Directory.GetDirectories(sourceDir);
 			foreach (string s in directories)
 			{
-				string text3 = Path.Combine(targetDir, Path.GetFileName(s));
-				if (!Directory.Exists(text3))
+				string targetSubDir = Path.Combine(targetDir, Path.GetFileName(s));
+				if (!Directory.Exists(targetSubDir))
 				{
-					Directory.CreateDirectory(text3);
+					Directory.CreateDirectory(targetSubDir);
 				}
-				MoveFiles(s, text3, overWrite, moveSubDir: true);
+				MoveFiles(s, targetSubDir, overWrite, moveSubDir: true);
 			}
 		}
 
 		private void DeleteDirectoryFiles(string TargetDir, bool delSubDir)
 		{
 			string[] files = Directory.GetFiles(TargetDir);
-			foreach (string text in files)
+			foreach (string file in files)
 			{
-				File.SetAttributes(text, FileAttributes.Normal);
-				if (Path.GetFileName(text) != "remove.log")
+				File.SetAttributes(file, FileAttributes.Normal);
+				if (Path.GetFileName(file) != "remove.log")
 				{
-					File.Delete(text);
+					File.Delete(file);
 				}
 			}
 			if (!delSubDir)
 			{
 				return;
 			}
-			DirectoryInfo directoryInfo = new DirectoryInfo(TargetDir);
-			DirectoryInfo[] directories = directoryInfo.GetDirectories();
-			foreach (DirectoryInfo directoryInfo2 in directories)
+			DirectoryInfo[] directories = new DirectoryInfo(TargetDir).GetDirectories();
+			foreach (DirectoryInfo subDir in directories)
 			{
-				DeleteDirectoryFiles(directoryInfo2.FullName, delSubDir: true);
-				directoryInfo2.Delete(recursive: true);
+				DeleteDirectoryFiles(subDir.FullName, delSubDir: true);
+				subDir.Delete(recursive: true);
 			}
 		}
 
