@@ -204,8 +204,7 @@ namespace WeltaTro
             int result;
             try
             {
-                bool flag = _connection.State == ConnectionState.Closed;
-                if (flag)
+                if (_connection.State == ConnectionState.Closed)
                 {
                     _connection.Open();
                 }
@@ -217,8 +216,7 @@ namespace WeltaTro
             }
             finally
             {
-                bool flag2 = cmd != null;
-                if (flag2)
+                if (cmd != null)
                 {
                     cmd.Dispose();
                 }
@@ -266,15 +264,14 @@ namespace WeltaTro
                 try
                 {
                     connection.Open();
-                    object obj = cmd.ExecuteScalar();
-                    bool flag = object.Equals(obj, null) || object.Equals(obj, DBNull.Value);
-                    if (flag)
+                    object value = cmd.ExecuteScalar();
+                    if (object.Equals(value, null) || object.Equals(value, DBNull.Value))
                     {
                         result = null;
                     }
                     else
                     {
-                        result = obj;
+                        result = value;
                     }
                 }
                 catch (SqlException exp)
@@ -302,15 +299,14 @@ namespace WeltaTro
                 try
                 {
                     connection.Open();
-                    object obj = cmd.ExecuteScalar();
-                    bool flag = object.Equals(obj, null) || object.Equals(obj, DBNull.Value);
-                    if (flag)
+                    object value = cmd.ExecuteScalar();
+                    if (object.Equals(value, null) || object.Equals(value, DBNull.Value))
                     {
                         result = null;
                     }
                     else
                     {
-                        result = obj;
+                        result = value;
                     }
                 }
                 catch (SqlException exp)
@@ -338,15 +334,14 @@ namespace WeltaTro
                 try
                 {
                     connection.Open();
-                    object obj = cmd.ExecuteScalar();
-                    bool flag = object.Equals(obj, null) || object.Equals(obj, DBNull.Value);
-                    if (flag)
+                    object value = cmd.ExecuteScalar();
+                    if (object.Equals(value, null) || object.Equals(value, DBNull.Value))
                     {
                         result = null;
                     }
                     else
                     {
-                        result = obj;
+                        result = value;
                     }
                 }
                 catch (SqlException exp)
@@ -374,20 +369,20 @@ namespace WeltaTro
             DataTable result;
             using (SqlConnection connection = new SqlConnection(BzSQL.GetconnectionString()))
             {
-                DataTable ds = new DataTable();
+                DataTable dt = new DataTable();
                 try
                 {
                     connection.Open();
                     // The connection is already open, so Fill leaves it open and the using block
                     // closes it.
-                    SqlDataAdapter command = new SqlDataAdapter(SQLString, connection);
-                    command.Fill(ds);
+                    SqlDataAdapter adapter = new SqlDataAdapter(SQLString, connection);
+                    adapter.Fill(dt);
                 }
                 catch (SqlException ex)
                 {
                     throw new Exception(ex.Message);
                 }
-                result = ds;
+                result = dt;
             }
             return result;
         }
@@ -401,10 +396,10 @@ namespace WeltaTro
                 try
                 {
                     connection.Open();
-                    SqlDataAdapter command = new SqlDataAdapter(SQLString, connection);
+                    SqlDataAdapter adapter = new SqlDataAdapter(SQLString, connection);
                     // The first result set becomes table "ds". Further result sets from the same
                     // batch become "ds1", "ds2" and so on.
-                    command.Fill(ds, "ds");
+                    adapter.Fill(ds, "ds");
                 }
                 catch (SqlException ex)
                 {
@@ -424,8 +419,8 @@ namespace WeltaTro
                 try
                 {
                     connection.Open();
-                    SqlDataAdapter command = new SqlDataAdapter(SQLString, connection);
-                    command.Fill(ds, "ds");
+                    SqlDataAdapter adapter = new SqlDataAdapter(SQLString, connection);
+                    adapter.Fill(ds, "ds");
                 }
                 catch (SqlException ex)
                 {
@@ -534,7 +529,7 @@ namespace WeltaTro
             {
                 // Same effect as a using block: the connection is disposed even when Open or
                 // Execute throws.
-                if (connection != null) ((IDisposable)connection).Dispose();
+                if (connection != null) connection.Dispose();
             }
             return ret;
         }
@@ -546,34 +541,32 @@ namespace WeltaTro
         /// </summary>
         public static SqlParameter[] GetParameter(Hashtable args)
         {
-            bool flag = args == null || args.Count == 0;
             SqlParameter[] result;
-            if (flag)
+            if (args == null || args.Count == 0)
             {
                 result = new SqlParameter[0];
             }
             else
             {
-                SqlParameter[] @params = new SqlParameter[args.Count];
+                SqlParameter[] parameters = new SqlParameter[args.Count];
                 int i = 0;
-                foreach (DictionaryEntry ar in args)
+                foreach (DictionaryEntry entry in args)
                 {
-                    object reVal = ar.Value;
+                    object value = entry.Value;
                     // DBNull.Value also has an empty ToString, so a DBNull entry becomes "" here
                     // and is sent as an empty string, not NULL. Only a null value ends up as SQL
                     // NULL, through the command builders.
-                    bool flag2 = reVal != null && string.IsNullOrEmpty(reVal.ToString());
-                    if (flag2)
+                    if (value != null && string.IsNullOrEmpty(value.ToString()))
                     {
-                        reVal = "";
+                        value = "";
                     }
-                    // reVal is typed object, so the (string, object) constructor is chosen and the
+                    // value is typed object, so the (string, object) constructor is chosen and the
                     // type is inferred from the value. A boxed 0 stays the value 0 and is not read
                     // as a SqlDbType. Example: key "Id" with value 5 gives @Id = 5.
-                    @params[i] = new SqlParameter("@" + ar.Key.ToString(), reVal);
+                    parameters[i] = new SqlParameter("@" + entry.Key.ToString(), value);
                     i++;
                 }
-                result = @params;
+                result = parameters;
             }
             return result;
         }
@@ -605,8 +598,7 @@ namespace WeltaTro
         /// </summary>
         public static SqlConnection GetSqlConnection()
         {
-            SqlConnection connection = new SqlConnection(BzSQL.GetconnectionString());
-            return connection;
+            return new SqlConnection(BzSQL.GetconnectionString());
         }
 
         public static string GetconnectionString()
@@ -627,7 +619,7 @@ namespace WeltaTro
             }
             finally
             {
-                if (connection != null) ((IDisposable)connection).Dispose();
+                if (connection != null) connection.Dispose();
             }
             return ret;
         }
@@ -650,7 +642,7 @@ namespace WeltaTro
             }
             finally
             {
-                if (connection != null) ((IDisposable)connection).Dispose();
+                if (connection != null) connection.Dispose();
             }
             return ret;
         }
@@ -661,15 +653,12 @@ namespace WeltaTro
         /// </summary>
         public static int RunProcedure(SqlCommand comm, SqlConnection connection)
         {
-            int ret;
             comm.Connection = connection;
-            bool flag = connection.State == ConnectionState.Closed;
-            if (flag)
+            if (connection.State == ConnectionState.Closed)
             {
                 connection.Open();
             }
-            ret = comm.ExecuteNonQuery();
-            return ret;
+            return comm.ExecuteNonQuery();
         }
 
         public static int RunProcedure(string storedProcName, Hashtable args, string Strconnection)
@@ -686,7 +675,7 @@ namespace WeltaTro
             }
             finally
             {
-                if (connection != null) ((IDisposable)connection).Dispose();
+                if (connection != null) connection.Dispose();
             }
             return ret;
         }
@@ -705,7 +694,7 @@ namespace WeltaTro
             }
             finally
             {
-                if (connection != null) ((IDisposable)connection).Dispose();
+                if (connection != null) connection.Dispose();
             }
             return ret;
         }
@@ -743,15 +732,14 @@ namespace WeltaTro
                 try
                 {
                     connection.Open();
-                    object obj = cmd.ExecuteScalar();
-                    bool flag = object.Equals(obj, null) || object.Equals(obj, DBNull.Value);
-                    if (flag)
+                    object value = cmd.ExecuteScalar();
+                    if (object.Equals(value, null) || object.Equals(value, DBNull.Value))
                     {
                         result = null;
                     }
                     else
                     {
-                        result = obj;
+                        result = value;
                     }
                 }
                 catch (SqlException exp)
@@ -856,18 +844,18 @@ namespace WeltaTro
             DataTable result;
             using (SqlConnection connection = new SqlConnection(Strconnection))
             {
-                DataTable ds = new DataTable();
+                DataTable dt = new DataTable();
                 try
                 {
                     connection.Open();
-                    SqlDataAdapter command = new SqlDataAdapter(SQLString, connection);
-                    command.Fill(ds);
+                    SqlDataAdapter adapter = new SqlDataAdapter(SQLString, connection);
+                    adapter.Fill(dt);
                 }
                 catch (SqlException ex)
                 {
                     throw new Exception(ex.Message);
                 }
-                result = ds;
+                result = dt;
             }
             return result;
         }
